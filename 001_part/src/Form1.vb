@@ -387,8 +387,8 @@ Public Class Form1
         End If
 
         ' Runs on every close, including Cancel, which writes the empty string set in Load. The
-        ' name is cut at the first dot, so "a.b.exe" gives "a.Xac" beside the executable.
-        System.IO.File.WriteAllText(sDirectory & "\" & sFileName & ".Xac", OutPut)
+        ' file is the executable's path with its extension changed to ".xac", as BridaLix reads it.
+        System.IO.File.WriteAllText(System.IO.Path.ChangeExtension(sPath, "xac"), OutPut)
     End Sub
 
 

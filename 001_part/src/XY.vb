@@ -84,9 +84,9 @@ Public Class XY
         Dim yy2 As Double = (y2 + y3) / 2
         Dim RetCrd As XY = Nothing
         If ChkEQ(x1, x2) And ChkEQ(y2, y3) Then
-            RetCrd = CreateXY(xx1, yy2)
-        ElseIf ChkEQ(y1, y2) And ChkEQ(x2, x3) Then
             RetCrd = CreateXY(yy1, xx2)
+        ElseIf ChkEQ(y1, y2) And ChkEQ(x2, x3) Then
+            RetCrd = CreateXY(xx1, yy2)
         ElseIf ChkEQ(x1, x2) Then
             ' Tan of the chord angle plus PI/2 is the slope of the perpendicular.
             Dim a1 As Double = Math.Tan(XY.GetAng(x3 - x2, y3 - y2) + Math.PI / 2)

@@ -20,12 +20,11 @@ Public Class Form1
         tFile = Environment.GetCommandLineArgs(0)  'パス
         tPath = Path.GetDirectoryName(tFile)  'フォルダパス
         WriteName = Path.GetFileName(tFile)
-        ' The name is cut at the first dot, so "a.b.exe" becomes "a".
         DotPos = WriteName.IndexOf(".")
         If DotPos <> -1 Then
             WriteName = WriteName.Substring(0, DotPos)
         End If
-        tFile = tPath & "\" & WriteName & ".Xac" 'Xacファイル（けんくん元動作指令）
+        tFile = Path.ChangeExtension(tFile, "xac") 'Xacファイル（けんくん元動作指令）
         ' Removing the file first means one exists afterwards only if Form1_Closing writes it.
         If File.Exists(tFile) Then File.Delete(tFile) 'あれば削除しておく
         OutPut = ""
@@ -349,7 +348,7 @@ Public Class Form1
         If DotPos <> -1 Then
             WriteName = WriteName.Substring(0, DotPos)
         End If
-        tFile = tPath & "\" & WriteName & ".Xac"
+        tFile = Path.ChangeExtension(tFile, "xac")
         '数値関連先頭への記述はこことする
         VarStr = "UZU " & TextBox1.Text & "～" & TextBox2.Text & vbCrLf
         System.IO.File.WriteAllText(tFile, VarStr & OutPut)
