@@ -1,0 +1,69 @@
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class ToolTests
+
+    <Test>
+    Public Sub EllipseOkWritesArcsToXac()
+        Dim f As New 楕円.Form1
+        f.Show()
+        f.TextBox1.Text = "100"
+        f.TextBox2.Text = "120/2"
+        f.TextBox6.Text = "4"
+        f.Button3.PerformClick()
+        Dim l = Prompts.XacLines()
+        ' long axis 100 along X, short 60, start ↑, clockwise, 4 segments
+        Assert.That(l, [Is].EqualTo({"DAEN",
+            "0.0000000a" & vbTab & "30.0000000a" & vbTab & "1",
+            "50.0000000a" & vbTab & "0.0000000a" & vbTab & "2,R" & R3(0, 30, 50 * Math.Cos(Math.PI / 4), 30 * Math.Sin(Math.PI / 4), 50, 0),
+            "0.0000000a" & vbTab & "-30.0000000a" & vbTab & "2,R" & R3(50, 0, 50 * Math.Cos(Math.PI / 4), -30 * Math.Sin(Math.PI / 4), 0, -30),
+            "-50.0000000a" & vbTab & "0.0000000a" & vbTab & "2,R" & R3(0, -30, -50 * Math.Cos(Math.PI / 4), -30 * Math.Sin(Math.PI / 4), -50, 0),
+            "0.0000000a" & vbTab & "30.0000000a" & vbTab & "2,R" & R3(-50, 0, -50 * Math.Cos(Math.PI / 4), 30 * Math.Sin(Math.PI / 4), 0, 30)}))
+    End Sub
+
+    <Test>
+    Public Sub EllipseCounterClockwiseUsesCode3AndTurnsTheOtherWay()
+        Dim f As New 楕円.Form1
+        f.Show()
+        f.Button2.PerformClick()
+        f.TextBox1.Text = "100"
+        f.TextBox2.Text = "60"
+        f.TextBox6.Text = "4"
+        f.Button3.PerformClick()
+        Dim l = Prompts.XacLines()
+        Assert.That(l(2), Does.StartWith("-50.0000000a" & vbTab & "0.0000000a" & vbTab & "3,R"))
+    End Sub
+
+    <Test>
+    Public Sub EllipseCancelWritesEmptyXac()
+        Dim f As New 楕円.Form1
+        f.Show()
+        f.TextBox1.Text = "100"
+        f.TextBox2.Text = "60"
+        f.Button4.PerformClick()
+        Assert.That(Prompts.XacLines(), [Is].EqualTo({""}))
+    End Sub
+
+    <Test>
+    Public Sub SpiralAsksDiametersAndPitchThenOkWritesXac()
+        Dim p As New Prompts("0", "100", "25")
+        Dim f As New Uzu.Form1
+        f.Show()
+        f.Button3.PerformClick()
+        Dim l = Prompts.XacLines()
+        ' 0 to 100 in diameter, at most 25 per turn: 2 turns of 15° steps, 48 arcs, counterclockwise
+        Assert.That(l(0), [Is].EqualTo("UZU 0～100"))
+        Assert.That(l.Length, [Is].EqualTo(1 + 49))
+        Assert.That(l(1), [Is].EqualTo("0a" & vbTab & "0a" & vbTab & "0"))
+        Dim last = l(49).Split(vbTab)
+        Assert.That(Val(last(0)), [Is].EqualTo(0).Within(0.000001))
+        Assert.That(Val(last(1)), [Is].EqualTo(50).Within(0.0001))
+        Assert.That(last(2), Does.StartWith("3,R"))
+    End Sub
+
+    ''' <summary>Radius through three points, to 7 decimals</summary>
+    Private Shared Function R3(x1 As Double, y1 As Double, x2 As Double, y2 As Double, x3 As Double, y3 As Double) As String
+        Dim d As Double = 2 * (x1 * (y2 - y3) + x2 * (y3 - y1) + x3 * (y1 - y2))
+        Dim ux As Double = ((x1 ^ 2 + y1 ^ 2) * (y2 - y3) + (x2 ^ 2 + y2 ^ 2) * (y3 - y1) + (x3 ^ 2 + y3 ^ 2) * (y1 - y2)) / d
+        Dim uy As Double = ((x1 ^ 2 + y1 ^ 2) * (x3 - x2) + (x2 ^ 2 + y2 ^ 2) * (x1 - x3) + (x3 ^ 2 + y3 ^ 2) * (x2 - x1)) / d
+        Return Math.Sqrt((x1 - ux) ^ 2 + (y1 - uy) ^ 2).ToString("0.0000000")
+    End Function
+End Class
