@@ -486,7 +486,7 @@ Partial Public Class EditForm
 
         Dim vTmpStr As New List(Of String)
         Dim vTgr As Boolean = False
-        For Each str In Split(Common.SeparateClm(Replace(ExtPathCode(n), "<_", "<")), "_")
+        For Each str As String In Split(Common.SeparateClm(Replace(ExtPathCode(n), "<_", "<")), "_")
             If str <> "" Then
                 Dim vSpr = Split(str, "\")
                 If vSpr(0) = Key Then

@@ -1,15 +1,8 @@
 Option Explicit On
 Option Strict On
 Imports BridaLix.Common
-Imports BridaLix.Common.EngraveCommon
-Imports BridaLix.Common.Geom
-Imports BridaLix.Common.PntList
-Imports BridaLix.Common.SideData
-Imports BridaLix.Common.SideDataListClass
-Imports BridaLix.ModuleLibrary
+Imports XY = BridaLix.Point2D
 Imports BridaLix.ModuleOutPut
-Imports BridaLix.ModuleSubPath
-Imports BridaLix.ModuleSubPathNC
 
 Partial Public Class FormDraw
     Inherits System.Windows.Forms.Form
@@ -24,9 +17,9 @@ Partial Public Class FormDraw
         ' The default shown is the snap point's Y in NC units. The entry is divided by
         ' AxisRngArr()(1) to get drawing units, e.g. 10 with a range of 2 gives Slc = 5. Unlike
         ' SlideDownThrough, no GetOffSet() is added.
-        Dim Slc As Double = Val(NumInput(KeyAbsArray()(1) & "軸しきい値を設定してください(ワーク境界面)",
+        Dim Slc As Double = Val(NumInput(Geom.KeyAbsArray()(1) & "軸しきい値を設定してください(ワーク境界面)",
                                          CStr(NcdPosY(SnapPnt.Y)), 1))
-        Slc *= 1 / AxisRngArr()(1)
+        Slc *= 1 / Geom.AxisRngArr()(1)
         Dim Rb As Single = CSng(Val(NumInput("退避マージンをセットしてください(半値)", "0", 1)))
         ' Boundary line at exactly Slc across the full X extent of the drawing. Crossings with it
         ' are where the tool passes the boundary.
@@ -188,7 +181,7 @@ Partial Public Class FormDraw
 
         Dim Slc As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)",
                                          ArraySnapValue()(1), 1)) _
-                          / AxisRngArr()(1) _
+                          / Geom.AxisRngArr()(1) _
                           + GetOffSet()(1)
         Dim Rb As Single = CSng(Val(NumInput("退避マージンをセットしてください(半値)", "0", 1)))
         Dim LnLw As EntDraw = XY_Line(GetMinX(EnhanceLineArc()), Slc + ErrRng, GetMaxX(EnhanceLineArc()), Slc + ErrRng)

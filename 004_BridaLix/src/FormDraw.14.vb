@@ -141,9 +141,6 @@ Partial Public Class FormDraw
         Exit Sub
     End Sub
 
-    <DllImport("user32.dll")>
-    Private Shared Function HideCaret(ByVal hWnd As IntPtr) As Boolean
-    End Function
     Private Sub TextBox1_GotFocus(sender As Object, e As EventArgs) Handles TextBox1.GotFocus
         ' This runs on every GotFocus, so the caret stays hidden each time the box takes focus.
         HideCaret(TextBox1.Handle)

@@ -1,15 +1,8 @@
 Option Explicit On
 Option Strict On
 Imports BridaLix.Common
-Imports BridaLix.Common.EngraveCommon
-Imports BridaLix.Common.Geom
-Imports BridaLix.Common.PntList
-Imports BridaLix.Common.SideData
-Imports BridaLix.Common.SideDataListClass
-Imports BridaLix.ModuleLibrary
+Imports XY = BridaLix.Point2D
 Imports BridaLix.ModuleOutPut
-Imports BridaLix.ModuleSubPath
-Imports BridaLix.ModuleSubPathNC
 
 Partial Public Class FormDraw
     Inherits System.Windows.Forms.Form

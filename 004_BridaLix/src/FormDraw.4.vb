@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports BridaLix.Common.Geom
 
 Partial Public Class FormDraw
     Inherits Form
@@ -79,29 +78,29 @@ Partial Public Class FormDraw
                 ' converted back. With X=12.5, offset 2.5 and AxisRngArr(0)=100, the box shows
                 ' 1000, and entering 1500 gives X=17.5. Val turns empty or non-numeric input
                 ' into 0, which puts the axis at the offset.
-                Dim DelX As Double = (HangPnt.X - GetOffSet()(0)) * AxisRngArr(0)
+                Dim DelX As Double = (HangPnt.X - GetOffSet()(0)) * Geom.AxisRngArr(0)
 
-                Dim ValueX As Double = Val(NumInput(KeyAbsArray(0) & "の値を入力", NumNC(Math.Round(DelX)), 1))
-                aXy.X = ValueX / AxisRngArr(0) + GetOffSet()(0)
+                Dim ValueX As Double = Val(NumInput(Geom.KeyAbsArray(0) & "の値を入力", NumNC(Math.Round(DelX)), 1))
+                aXy.X = ValueX / Geom.AxisRngArr(0) + GetOffSet()(0)
 
-                Dim DelY As Double = (HangPnt.Y - GetOffSet()(1)) * AxisRngArr(1)
+                Dim DelY As Double = (HangPnt.Y - GetOffSet()(1)) * Geom.AxisRngArr(1)
 
-                Dim ValueY As Double = Val(NumInput(KeyAbsArray(1) & "の値を入力", NumNC(Math.Round(DelY)), 1))
-                aXy.Y = ValueY / AxisRngArr(1) + GetOffSet()(1)
+                Dim ValueY As Double = Val(NumInput(Geom.KeyAbsArray(1) & "の値を入力", NumNC(Math.Round(DelY)), 1))
+                aXy.Y = ValueY / Geom.AxisRngArr(1) + GetOffSet()(1)
 
                 SetPickPnt(aXy)
             Case Keys.I 'Activeな要素を設定
                 Dim aXy As New Point2D
                 ' Same as the A key but starting from SnapPnt without rounding. Here DelY
                 ' carries the X-axis value and DelX the Y-axis value.
-                Dim DelY As Double = (SnapPnt.X - GetOffSet()(0)) * AxisRngArr(0)
-                DelY = Val(NumInput(KeyAbsArray(0) & "の値を入力", NumNC(DelY), 1))
-                aXy.X = DelY / AxisRngArr(0) + GetOffSet()(0)
+                Dim DelY As Double = (SnapPnt.X - GetOffSet()(0)) * Geom.AxisRngArr(0)
+                DelY = Val(NumInput(Geom.KeyAbsArray(0) & "の値を入力", NumNC(DelY), 1))
+                aXy.X = DelY / Geom.AxisRngArr(0) + GetOffSet()(0)
 
-                Dim DelX As Double = (SnapPnt.Y - GetOffSet()(1)) * AxisRngArr(1)
+                Dim DelX As Double = (SnapPnt.Y - GetOffSet()(1)) * Geom.AxisRngArr(1)
 
-                DelX = Val(NumInput(KeyAbsArray(1) & "の値を入力", NumNC(DelX), 1))
-                aXy.Y = DelX / AxisRngArr(1) + GetOffSet()(1)
+                DelX = Val(NumInput(Geom.KeyAbsArray(1) & "の値を入力", NumNC(DelX), 1))
+                aXy.Y = DelX / Geom.AxisRngArr(1) + GetOffSet()(1)
 
                 SetPickPnt(aXy)
 

@@ -1016,7 +1016,7 @@ Module ModuleOutPut
                     AppActivate(Pr.Id) '該当Windowをアクティブに
                     ' Keys go one at a time, 30 ms apart. After the first matching window is
                     ' served, focus returns to MyPict and no other process is tried.
-                    For Each chr In tmpStr
+                    For Each chr As Char In tmpStr
                         SendKeys.SendWait(chr)
                         System.Threading.Thread.Sleep(30)
                     Next
@@ -1244,7 +1244,7 @@ MainLoop:
         Return VarXY
     End Function
 
-    Private Function GetAng(VarX As Double, VarY As Double) As Double
+    Public Function GetAng(VarX As Double, VarY As Double) As Double
         ' Maps Atan2's (−π, π] to [0, 2π): −π/2 becomes 3π/2.
         Return (Math.Atan2(VarY, VarX) + Math.PI * 2) Mod (Math.PI * 2)
     End Function

@@ -1,6 +1,4 @@
 Imports BridaLix
-Imports ConfigEditor.Common
-Namespace Global.ConfigEditor
 Partial Public Class EditForm
     Inherits System.Windows.Forms.Form
 
@@ -479,4 +477,3 @@ Partial Public Class EditForm
     End Sub
 
 End Class
-End Namespace

@@ -1,9 +1,5 @@
 Imports BridaLix
-Imports ConfigEditor.Common
-Imports ConfigEditor.ModuleOutPut
-Imports ConfigEditor.Geometry
 
-Namespace Global.ConfigEditor
 Partial Public Class EditForm
     Inherits System.Windows.Forms.Form
 
@@ -591,4 +587,3 @@ Partial Public Class EditForm
         ToolTips.Show(Lirics, Me, ScrPos)
     End Sub
 End Class
-End Namespace

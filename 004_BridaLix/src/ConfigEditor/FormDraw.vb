@@ -1,32 +1,9 @@
 Imports BridaLix
 Imports System.IO
 
-Namespace Global.ConfigEditor
 Partial Public Class FormDraw
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents PictureBox1 As PictureBox
-    Friend WithEvents Button1 As Button
-    Friend WithEvents Button2 As Button
-    Friend WithEvents TextBox1 As TextBox
-    Friend WithEvents Button3 As Button
-    Friend WithEvents Button4 As Button
-    Friend WithEvents Button5 As Button
-
-    Dim Pict As PictureBox
-    Dim PictCnt As Point2D
-    Public MinEdge As Point2D
-    Public MaxEdge As Point2D
-    Dim Anc_X As Integer
-    Dim Anc_Y As Integer
-    Dim _hintTip As System.Windows.Forms.ToolTip
-    Dim TTs As System.Windows.Forms.ToolTip
-    Dim SnapColor As Integer
-    Dim SnapSize As Integer
-    Dim PickColor As Integer
-    Dim RngDrawC As Single
-    Dim TgrAntiAlias As Boolean
-    Dim TgrShowIndex As Boolean
 
     ''' <summary>
     ''' A point is on the entity when its distance from the centre differs from the radius by no
@@ -259,7 +236,6 @@ Partial Public Class FormDraw
 
     End Sub
 
-    Dim OffsetX, OffsetY As Integer
     Private Sub PictureBox1_MouseMove(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseMove
         ' Repeated events at the same pixel are dropped, so a drag that has not moved does not
         ' redraw.
@@ -401,8 +377,6 @@ Partial Public Class FormDraw
     End Sub
 
 
-    Dim _anchorX As Integer
-    Dim _anchorY As Integer
 
     Private Sub PictureBox1_MouseEnter(sender As Object, e As EventArgs) Handles PictureBox1.MouseEnter
         ' Setting TopMost on and then off brings each window to the front without leaving it
@@ -416,4 +390,3 @@ Partial Public Class FormDraw
     End Sub
 
 End Class
-End Namespace

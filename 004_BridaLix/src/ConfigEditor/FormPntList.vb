@@ -1,5 +1,4 @@
 Imports BridaLix
-Namespace Global.ConfigEditor
 Partial Public Class FormPntList
     Inherits Form
 
@@ -472,4 +471,3 @@ Partial Public Class FormPntList
     End Sub
 
 End Class
-End Namespace
