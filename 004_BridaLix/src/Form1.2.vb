@@ -219,7 +219,7 @@ Partial Public Class Form1
         RefreshProcess()
     End Sub
 
-    Private Sub ListBox1_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub ListBox1_MouseEnter(sender As Object, e As EventArgs) Handles ListBox1.MouseEnter
         RefreshProcess()
     End Sub
 
@@ -265,11 +265,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtonMin_Click(sender As Object, e As EventArgs)
+    Private Sub ButtonMin_Click(sender As Object, e As EventArgs) Handles ButtonMin.Click
         Me.WindowState = FormWindowState.Minimized
     End Sub
 
-    Private Sub ButtonClose_Click(sender As Object, e As EventArgs)
+    Private Sub ButtonClose_Click(sender As Object, e As EventArgs) Handles ButtonClose.Click
         Me.Close()
     End Sub
 

@@ -529,7 +529,7 @@ Partial Public Class Form1
     ''' exist.
     ''' </summary>
     Private Function DeleteTemp() As String
-        Dim TmpPath As String = Common.GetFullPath(Common.GetCnf("TempFile", "Tmptxt"), "\Files\")
+        Dim TmpPath As String = Common.GetFullPath(Common.GetCnf("TempFile", "Tmp.txt"), "\Files\")
         Dim TmpTmp As String = ""
         If IO.File.Exists(TmpPath) = True Then
             TmpTmp = IO.File.ReadAllText(TmpPath)
