@@ -65,7 +65,7 @@ Public Class ClsHistory
             MyHistory.Remove(VarPath)
         End If
     End Sub
-    Private Sub SaveHistory()
+    Public Sub SaveHistory()
         If MyHistory Is Nothing Then Exit Sub
         If MyHistory.Count = 0 Then Exit Sub
         Dim NewDatList As List(Of String) = DatList

@@ -520,11 +520,11 @@ Module Common
         ' Drops the file name from the executable's path and appends VarDir and the file name with
         ' no separator added, so VarDir needs "\" at both ends. The result is not checked for
         ' existence.
-        Dim ExecPath() As String = Split(Reflection.Assembly.GetExecutingAssembly.Location, "\")
+        Dim ExecPath() As String = Split(Replace(Reflection.Assembly.GetExecutingAssembly.Location, "/", "\"), "\")
         Dim TX As Long = UBound(ExecPath) - 1
         Dim FileName As String = ""
         For CNT As Long = 0 To TX
-            If FileName = "" Then
+            If CNT = 0 Then
                 FileName = ExecPath(CNT)
             Else
                 FileName &= "\" & ExecPath(CNT)

@@ -207,8 +207,7 @@ Partial Public Class Form1
                     Dim AddOnDir As String = GetFullPath("AddOn", "\Files\")
                     If Directory.Exists(AddOnDir) = True AndAlso Directory.EnumerateFileSystemEntries(AddOnDir).Any = True Then
                         Dim AddOnFiles As String() = Directory.GetFiles(AddOnDir, "*Xac.exe", SearchOption.AllDirectories)
-                        If AddOnFiles.Count <> 0 Then ToolsAddOn = AddOnFiles.ToList
-                        ToolsAddOn.Sort()
+                        If AddOnFiles.Count <> 0 Then ToolsAddOn = AddOnFiles.ToList : ToolsAddOn.Sort()
                     End If
                 End If
             End If
@@ -241,6 +240,7 @@ Partial Public Class Form1
             End Select
         End If
         Common.Config.DataSaveing()
+        Common.MyHistory.SaveHistory()
 
         If MenuConsole IsNot Nothing Then MenuConsole.Close()
     End Sub
