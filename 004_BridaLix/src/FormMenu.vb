@@ -171,10 +171,10 @@ Public Class FormMenu
                     If Config.SearchIndex("EditerPath") <> -1 Then
                         Dim EditerProc As New Process
                         Dim EditerPath As String = GetCnf("EditerPath", "")
-                        ' The lowercased EditerPath is cut at ".exe". Text after it becomes a
+                        ' EditerPath is cut at ".exe" (any case). Text after it becomes a
                         ' second quoted argument, so "c:\ed\ed.exe -n" starts ed.exe with "file"
                         ' "-n". A successful start returns before the default-app open below.
-                        Dim MySpl2() As String = Split(LCase(GetCnf("EditerPath", "")), ".exe")
+                        Dim MySpl2() As String = Split(GetCnf("EditerPath", ""), ".exe", -1, CompareMethod.Text)
                         If System.IO.File.Exists(MySpl2(0) & ".exe") Then
                             Dim PsSt As New ProcessStartInfo
                             PsSt.FileName = MySpl2(0) & ".exe"
@@ -984,7 +984,7 @@ Public Class FormMenu
             If Config.SearchIndex("EditerPath") <> -1 Then
                 Dim EditerProc As New Process
                 Dim EditerPath As String = GetCnf("EditerPath", "")
-                Dim MySpl2() As String = Split(LCase(GetCnf("EditerPath", "")), ".exe")
+                Dim MySpl2() As String = Split(GetCnf("EditerPath", ""), ".exe", -1, CompareMethod.Text)
                 If System.IO.File.Exists(MySpl2(0) & ".exe") Then
                     Dim PsSt As New ProcessStartInfo
                     PsSt.FileName = MySpl2(0) & ".exe"

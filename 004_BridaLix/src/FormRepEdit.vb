@@ -1523,10 +1523,10 @@ Public Class FormRepEdit
             If Not Common.Config.SearchIndex("EditerPath") = -1 Then
                 Dim Proc As New Process
                 Dim EditerPath As String = GetCnf("EditerPath", "")
-                ' The setting is lower-cased and split at ".exe". The part before is the program,
+                ' The setting is split at ".exe" (any case). The part before is the program,
                 ' and anything after is passed, quoted, after the file name: "ed.exe -n" runs
                 ' ed.exe with "file" "-n".
-                Dim ExeArr() As String = Split(LCase(GetCnf("EditerPath", "")), ".exe")
+                Dim ExeArr() As String = Split(GetCnf("EditerPath", ""), ".exe", -1, CompareMethod.Text)
                 If System.IO.File.Exists(ExeArr(0) & ".exe") Then
                     Dim PSI As New ProcessStartInfo
                     PSI.FileName = ExeArr(0) & ".exe"

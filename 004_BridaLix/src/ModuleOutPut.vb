@@ -333,6 +333,7 @@ Module ModuleOutPut
         Dim DelVal As New List(Of Boolean)
         For Each LineStr1 As String In LineStr
             Dim VarLine() As String = Split(LineStr1, vbTab)
+            If UBound(VarLine) < 1 Then Continue For '座標のない行（空の結果）
             Dim Var As New Point2D
             ' Stored coordinates are offsets from Pnt. Val reads the leading number and ignores a
             ' trailing "i", which marks that axis as incremental. Example: fields "10i", "-5",
