@@ -1,0 +1,41 @@
+Imports BridaLix
+Imports BridaLix.Common
+Imports BridaLix.ModuleOutPut
+
+''' <summary>
+''' A tool's result placed in the drawing as the T key does it (FormDraw.ActToolUse): the tool list
+''' offers the module, its lines are pasted at the snap point.
+''' </summary>
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class BridaLixToolTests
+    Private Shared ReadOnly Dxf As String = IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "data", "ushape.dxf")
+
+    Private Shared Function PlaceModule(Text As String) As String
+        Dim xad As String = IO.Path.Combine(BridaLixStart.FilesDir, "module.xad")
+        IO.File.WriteAllText(xad, Text)
+        BridaLixStart.MainForm().SetFile(IO.Path.GetFullPath(Dxf))
+        SnapPnt = New Point2D With {.X = 40, .Y = 20}
+        NcdIndex = 0
+        PicTool = New List(Of String) From {xad}
+        Dim a As New EditAnswers("=0")
+        GetType(FormDraw).GetMethod("ActToolUse", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyPict, Nothing)
+        a.Stop()
+        Return String.Join(" ", PickPnt.Select(Function(p) $"{Math.Round(p.X, 3)},{Math.Round(p.Y, 3)}"))
+    End Function
+
+    <Test>
+    Public Sub EllipseResultIsPlacedAtTheSnapPoint()
+        Dim f As New 楕円.Form1
+        f.Show()
+        f.TextBox1.Text = "100"
+        f.TextBox2.Text = "60"
+        f.TextBox6.Text = "4"
+        f.Button3.PerformClick()
+        Assert.That(PlaceModule(String.Join(vbCrLf, Prompts.XacLines())), [Is].EqualTo("40,50 90,20 40,-10 -10,20 40,50"))
+    End Sub
+
+    <Test>
+    Public Sub HeaderOnlyResultAddsNothing()
+        Assert.That(PlaceModule("UZU 0～0"), [Is].EqualTo(""))
+    End Sub
+End Class
