@@ -1,0 +1,133 @@
+''' <summary>
+''' The drawing generators (NumLock menu, EditForm dot tools), F/S codes, help and the maintenance
+''' menu, run as a user does: tests/data/rect.dxf opened through Form1.SetFile, then a path picked
+''' along three of its sides (0,0)-(100,0)-(100,50)-(0,50). The NumLock menu's unlock check is not
+''' touched: the tests click the generator items themselves, behind it.
+''' </summary>
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class BridaLixGeneratorTests
+    Private Shared Opened As Boolean
+
+    ''' <summary>
+    ''' Answers the modal dialogs in order: a VolConsole gets the next value ("" keeps its default),
+    ''' a NinePanel the next value as its keypad digit; message boxes and MomentMsg are closed.
+    ''' </summary>
+    Private Class Answers
+        Private WithEvents Tick As New Timer With {.Interval = 30}
+        Private ReadOnly Values As Queue(Of String)
+        Public Sub New(ParamArray Vals() As String)
+            Values = New Queue(Of String)(Vals)
+            Tick.Start()
+        End Sub
+        Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                If Not f.Visible Then Continue For
+                If TypeOf f Is BridaLix.VolConsole Then
+                    Dim v = DirectCast(f, BridaLix.VolConsole)
+                    Dim a As String = If(Values.Count > 0, Values.Dequeue(), "")
+                    If a <> "" Then v.TextBox1.Text = a
+                    v.Button1.PerformClick()
+                ElseIf TypeOf f Is BridaLix.NinePanel Then
+                    Dim a As String = If(Values.Count > 0, Values.Dequeue(), "5")
+                    DirectCast(f.Controls.Find("Button" & a, True)(0), Button).PerformClick()
+                ElseIf TypeOf f Is BridaLix.MomentMsg OrElse f.GetType.Name.Contains("MessageBox") Then
+                    f.Close()
+                End If
+            Next
+        End Sub
+        Public Sub [Stop]()
+            Tick.Stop()
+        End Sub
+    End Class
+
+    ''' <summary>Opens the drawing once (a second SetFile is another helper's job) and picks the path anew.</summary>
+    <SetUp>
+    Public Sub PickPath()
+        Dim f = BridaLixStart.MainForm()
+        If Not Opened Then
+            ' The edit console beside the list is kept hidden: under Xvfb without a window manager
+            ' no form is active after a dialog, and its ActHyouji ends on ActiveForm.Activate.
+            Dim Hide As String = BridaLix.Common.GetCnf("HideEditConsole", "OFF")
+            BridaLix.Common.Config.SetValue("HideEditConsole", "ON")
+            f.SetFile(IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "../../../data/rect.dxf"))
+            BridaLix.Common.Config.SetValue("HideEditConsole", Hide)
+            Opened = True
+        End If
+        BridaLix.ModuleOutPut.PickPnt = New List(Of BridaLix.Point2D)
+        BridaLix.ModuleOutPut.IncH = New List(Of Boolean)
+        BridaLix.ModuleOutPut.IncV = New List(Of Boolean)
+        BridaLix.ModuleOutPut.PathCode = New List(Of String)
+        BridaLix.ModuleOutPut.PathCodeSelect = New List(Of Integer)
+        BridaLix.ModuleOutPut.ExtPathCode = New List(Of String)
+        For Each xy As Integer() In {({0, 0}), ({100, 0}), ({100, 50}), ({0, 50})}
+            BridaLix.ModuleOutPut.SetPickPnt(New BridaLix.Point2D With {.X = xy(0), .Y = xy(1)})
+        Next
+    End Sub
+
+    Private Shared Function Listing() As String
+        Return String.Join(" ", BridaLix.ModuleOutPut.PickPnt.Select(Function(p) Math.Round(p.X, 6) & "," & Math.Round(p.Y, 6)))
+    End Function
+
+    Private Shared Sub Run(Act As Action, ParamArray Vals() As String)
+        Dim a As New Answers(Vals)
+        BridaLix.Common.MyPict.Activate()
+        Act()
+        a.Stop()
+    End Sub
+
+    <Test>
+    Public Sub NumLockMenuGeneratorsMakeTheirListing()
+        Dim d = BridaLix.Common.MyPict
+        ' Step-dot projection upwards: dots every 50 from below land on the bottom line.
+        Run(Sub() d.ドット上ToolStripMenuItem.PerformClick(), "50")
+        Assert.That(Listing, [Is].EqualTo("0,0 50,0 100,0"))
+        ' Offset by block reference, left side by 10, no cutter shift (middle panel).
+        PickPath()
+        Run(Sub() d.左Block参照ToolStripMenuItem.PerformClick(), "10", "5")
+        Assert.That(Listing, [Is].EqualTo("0,10 90,10 90,40 0,40"))
+    End Sub
+
+    <Test>
+    Public Sub EditFormDotToolsFollowThePickedEntities()
+        Run(Sub() BridaLix.Common.MyPict.ActSideDotPath(), "50")
+        Assert.That(Listing, [Is].EqualTo("0,0 50,0 100,0 100,50 50,50 0,50"))
+        PickPath()
+        ' From both ends in pairs, until a pair is within one pitch.
+        Run(Sub() BridaLix.Common.MyPict.ActBothDotPath(), "30")
+        Assert.That(Listing, [Is].EqualTo("0,0 0,50 30,0 30,50 60,0 60,50 90,0 90,50 100,20 100,30"))
+    End Sub
+
+    <Test>
+    Public Sub FCodeIsSetOnTheSelectedBlock()
+        BridaLix.Common.NcdIndex = 1
+        Run(Sub() BridaLix.Common.MyPict.FセットToolStripMenuItem.PerformClick(), "200")
+        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(1), [Is].EqualTo("F200"))
+        ' The value set before is the default next time: keeping it changes nothing.
+        Run(Sub() BridaLix.Common.MyPict.FセットToolStripMenuItem.PerformClick(), "")
+        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(1), [Is].EqualTo("F200"))
+    End Sub
+
+    <Test>
+    Public Sub HelpModeOpensTheCaptionFromHelpDat()
+        Dim f = BridaLixStart.MainForm()
+        Assert.That(BridaLix.Common.HelpCaption, Has.Member("カスタム出力"))
+        f.Button8.PerformClick()
+        Dim i As Integer = f.ListBox1.Items.IndexOf(f.ListBox1.Items.Cast(Of Object).First(Function(x) x.ToString.Contains("カスタム出力")))
+        Dim r As Drawing.Rectangle = f.ListBox1.GetItemRectangle(i)
+        Dim click = GetType(BridaLix.Form1).GetMethod("ListBox1_MouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        click.Invoke(f, {f.ListBox1, New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0)})
+        Assert.That(BridaLix.Common.HelpConsole.rtb.SelectedText, [Is].EqualTo("カスタム出力"))
+        BridaLix.Common.HelpConsole.Close()
+    End Sub
+
+    <Test>
+    Public Sub TempClearDeletesTheLoadersLeftovers()
+        Dim f = BridaLixStart.MainForm()
+        Dim Tmp As String = IO.Path.Combine(BridaLixStart.FilesDir, "Tmp.dxf")
+        Dim Cnv As String = IO.Path.Combine(BridaLixStart.FilesDir, "CnvTmp")
+        IO.File.WriteAllText(Tmp, "")
+        IO.Directory.CreateDirectory(Cnv)
+        Run(Sub() f.一時データクリアToolStripMenuItem.PerformClick())
+        Assert.That(IO.File.Exists(Tmp) OrElse IO.Directory.Exists(Cnv), [Is].False)
+    End Sub
+End Class
