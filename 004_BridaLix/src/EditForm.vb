@@ -132,7 +132,7 @@ Partial Public Class EditForm
         End If
         TextBox1.AppendText(Join(shText.ToArray, vbCrLf))
 
-        vForm.Activate()
+        vForm?.Activate()
 
     End Sub
 

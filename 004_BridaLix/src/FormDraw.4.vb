@@ -232,7 +232,7 @@ Partial Public Class FormDraw
 
         ' Dialogs and menus opened above can take focus, so the form that was active on entry
         ' is reactivated.
-        ThisForm.Activate()
+        ThisForm?.Activate()
         Exit Sub
 
     End Sub

@@ -186,7 +186,7 @@ Partial Public Class FormPntList
                                         fEdit.Top = tY
                                         fEdit.Left = tX
                                         fEdit.Show(Me)
-                                        ActF.Activate()
+                                        ActF?.Activate()
                                     End If
                                 End If
 

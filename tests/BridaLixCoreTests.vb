@@ -1,0 +1,196 @@
+Imports System.Reflection
+Imports BridaLix
+Imports BridaLix.Common
+Imports BridaLix.ModuleOutPut
+
+''' <summary>
+''' BridaLix's core flow: start, open a drawing (DXF, NC, Xac), the drawing window, pick a path,
+''' the point list, NC output with the shipped templates, and the last state saved and restored.
+''' </summary>
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class BridaLixCoreTests
+    Private Shared ReadOnly Data As String = IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "data")
+
+    ''' <summary>Opens the test drawing as the command line and Button9 do: Form1.SetFile.</summary>
+    Private Shared Function OpenPlate() As Form1
+        Dim f = BridaLixStart.MainForm()
+        f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Plate.dxf")))
+        Return f
+    End Function
+
+    ''' <summary>A key pressed in the drawing window's command box (FormDraw.TextBox1_KeyDown).</summary>
+    Private Shared Sub Press(k As Keys, Optional x As Double = 0, Optional y As Double = 0)
+        SnapPnt = New Point2D With {.X = x, .Y = y}
+        GetType(FormDraw).GetMethod("TextBox1_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).
+            Invoke(MyPict, {MyPict.TextBox1, New KeyEventArgs(k)})
+    End Sub
+
+    Private Shared Function Call_(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    <Test>
+    Public Sub B1_StartReadsSettingsAndShipsTemplates()
+        Dim f = BridaLixStart.MainForm()
+        Assert.That(f.Visible)
+        Assert.That(GetCnf("Title", ""), [Is].EqualTo("BridaLix"))
+        Assert.That(IO.File.Exists(GetFullPath("Contour.dat", "\Files\Path\")))
+        Assert.That(IO.File.Exists(GetFullPath("Drill.dat", "\Files\Point\")))
+    End Sub
+
+    <Test>
+    Public Sub B2_DxfOpensWithLayersArcAndConsoles()
+        OpenPlate()
+        Assert.That(PictLayer, [Is].EqualTo({"Contour", "Holes"}))
+        Assert.That(PictEnt.Select(Function(e) e.EntType), [Is].EqualTo({"LINE", "LINE", "ARC", "LINE", "CIRCLE"}))
+        ' An arc holds centre, start and end (from angles 0 and 90).
+        Dim arc = PictEnt(2)
+        Assert.That(arc.Pos(1).X, [Is].EqualTo(50).Within(0.001))
+        Assert.That(arc.Pos(2).Y, [Is].EqualTo(50).Within(0.001))
+        Assert.That(MyPict.Visible And MenuConsole.Visible And PntList.Visible And MyConsole.Visible)
+        Assert.That(MyConsole.ListBox1.SelectedItems.Count, [Is].EqualTo(2))
+    End Sub
+
+    <Test>
+    Public Sub B2_NcDataOpensInTheChosenGeometry()
+        Dim f = BridaLixStart.MainForm()
+        Using New Answers(0)
+            f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Square.nc")))
+        End Using
+        Assert.That(PickPnt.Count, [Is].EqualTo(5))
+        Assert.That(PickPnt(2).X, [Is].EqualTo(20).Within(0.001))
+        Assert.That(PickPnt(2).Y, [Is].EqualTo(10).Within(0.001))
+        Assert.That(MyPict.Visible)
+    End Sub
+
+    <Test>
+    Public Sub B2_XacOpensItsPoints()
+        Dim f = BridaLixStart.MainForm()
+        f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Tri.xac")))
+        Assert.That(PickPnt.Count, [Is].EqualTo(3))
+        Assert.That(PickPnt(1).X, [Is].EqualTo(30).Within(0.001))
+    End Sub
+
+    <Test>
+    Public Sub B3_LayersLimitTheEntitySearch()
+        OpenPlate()
+        ' Esc turns all layers off; then only the Holes layer is on.
+        Press(Keys.Escape)
+        EnhLayer = New List(Of String)({"Holes"})
+        Assert.That(MyConsole.ListBox1.SelectedItems.Count, [Is].EqualTo(1))
+        Press(Keys.L, 0, 0)
+        Assert.That(PickPnt.Count, [Is].EqualTo(0))
+        Press(Keys.M, 20, 20)
+        Assert.That(PickPnt.Count, [Is].GreaterThan(0))
+    End Sub
+
+    <Test>
+    Public Sub B4_ConnectedPathOriginUndoAndClose()
+        OpenPlate()
+        Press(Keys.L, 0, 0)
+        ' (0,0) → (50,0) → (50,30) → arc → (30,50) → (0,50)
+        Assert.That(PickPnt.Count, [Is].EqualTo(5))
+        Assert.That(PickPnt(3).X, [Is].EqualTo(30).Within(0.001))
+        Assert.That(PickPnt(3).Y, [Is].EqualTo(50).Within(0.001))
+        Press(Keys.C)
+        Assert.That(PickPnt.Count, [Is].EqualTo(6))
+        Press(Keys.Back)
+        Assert.That(PickPnt.Count, [Is].EqualTo(5))
+        ' A new origin at (50,0) moves the NC values, not the points.
+        Press(Keys.O, 50, 0)
+        Assert.That(GetOffSet()(0), [Is].EqualTo(50).Within(0.001))
+        Assert.That(ZahyouX(0), [Is].EqualTo(NumNC(-50)))
+    End Sub
+
+    <Test>
+    Public Sub B5_PointListShowsOneLinePerBlock()
+        OpenPlate()
+        Press(Keys.L, 0, 0)
+        Dim lines = PntList.RichTextBox1.Lines.Where(Function(l) l <> "").ToArray
+        Assert.That(lines.Length, [Is].EqualTo(5))
+        Assert.That(lines(3), Does.Contain("X30.0").And.Contain("Y50.0"))
+        PntList.SetIndex(2)
+        Assert.That(PntList.GetIndex, [Is].EqualTo(2))
+        Assert.That(NcdIndex, [Is].EqualTo(2))
+    End Sub
+
+    <Test>
+    Public Sub B8_PathAndPointOutputThroughTheTemplates()
+        OpenPlate()
+        Press(Keys.L, 0, 0)
+        Dim path As String
+        Using New Answers(1, "1234")
+            path = MenuConsole.PathData
+        End Using
+        Dim p = Split(path, vbCrLf)
+        Assert.That(p(1), [Is].EqualTo("O1234"))
+        Assert.That(p(2), [Is].EqualTo("G17 G90 G54"))
+        Assert.That(p(3), [Is].EqualTo("G90 G01 X0 Y0"))
+        Assert.That(p(6), [Is].EqualTo("(03) G90 G03 X30.0 Y50.0 R20.0"))
+        Assert.That(path, Does.EndWith("M30" & vbCrLf & "%" & vbCrLf))
+        Dim pnt As String
+        Using New Answers(1)
+            pnt = MenuConsole.PointData
+        End Using
+        Assert.That(pnt, Does.Contain("G81 G99 Z-5.0 R2.0 F100"))
+        Assert.That(pnt, Does.Contain(vbCrLf & "X50.0 Y30.0" & vbCrLf))
+        Assert.That(pnt, Does.EndWith("G80" & vbCrLf & "M30" & vbCrLf & "%" & vbCrLf))
+    End Sub
+
+    <Test>
+    Public Sub B8_IncrementalFlagWritesTheIncKey()
+        OpenPlate()
+        Press(Keys.L, 0, 0)
+        IncH(2) = True
+        RefreshOutPut()
+        ' (50,0) → (50,30) with H incremental: X moves by 0 under G91.
+        Assert.That(GetKeiroNCD_Clm(2), Does.StartWith("G91").And.Contain("X0 "))
+    End Sub
+
+    <Test>
+    Public Sub B9_LastStateIsSavedAtCloseAndRestored()
+        Dim f = OpenPlate()
+        Press(Keys.L, 0, 0)
+        Call_(MenuConsole, "FormMenu_Closing", MenuConsole, New ComponentModel.CancelEventArgs)
+        PickPnt.Clear()
+        ' Form1's restore button (enabled at the next start when LastXac.xac exists).
+        Call_(f, "Button1_Click", f.Button1, EventArgs.Empty)
+        Assert.That(PickPnt.Count, [Is].EqualTo(5))
+        Assert.That(PickPnt(4).X, [Is].EqualTo(0).Within(0.001))
+        Assert.That(PickPnt(4).Y, [Is].EqualTo(50).Within(0.001))
+    End Sub
+
+    ''' <summary>
+    ''' Answers BridaLix's modal pickers in order: a number picks that FormSelect row, a string is
+    ''' typed into the VolConsole or FormInput and confirmed.
+    ''' </summary>
+    Private Class Answers
+        Implements IDisposable
+        Private WithEvents Tick As New Timer With {.Interval = 30}
+        Private ReadOnly Queue As Queue(Of Object)
+
+        Public Sub New(ParamArray Values() As Object)
+            Queue = New Queue(Of Object)(Values)
+            Tick.Start()
+        End Sub
+
+        Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
+            If Queue.Count = 0 Then Tick.Stop() : Exit Sub
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                If Not f.Visible OrElse Not f.Modal Then Continue For
+                If TypeOf f Is FormSelect AndAlso TypeOf Queue.Peek Is Integer Then
+                    DirectCast(f, FormSelect).ListBox1.SelectedIndex = CInt(Queue.Dequeue())
+                    f.Close()
+                ElseIf TypeOf f Is VolConsole AndAlso TypeOf Queue.Peek Is String Then
+                    DirectCast(f, VolConsole).TextBox1.Text = CStr(Queue.Dequeue())
+                    DirectCast(f, VolConsole).Button1.PerformClick()
+                End If
+                Exit For
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Tick.Stop()
+        End Sub
+    End Class
+End Class
