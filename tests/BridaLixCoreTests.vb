@@ -74,6 +74,8 @@ Public Class BridaLixCoreTests
     <Test>
     Public Sub B3_LayersLimitTheEntitySearch()
         OpenPlate()
+        ' The command box hides its caret on focus (user32 HideCaret, absent under Mono).
+        Call_(MyPict, "TextBox1_GotFocus", MyPict.TextBox1, EventArgs.Empty)
         ' Esc turns all layers off; then only the Holes layer is on.
         Press(Keys.Escape)
         EnhLayer = New List(Of String)({"Holes"})
@@ -135,6 +137,22 @@ Public Class BridaLixCoreTests
         Assert.That(pnt, Does.Contain("G81 G99 Z-5.0 R2.0 F100"))
         Assert.That(pnt, Does.Contain(vbCrLf & "X50.0 Y30.0" & vbCrLf))
         Assert.That(pnt, Does.EndWith("G80" & vbCrLf & "M30" & vbCrLf & "%" & vbCrLf))
+    End Sub
+
+    <Test>
+    Public Sub B8_SaveNcWritesTheFileWithoutShell32()
+        OpenPlate()
+        Press(Keys.L, 0, 0)
+        Dim dir As String = GetCnf("Directory", "")
+        Config.SetValue("Directory", "Files")
+        Try
+            Dim f As String = GetFullPath("Save.nc", "\Files\")
+            IO.File.Delete(f)
+            MenuConsole.SaveNCD("G00 X0 Y0", "Save")
+            Assert.That(IO.File.ReadAllText(f), [Is].EqualTo("G00 X0 Y0"))
+        Finally
+            Config.SetValue("Directory", dir)
+        End Try
     End Sub
 
     <Test>

@@ -143,6 +143,8 @@ Partial Public Class FormDraw
 
     Private Sub TextBox1_GotFocus(sender As Object, e As EventArgs) Handles TextBox1.GotFocus
         ' This runs on every GotFocus, so the caret stays hidden each time the box takes focus.
+        ' Mono has no user32 HideCaret: the caret then stays, and the key input goes on.
+        On Error Resume Next
         HideCaret(TextBox1.Handle)
     End Sub
 End Class

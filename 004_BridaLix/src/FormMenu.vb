@@ -1176,6 +1176,8 @@ Public Class FormMenu
     Public Shared Function FindExecutableFile(ByVal fileName As String) As String
 
         Dim result As New StringBuilder(255)
+        ' Mono has no shell32: Val stays 0, read as no associated program.
+        On Error Resume Next
         Dim Val As Integer = FindExecutable(fileName, Nothing, result)
         If Val <= 32 Then Return String.Empty
         Return result.ToString()
