@@ -140,6 +140,23 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
+    Public Sub B8_ClipboardModePutsThePathOnTheClipboard()
+        OpenPlate()
+        Press(Keys.L, 0, 0)
+        Dim mode = GetType(FormMenu).GetProperty("TgrOutPut", BindingFlags.NonPublic Or BindingFlags.Instance)
+        mode.SetValue(MenuConsole, 1)
+        Try
+            Clipboard.Clear()
+            Using New Answers(1, "77")
+                Call_(MenuConsole, "Button8_MouseUp", MenuConsole.Button8, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            End Using
+            Assert.That(Clipboard.GetText, Does.StartWith("%" & vbCrLf & "O0077" & vbCrLf))
+        Finally
+            mode.SetValue(MenuConsole, 0)
+        End Try
+    End Sub
+
+    <Test>
     Public Sub B8_SaveNcWritesTheFileWithoutShell32()
         OpenPlate()
         Press(Keys.L, 0, 0)
