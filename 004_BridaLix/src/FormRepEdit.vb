@@ -1554,7 +1554,8 @@ Public Class FormRepEdit
     Public Shared Function FindExecutableFile(fileName As String) As String
         Dim Result As New StringBuilder(255)
         ' FindExecutable returns a value above 32 on success; 32 or less means no associated
-        ' program was found.
+        ' program was found. Mono has no shell32: the error resumes at Return String.Empty.
+        On Error Resume Next
         If FindExecutable(fileName, Nothing, Result) <= 32 Then
             Return String.Empty
         Else
