@@ -36,6 +36,7 @@ Public Class BridaLixCoreTests
         Assert.That(GetCnf("Title", ""), [Is].EqualTo("BridaLix"))
         Assert.That(IO.File.Exists(GetFullPath("Contour.dat", "\Files\Path\")))
         Assert.That(IO.File.Exists(GetFullPath("Drill.dat", "\Files\Point\")))
+        Assert.That(Geom.GetDimNameArray.Length, [Is].GreaterThan(0))
     End Sub
 
     <Test>
