@@ -40,6 +40,22 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
+    Public Sub B1_DesktopShortcutIsOfferedUntilOneTargetsTheExe()
+        Dim f = BridaLixStart.MainForm()
+        Dim desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+        IO.Directory.CreateDirectory(desktop)
+        Dim ToExe = Function() IO.Directory.GetFiles(desktop, "*.lnk").Where(
+            Function(l) IO.File.ReadAllText(l).Contains("TargetPath=" & GetType(Form1).Assembly.Location & vbLf)).ToArray
+        For Each l In ToExe() : IO.File.Delete(l) : Next
+        Dim a As New EditAnswers("Yes")
+        Call_(f, "CreateShortCut")
+        Call_(f, "CreateShortCut")
+        a.Stop()
+        Assert.That(ToExe().Length, [Is].EqualTo(1))
+        Assert.That(a.Asked.Count, [Is].EqualTo(1))
+    End Sub
+
+    <Test>
     Public Sub B2_DxfOpensWithLayersArcAndConsoles()
         OpenPlate()
         Assert.That(PictLayer, [Is].EqualTo({"Contour", "Holes"}))
@@ -50,6 +66,24 @@ Public Class BridaLixCoreTests
         Assert.That(arc.Pos(2).Y, [Is].EqualTo(50).Within(0.001))
         Assert.That(MyPict.Visible And MenuConsole.Visible And PntList.Visible And MyConsole.Visible)
         Assert.That(MyConsole.ListBox1.SelectedItems.Count, [Is].EqualTo(2))
+    End Sub
+
+    <Test>
+    Public Sub B2_JwwOpensThroughTheReader()
+        Dim f = BridaLixStart.MainForm()
+        f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "sample.jww")))
+        Assert.That(PictEnt.Select(Function(e) e.EntType), [Is].EqualTo({"LINE", "LINE", "ARC", "LINE", "LINE"}))
+        ' The arc: centre (50,50), start (100,50), end (0,50).
+        Assert.That(PictEnt(2).Pos.Select(Function(p) $"{Math.Round(p.X, 3)},{Math.Round(p.Y, 3)}"), [Is].EqualTo({"50,50", "100,50", "0,50"}))
+        Assert.That(PictLayer, Does.Contain("CUT"))
+    End Sub
+
+    <Test>
+    Public Sub B2_DwgOpensThroughTheConverter()
+        Dim dwg As String = IO.Path.Combine(IO.Path.GetTempPath, "Plate.dwg")
+        IO.File.Copy(IO.Path.Combine(Data, "Plate.dxf"), dwg, True)
+        BridaLixStart.MainForm().SetFile(dwg)
+        Assert.That(PictEnt.Select(Function(e) e.EntType), [Is].EqualTo({"LINE", "LINE", "ARC", "LINE", "CIRCLE"}))
     End Sub
 
     <Test>
@@ -158,16 +192,25 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B8_SaveNcWritesTheFileWithoutShell32()
+    Public Sub B8_SaveNcWritesTheFileAndOpensItInTheEditor()
         OpenPlate()
         Press(Keys.L, 0, 0)
         Dim dir As String = GetCnf("Directory", "")
         Config.SetValue("Directory", "Files")
+        Dim log As String = IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.log")
+        IO.File.Delete(log)
+        Config.SetValue("EditerPath", IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.EXE -n"))
         Try
             Dim f As String = GetFullPath("Save.nc", "\Files\")
             IO.File.Delete(f)
             MenuConsole.SaveNCD("G00 X0 Y0", "Save")
             Assert.That(IO.File.ReadAllText(f), [Is].EqualTo("G00 X0 Y0"))
+            ' The editor is not waited for.
+            For i As Integer = 1 To 100
+                If IO.File.Exists(log) Then Exit For
+                Threading.Thread.Sleep(50)
+            Next
+            Assert.That(IO.File.ReadAllText(log), Does.EndWith("Save.nc -n" & vbLf))
         Finally
             Config.SetValue("Directory", dir)
         End Try
@@ -194,6 +237,22 @@ Public Class BridaLixCoreTests
         Assert.That(PickPnt.Count, [Is].EqualTo(5))
         Assert.That(PickPnt(4).X, [Is].EqualTo(0).Within(0.001))
         Assert.That(PickPnt(4).Y, [Is].EqualTo(50).Within(0.001))
+    End Sub
+
+    <Test>
+    Public Sub B12_CadEditReloadsTheDrawingAndKeepsThePick()
+        OpenPlate()
+        Press(Keys.L, 0, 0)
+        Dim cad As String = IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.exe")
+        Dim log As String = IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.log")
+        IO.File.Delete(log)
+        Config.SetValue("CAD_Path", cad)
+        PictEnt = Nothing
+        Call_(MenuConsole, "Button5_Click", MenuConsole.Button5, EventArgs.Empty)
+        Assert.That(IO.File.ReadAllText(log), Does.EndWith("Plate.dxf" & vbLf))
+        Assert.That(PictEnt.Count, [Is].EqualTo(5))
+        Assert.That(PickPnt.Count, [Is].EqualTo(5))
+        Assert.That(MyPict.Visible)
     End Sub
 
     ''' <summary>

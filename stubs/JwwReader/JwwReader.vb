@@ -6,7 +6,7 @@
 '   CIRCLE layer color cx cy r
 '   POINT  layer color x y
 ' color is a pen number 1-9. Started with no arguments, as BridaLix starts jwa.bat, it reads the
-' drawing path from file.txt beside itself and writes Temp.txt there (Shift_JIS, CRLF) in the text
+' drawing path from file.txt in the current folder and writes Temp.txt there (Shift_JIS, CRLF) in the text
 ' form that Form1.Jww_Load parses: the screen colour table, then CDataSen / CDataEnko / CDataTen
 ' lines, fields split by single spaces at the places Jww_Load reads.
 Imports System.Globalization
@@ -19,9 +19,9 @@ Module JwwReader
                                    "255 0 255", "255 255 255", "128 128 128", "192 192 192"}
 
     Sub Main()
-        ' BridaLix starts this program by a path with "\" in it, so the folder is taken from that
-        ' path with "\" read as a separator.
-        Dim Dir As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location.Replace("\", "/"))
+        ' Like the batch file it stands in for, it works in the current folder, which BridaLix sets
+        ' to Files\JwwAnalyze before it starts jwa.bat.
+        Dim Dir As String = Directory.GetCurrentDirectory
         Dim enc As Encoding = Encoding.GetEncoding("shift_jis")
         Dim OutPath As String = Path.Combine(Dir, "Temp.txt")
         If File.Exists(OutPath) Then File.Delete(OutPath)
