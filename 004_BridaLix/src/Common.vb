@@ -531,7 +531,7 @@ Module Common
             End If
         Next
         FileName &= VarDir & VarFileName
-        Return FileName
+        Return Replace(FileName, "\", IO.Path.DirectorySeparatorChar)
     End Function
 
     Public Function GetDirPath(ByVal VarDirKey As String) As String
