@@ -98,13 +98,26 @@ Public Class BridaLixGeneratorTests
     End Sub
 
     <Test>
-    Public Sub FCodeIsSetOnTheSelectedBlock()
+    Public Sub FSCodesAndCornerSplitOnTheSelectedBlock()
         BridaLix.Common.NcdIndex = 1
         Run(Sub() BridaLix.Common.MyPict.FセットToolStripMenuItem.PerformClick(), "200")
         Assert.That(BridaLix.ModuleOutPut.ExtPathCode(1), [Is].EqualTo("F200"))
         ' The value set before is the default next time: keeping it changes nothing.
         Run(Sub() BridaLix.Common.MyPict.FセットToolStripMenuItem.PerformClick(), "")
         Assert.That(BridaLix.ModuleOutPut.ExtPathCode(1), [Is].EqualTo("F200"))
+        Run(Sub() BridaLix.Common.MyPict.SセットToolStripMenuItem.PerformClick(), "3000")
+        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(1), [Is].EqualTo("F200 S3000"))
+        ' Corner split of the slanted last block (0,50)-(50,80): vertical first, then horizontal first.
+        PickPath()
+        BridaLix.ModuleOutPut.SetPickPnt(New BridaLix.Point2D With {.X = 50, .Y = 80})
+        BridaLix.Common.NcdIndex = 4
+        BridaLix.Common.MyPict.タテヨコ分解FToolStripMenuItem.PerformClick()
+        Assert.That(Listing, [Is].EqualTo("0,0 100,0 100,50 0,50 0,80 50,80"))
+        PickPath()
+        BridaLix.ModuleOutPut.SetPickPnt(New BridaLix.Point2D With {.X = 50, .Y = 80})
+        BridaLix.Common.NcdIndex = 4
+        BridaLix.Common.MyPict.ヨコタテ分解F12ToolStripMenuItem.PerformClick()
+        Assert.That(Listing, [Is].EqualTo("0,0 100,0 100,50 0,50 50,50 50,80"))
     End Sub
 
     <Test>
@@ -129,5 +142,60 @@ Public Class BridaLixGeneratorTests
         IO.Directory.CreateDirectory(Cnv)
         Run(Sub() f.一時データクリアToolStripMenuItem.PerformClick())
         Assert.That(IO.File.Exists(Tmp) OrElse IO.Directory.Exists(Cnv), [Is].False)
+    End Sub
+
+    <Test>
+    Public Sub SlideRoughingInFourDirections()
+        Dim d = BridaLix.Common.MyPict
+        Dim Snap As BridaLix.Point2D = BridaLix.Common.SnapPnt
+        ' A snap on the bottom side: the one-side dot line starts there, the snap-line dots walk
+        ' the drawing's lines from it (inserted after the picked points).
+        BridaLix.Common.SnapPnt = New BridaLix.Point2D With {.X = 20, .Y = 0}
+        ' Menu item, answers (slides: boundary, retract margin, pitch; the two questions are
+        ' answered No), resulting points.
+        For Each c As Object() In {
+            ({d.上ToolStripMenuItem, "0 5 25", "0,-5 100,-5 100,0 0,0 0,-5 100,-5 100,0 100,25 0,25 0,-5 0,0 100,0 100,50 0,50"}),
+            ({d.下ToolStripMenuItem, "50 5 25", "0,55 0,50 100,50 100,55 0,55 0,25 100,25 100,50 100,55 0,55 0,0 100,0 100,50 0,50"}),
+            ({d.右ToolStripMenuItem, "0 5 50", "-5,0 0,0 0,50 -5,50 -5,0 0,0 50,0 50,50 0,50 -5,50 -5,0 0,0 100,0 100,50 0,50 -5,50"}),
+            ({d.左ToolStripMenuItem, "100 5 50", "105,0 100,0 105,0 105,50 100,50 105,50 105,0 50,0 100,0 105,0 105,50 100,50 50,50 55,50 105,50 105,0 0,0 100,0 100,50 0,50 5,50 105,50"}),
+            ({d.ドットスライド上ToolStripMenuItem, "0 25", "100,0 0,0 100,25 0,25 0,0 100,0 100,50 0,50"}),
+            ({d.ドットスライド下ToolStripMenuItem, "50 25", "0,50 100,50 0,25 100,25 0,0 100,0 100,50 0,50"}),
+            ({d.ドットスライド右ToolStripMenuItem, "0 25", "0,0 0,50 25,0 25,50 50,0 50,50 75,0 75,50 0,0 100,0 100,50 0,50"}),
+            ({d.ドットスライド左ToolStripMenuItem, "100 25", "100,0 100,50 75,0 75,50 50,0 50,50 25,0 25,50 0,0 100,0 100,50 0,50"}),
+            ({d.片サイドPickLineToolStripMenuItem, "30", "20,0 50,0 80,0 100,10 100,40 80,50 50,50 20,50 0,50"}),
+            ({d.両サイドPickLineToolStripMenuItem, "30", "0,0 0,50 30,0 30,50 60,0 60,50 90,0 90,50 100,20 100,30"}),
+            ({d.スナップラインドットToolStripMenuItem, "30", "0,0 100,0 100,50 0,50 20,0 50,0 80,0 100,10 100,40 80,50 50,50 20,50 0,40 0,10 0,0"})}
+            PickPath()
+            Run(Sub() DirectCast(c(0), ToolStripMenuItem).PerformClick(), Split(CStr(c(1))))
+            Assert.That(Listing, [Is].EqualTo(c(2)), DirectCast(c(0), ToolStripMenuItem).Name)
+        Next
+        BridaLix.Common.SnapPnt = Snap
+    End Sub
+
+    <Test>
+    Public Sub GridRoughingFillsTheClosedPath()
+        Dim d = BridaLix.Common.MyPict
+        ' Grids on the path closed back to (0,0): start and boundary keep their defaults (the
+        ' middle, the near side), then the pitches across and deep.
+        For Each c As String() In {
+            ({"Up", "50", "25", "50,0 100,0 0,0 50,25 100,25 0,25 50,50 100,50 0,50"}),
+            ({"Down", "50", "25", "50,50 100,50 0,50 50,25 100,25 0,25 50,0 100,0 0,0"}),
+            ({"Right", "25", "50", "0,25 0,50 0,0 50,25 50,50 50,0 100,25 100,50 100,0"}),
+            ({"Left", "25", "50", "100,25 100,50 100,0 50,25 50,50 50,0 0,25 0,50 0,0"})}
+            PickPath()
+            BridaLix.ModuleOutPut.SetPickPnt(New BridaLix.Point2D With {.X = 0, .Y = 0})
+            Run(Sub() CallByName(d, "ActGrid" & c(0), CallType.Method), "", "", c(1), c(2))
+            Assert.That(Listing, [Is].EqualTo(c(3)), "ActGrid" & c(0))
+        Next
+        ' Roughing a clearance short of the far side, then finishing dots from both ends of the picked path.
+        For Each c As String() In {
+            ({"Up", "50", "25", "50,0 100,0 0,0 50,25 100,25 0,25 0,0 0,50 40,0 40,50 80,0 80,50 100,20 100,30"}),
+            ({"Down", "50", "25", "50,50 100,50 0,50 50,25 100,25 0,25 0,0 0,50 40,0 40,50 80,0 80,50 100,20 100,30"}),
+            ({"Right", "25", "50", "0,25 0,50 0,0 50,25 50,50 50,0 0,0 0,50 40,0 40,50 80,0 80,50 100,20 100,30"}),
+            ({"Left", "25", "50", "100,0 100,50 50,0 50,50 0,0 0,50 40,0 40,50 80,0 80,50 100,20 100,30"})}
+            PickPath()
+            Run(Sub() CallByName(d, "D_Gen" & c(0), CallType.Method), "", "", "", c(1), c(2), "40")
+            Assert.That(Listing, [Is].EqualTo(c(3)), "D_Gen" & c(0))
+        Next
     End Sub
 End Class
