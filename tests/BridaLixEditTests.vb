@@ -106,4 +106,107 @@ Public Class BridaLixEditTests
         e.Button3.PerformClick()                                  'again: the following blocks
         Assert.That(IncH.Take(4), [Is].EqualTo({False, True, True, True}))
     End Sub
+
+    ''' <summary>Runs one of EditForm's own routines behind a menu entry, answering its dialogs.</summary>
+    Private Shared Sub Act(e As EditForm, Name As String, ParamArray Answers() As String)
+        Dim a As New EditAnswers(Answers)
+        GetType(EditForm).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(e, Nothing)
+        a.Stop()
+    End Sub
+
+    <Test>
+    Public Sub RunInsAndExtensions()
+        Dim e = PickU(0)
+        Run(e.ベクトル助走ToolStripMenuItem1, Nothing, "5")         'shown angle kept: along the path
+        Assert.That(Pts, [Is].EqualTo("-5,0 0,0 40,0 40,20 0,20"))
+        Assert.That(Code(1), [Is].EqualTo("1"))
+        e = PickU(0)
+        Run(e.CCW助走ToolStripMenuItem, "5", "5", Nothing)        'R5, clearance 5: a quarter arc
+        Assert.That(Pts, [Is].EqualTo("-5,5 0,0 40,0 40,20 0,20"))
+        Assert.That(Code(1), [Is].EqualTo("3"))
+        e = PickU(1)
+        Run(e.CW助走ToolStripMenuItem, "5", "5", Nothing)         'into X40 Y0, heading up
+        Assert.That(Pts, [Is].EqualTo("0,0 45,-5 40,0 40,20 0,20"))
+        Assert.That(Code(2), [Is].EqualTo("2"))
+        e = PickU(3)
+        Run(e.ベクトル延長ToolStripMenuItem1, Nothing, "5", "Yes")  'merged: the end point moves
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 -5,20"))
+        e = PickU(3)
+        Run(e.CW延長ToolStripMenuItem, "5", "5", Nothing)
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 -5,25"))
+        Assert.That(Code(4), [Is].EqualTo("2"))
+    End Sub
+
+    <Test>
+    Public Sub ThresholdCutOffsAndLeftoverFills()
+        ' しきい設定 sits behind the unlock check, so its routines are called as its menu does.
+        Dim e = PickU()
+        Act(e, "B_Up", "10", "0.5")
+        Assert.That(Pts, [Is].EqualTo("40,9.5 40,10 40,20 0,20"))
+        e = PickU()
+        Act(e, "B_Down", "10", "0.5")
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,10 40,10.5"))
+        e = PickU()
+        Act(e, "B_Right", "20", "0.5")
+        Assert.That(Pts, [Is].EqualTo("19.5,0 20,0 40,0 40,20 20,20 19.5,20"))
+        e = PickU()
+        Act(e, "B_Left", "20", "0.5")
+        Assert.That(Pts, [Is].EqualTo("0,0 20,0 20.5,0 20.5,20 20,20 0,20"))
+        ' 旋削スライド: copies stepped by the pitch, cut off at the limit, furthest first.
+        e = PickU()
+        Run(e.上ToolStripMenuItem, "No", "No", "5", "0.5", "10")
+        Assert.That(Pts, [Is].EqualTo("0,4.5 40,4.5 40,5 40,10 0,10 0,4.5 40,4.5 40,5 40,20 0,20"))
+        e = PickU()
+        Run(e.下ToolStripMenuItem, "No", "No", "15", "0.5", "10")
+        Assert.That(Pts, [Is].EqualTo("0,15.5 0,10 40,10 40,15 40,15.5 0,15.5 0,0 40,0 40,15 40,15.5"))
+        e = PickU()
+        Run(e.右ToolStripMenuItem, "No", "No", "10", "0.5", "40")
+        Assert.That(Pts, [Is].EqualTo("9.5,0 10,0 40,0 40,20 10,20 9.5,20"))
+        e = PickU()
+        Run(e.左ToolStripMenuItem, "No", "No", "30", "0.5", "40")
+        Assert.That(Pts, [Is].EqualTo("30.5,0 0,0 30,0 30.5,0 30.5,20 30,20 0,20 0.5,20 30.5,20"))
+    End Sub
+
+    <Test>
+    Public Sub SectionBreaksAndSplits()
+        Const SB As String = "(----SectionBreak----)"
+        Dim e = PickU(2)
+        Run(e.区切りマーカーBToolStripMenuItem)                     'marks the block before
+        Assert.That(ExtPathCode(1), [Is].EqualTo(SB))
+        Run(e.直接編集ToolStripMenuItem, "M08")
+        Run(e.SコードセットToolStripMenuItem, "1200")
+        Run(e.FコードセットToolStripMenuItem, "300")
+        Run(e.深さをセットToolStripMenuItem, "-3")
+        Assert.That(ExtPathCode(2), [Is].EqualTo("M08 S1200 F300 <KeyDepth>-3.0"))
+        Run(e.区切りマーカーBToolStripMenuItem)                     'a second click takes it off
+        Assert.That(ExtPathCode(1), [Is].EqualTo(""))
+        Run(e.オフセット定義ToolStripMenuItem1, "0", "0")           'X40 Y20 becomes the origin
+        Assert.That(PntList.RichTextBox1.Lines(0), Does.Match("X-40\.0 +Y-20\.0"))
+        e = PickU(1)
+        Run(e.右OffOnサイクルToolStripMenuItem, "5", "5", "No")
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 45,-5 45,-5 40,0 40,20 0,20"))
+        Assert.That({Code(2), Code(3), Code(4)}, [Is].EqualTo({"2", "0", "2"}))
+        e = PickU(1)
+        Run(e.左OffOnサイクルToolStripMenuItem, "5", "5", "Yes", "10")   'with a break 10 off
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 45,5 32.929,7.071 35,-5 40,0 40,20 0,20"))
+        Assert.That(ExtPathCode(3), [Is].EqualTo(SB))
+        ' 区切りOnOff needs a block between two others (block 1 has no way in to read).
+        e = PickU(2)
+        Run(e.右区切りOnOffToolStripMenuItem, "5", "5")
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 45,-5 45,25 40,20 0,20"))
+        Assert.That({Code(2), Code(4), ExtPathCode(2)}, [Is].EqualTo({"2", "2", SB}))
+        e = PickU(2)
+        Run(e.左区切りOnOffToolStripMenuItem, "5", "5")
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 45,5 45,15 40,20 0,20"))
+        Assert.That(Code(2), [Is].EqualTo("3"))
+        e = PickU(2)
+        Run(e.削除ToolStripMenuItem)                              'diagonal X40 Y0 to X0 Y20
+        NcdIndex = 2
+        Run(e.タテヨコ分解ToolStripMenuItem1)
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20"))
+        Run(e.UndoToolStripMenuItem1)
+        NcdIndex = 2
+        Run(e.ヨコタテ分解ToolStripMenuItem1)
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 0,0 0,20"))
+    End Sub
 End Class

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Answers the modal dialogs an edit operation opens, in order, as a user would: a number typed
-''' into BridaLix's VolConsole and OK, a NinePanel panel index ("#4"), or a message box button
+''' into BridaLix's VolConsole or a text typed into FormInput and OK, a NinePanel panel index ("#4"), or a message box button
 ''' ("Yes", "No", "OK"). With no answer left, a VolConsole keeps its default and a message box
 ''' takes its first button. Asked lists each dialog's title.
 ''' </summary>
@@ -36,6 +36,10 @@ Public Class EditAnswers
                 Dim n = CType(f, BridaLix.NinePanel)
                 Dim Btn() As Button = {n.Button1, n.Button2, n.Button3, n.Button4, n.Button5, n.Button6, n.Button7, n.Button8, n.Button9}
                 Btn(If(a Is Nothing, 4, CInt(a.TrimStart("#"c)))).PerformClick()
+            ElseIf TypeOf f Is BridaLix.FormInput Then
+                Dim t = CType(f, BridaLix.FormInput)
+                If a IsNot Nothing Then t.TextBox1.Text = a
+                t.Button1.PerformClick()
             ElseIf TypeOf f Is BridaLix.FormSelect Then
                 Dim s = CType(f, BridaLix.FormSelect)
                 Asked.Add(String.Join("|", s.ListBox1.Items.Cast(Of Object)))
