@@ -542,6 +542,8 @@ Partial Public Class Form1
     ''' the file itself is started instead of an editor.
     ''' </summary>
     Private Sub OpenInTheEditor(VarFileName As String, Optional VarModal As Boolean = False, Optional StrOpt As String = "")
+        ' With no editor set, a file type with no registered program (Linux) opens nothing.
+        On Error Resume Next
         Dim EditorPath As String = Common.GetCnf("EditorPath", "None")
 
         Dim Fway As Boolean = (VB.Left(VarFileName, 1) = """")

@@ -291,6 +291,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub 親フォルダ展開ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 親フォルダ展開ToolStripMenuItem.Click
+        ' A folder opens in the file manager; where none is registered (Linux without one) nothing opens.
+        On Error Resume Next
         Process.Start(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location))
     End Sub
 

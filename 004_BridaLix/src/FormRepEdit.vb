@@ -30,9 +30,10 @@ Public Class FormRepEdit
             Return CrtData_
         End Get
         Set(value As String)
-            ' The editors show each tab as " _ ", while CrtData_ keeps real tabs. Every reader of
-            ' the rich text boxes turns " _ " back into a tab.
-            Me.RichTextBox1.Text = Replace(value, vbTab, " _ ")
+            ' The editors show each tab as " _ " and each line break as LF (Mono's box keeps CRLF, the
+            ' Windows box does not), while CrtData_ keeps real tabs. Every reader of the rich text
+            ' boxes turns " _ " back into a tab.
+            Me.RichTextBox1.Text = Replace(Replace(value, vbTab, " _ "), vbCrLf, vbLf)
             CrtData_ = value
         End Set
     End Property
@@ -392,7 +393,7 @@ Public Class FormRepEdit
                 ' CrtData holds header and footer, and the body goes to RichTextBox1.
                 CrtData_ = Var(0) & vbCrLf & "\" & vbCrLf & Var(2)
                 SuspendRedraw(RichTextBox1)
-                RichTextBox1.Text = Replace(Var(1), vbTab, " _ ")
+                RichTextBox1.Text = Replace(Replace(Var(1), vbTab, " _ "), vbCrLf, vbLf)
                 ActColorRTB(RichTextBox1)
                 RichTextBox1.SelectionStart = 0
                 RichTextBox1.SelectionLength = 0
@@ -407,8 +408,8 @@ Public Class FormRepEdit
                 TextBox2.Text = BufTgNum
 
                 Dim RepVar() As String = Split(CrtData, vbCrLf & "\" & vbCrLf)
-                RichTextBox2.Text = Replace(RepVar(0), vbTab, " _ ")
-                RichTextBox3.Text = Replace(RepVar(1), vbTab, " _ ")
+                RichTextBox2.Text = Replace(Replace(RepVar(0), vbTab, " _ "), vbCrLf, vbLf)
+                RichTextBox3.Text = Replace(Replace(RepVar(1), vbTab, " _ "), vbCrLf, vbLf)
 
                 ActColorRTB(RichTextBox2)
                 ActColorRTB(RichTextBox3)
@@ -443,7 +444,7 @@ Public Class FormRepEdit
                         ' Substring fails.
                         If LCase(Var(i)).Substring(0, DlmLen) = CompDlm Then
                             SuspendRedraw(RichTextBox3)
-                            RichTextBox3.Text = Replace(Var(i).Substring(DlmLen), vbTab, " _ ")
+                            RichTextBox3.Text = Replace(Replace(Var(i).Substring(DlmLen), vbTab, " _ "), vbCrLf, vbLf)
                             ActColorRTB(RichTextBox3)
                             ResumeRedraw(RichTextBox3)
                             Exit For
@@ -476,7 +477,7 @@ Public Class FormRepEdit
                 CmpData = Var(3)
                 CrtData_ = Var(0) & vbCrLf & "\" & vbCrLf & Var(2)
                 SuspendRedraw(RichTextBox1)
-                RichTextBox1.Text = Replace(Var(1), vbTab, " _ ")
+                RichTextBox1.Text = Replace(Replace(Var(1), vbTab, " _ "), vbCrLf, vbLf)
                 ActColorRTB(RichTextBox1)
                 RichTextBox1.SelectionStart = 0
                 RichTextBox1.SelectionLength = 0
@@ -489,8 +490,8 @@ Public Class FormRepEdit
                 TextBox2.Text = BufTgNum
 
                 Dim RepVar() As String = Split(CrtData, vbCrLf & "\" & vbCrLf)
-                RichTextBox2.Text = Replace(RepVar(0), vbTab, " _ ")
-                RichTextBox3.Text = Replace(RepVar(1), vbTab, " _ ")
+                RichTextBox2.Text = Replace(Replace(RepVar(0), vbTab, " _ "), vbCrLf, vbLf)
+                RichTextBox3.Text = Replace(Replace(RepVar(1), vbTab, " _ "), vbCrLf, vbLf)
 
                 ActColorRTB(RichTextBox2)
                 ActColorRTB(RichTextBox3)
@@ -2210,6 +2211,8 @@ Public Class FormRepEdit
         End If
     End Sub
     Private Sub ファイルを開くToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ファイルを開くToolStripMenuItem.Click
+        ' Where no program is registered for it (Linux), nothing opens.
+        On Error Resume Next
         Dim FP As String = TextBox7.Text
         If FP = "" Then Exit Sub
         If System.IO.File.Exists(FP) Then
@@ -2217,6 +2220,8 @@ Public Class FormRepEdit
         End If
     End Sub
     Private Sub フォルダを開くToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles フォルダを開くToolStripMenuItem.Click
+        ' Where no program is registered for it (Linux), nothing opens.
+        On Error Resume Next
         Dim FP As String = TextBox7.Text
         If FP = "" Then Exit Sub
         FP = System.IO.Path.GetDirectoryName(FP)

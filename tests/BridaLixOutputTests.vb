@@ -1,0 +1,195 @@
+Imports System.Reflection
+Imports BridaLix
+Imports BridaLix.Common
+Imports BridaLix.ModuleOutPut
+
+''' <summary>
+''' Custom output through the template editor (FormRepEdit, FormMenu's Button1) and Form1's
+''' maintenance menu.
+''' </summary>
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class BridaLixOutputTests
+    Private Shared ReadOnly Data As String = IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "data")
+
+    Private Shared Sub Press(k As Keys, Optional x As Double = 0, Optional y As Double = 0)
+        SnapPnt = New Point2D With {.X = x, .Y = y}
+        GetType(FormDraw).GetMethod("TextBox1_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).
+            Invoke(MyPict, {MyPict.TextBox1, New KeyEventArgs(k)})
+    End Sub
+
+    Private Shared Function Call_(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    Private Shared Function Click(target As Object, button As String) As Object
+        Return Call_(target, button & "_Click", Nothing, EventArgs.Empty)
+    End Function
+
+    ''' <summary>Runs Script on the modal form of type T once it is open, then closes it.</summary>
+    Private Class OnDialog(Of T As Form)
+        Private WithEvents Tick As New Timer With {.Interval = 50}
+        Private ReadOnly Script As Action(Of T)
+        Public Failure As Exception
+
+        Public Sub New(s As Action(Of T))
+            Script = s
+            Tick.Start()
+        End Sub
+
+        Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
+            Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
+            If f Is Nothing Then Exit Sub
+            Tick.Stop()
+            Try
+                Script(f)
+            Catch ex As Exception
+                Failure = ex
+            End Try
+            f.Close()
+        End Sub
+    End Class
+
+    ''' <summary>Answers the modal prompts other than the template editor: text for a VolConsole or
+    ''' InputBox, "=n" picks a FormSelect row, a button text clicks that message box button.</summary>
+    Private Class Answers
+        Private WithEvents Tick As New Timer With {.Interval = 40}
+        Private ReadOnly Queue As Queue(Of String)
+        Public ReadOnly Asked As New List(Of String)
+        Public Sub New(ParamArray Values() As String)
+            Queue = New Queue(Of String)(Values)
+            Tick.Start()
+        End Sub
+        Public Sub [Stop]()
+            Tick.Stop()
+        End Sub
+        Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                If Not f.Visible OrElse Not f.Modal OrElse TypeOf f Is FormRepEdit OrElse Queue.Count = 0 Then Continue For
+                Dim a As String = Queue.Dequeue()
+                Asked.Add(f.Text)
+                If TypeOf f Is VolConsole Then
+                    DirectCast(f, VolConsole).TextBox1.Text = a
+                    DirectCast(f, VolConsole).Button1.PerformClick()
+                ElseIf TypeOf f Is FormSelect Then
+                    DirectCast(f, FormSelect).TgrDontClose = True
+                    DirectCast(f, FormSelect).ListBox1.SelectedIndex = CInt(a.TrimStart("="c))
+                    f.Close()
+                Else
+                    Dim tb = f.Controls.OfType(Of TextBox).FirstOrDefault
+                    Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = a)
+                    If b Is Nothing Then
+                        If tb IsNot Nothing Then tb.Text = a
+                        b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = "OK")
+                    End If
+                    b.PerformClick()
+                End If
+                Exit For
+            Next
+        End Sub
+    End Class
+
+    <Test>
+    Public Sub B10_TemplateEditorOutputsSavesAndSwitchesGeometry()
+        Dim f = BridaLixStart.MainForm()
+        f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Plate.dxf")))
+        Press(Keys.L, 0, 0)
+        Dim Contour As String = GetFullPath("Contour.dat", "\Files\Path\")
+        Dim Template As String = IO.File.ReadAllText(Contour)
+        Dim Nc As String = GetFullPath("Contour.nc", "\Files\")
+        Dim log As String = IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.log")
+        IO.File.Delete(Nc) : IO.File.Delete(log)
+        Dim dir As String = GetCnf("Directory", "")
+        Config.SetValue("Directory", "Files")
+        Config.SetValue("EditerPath", IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.exe"))
+        Dim Clips As New List(Of String)
+        Dim Saved As String = Nothing
+        Dim s As New OnDialog(Of FormRepEdit)(
+            Sub(r)
+                ' Path mode (the first with templates): the clipboard output asks the template's <ONo>.
+                r.ListBox1.SelectedIndex = 0
+                Dim a As New Answers("55")
+                Click(r, "Button5")
+                Clips.Add(Clipboard.GetText)
+                ' The coordinate switch to XZ(G18), then the NC file (opened in the editor).
+                r.ComboBox2.SelectedIndex = 1
+                Click(r, "Button5")
+                Clips.Add(Clipboard.GetText)
+                Click(r, "Button4")
+                ' Template edit: the key <パス始点> inserted at the caret before M30, saved over the file.
+                r.ComboBox2.SelectedIndex = 0
+                r.RichTextBox1.SelectionStart = r.RichTextBox1.Text.IndexOf("M30")
+                r.ListBox2.SelectedItem = "<パス始点>"
+                Call_(r, "ListBox2_MouseUp", r.ListBox2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                a = New Answers("Yes")
+                Click(r, "Button11")
+                a.Stop()
+                Saved = IO.File.ReadAllText(Contour)
+                ' Point mode with the drill template.
+                Click(r, "Button3")
+                r.ListBox1.SelectedIndex = 0
+                Click(r, "Button5")
+                Clips.Add(Clipboard.GetText)
+            End Sub)
+        Try
+            Click(MenuConsole, "Button1")
+        Finally
+            IO.File.WriteAllText(Contour, Template)
+            Config.SetValue("Directory", dir)
+        End Try
+        If s.Failure IsNot Nothing Then Throw s.Failure
+        Assert.That(Clips(0), [Is].EqualTo(Join({"%", "O0055", "G17 G90 G54", "G90 G01 X0 Y0", "(01) G90 G01 X50.0 Y0", "(02) G90 G01 X50.0 Y30.0",
+            "(03) G90 G03 X30.0 Y50.0 R20.0", "(04) G90 G01 X0 Y50.0", "M30", "%", ""}, vbCrLf)))
+        Assert.That(Clips(1), Does.Contain(vbCrLf & "G18 G90 G54" & vbCrLf).And.Contain("(03) G90 G03 X30.0 Z50.0 R20.0"))
+        Assert.That(IO.File.ReadAllText(Nc), [Is].EqualTo(Clips(1)))
+        Assert.That(IO.File.ReadAllText(log), Does.Contain("Contour.nc"))
+        Assert.That(Saved, Does.Contain(vbCrLf & "<パス始点> M30" & vbCrLf).And.Not.Contain(vbCr & vbCr))
+        Assert.That(Clips(2), Does.Contain("G81 G99 Z-5.0 R2.0 F100" & vbCrLf & "X0 Y0" & vbCrLf & "X50.0 Y0" & vbCrLf))
+        ' Closing restores the coordinate system and shows the drawing again.
+        Assert.That(Geom.Crt, [Is].EqualTo(0))
+        Assert.That(MyPict.Visible)
+    End Sub
+
+    <Test>
+    Public Sub B15_MaintenanceMenuEditsGeometryAndSettings()
+        Dim f = BridaLixStart.MainForm()
+        Dim GeomFile As String = GetFullPath("Geometry.dat", "\Files\")
+        Dim GeomText As String = IO.File.ReadAllText(GeomFile)
+        Dim Editor As String = GetCnf("EditorPath", "")
+        Config.SetValue("EditorPath", "None")
+        Try
+            ' ジオメトリ: Geometry.dat opens in the editor (EditorPath None: its own program, none here) and
+            ' is read again; it was edited before.
+            IO.File.AppendAllText(GeomFile, "YZ(G19)/Y,Y,J,1,#5042/Z,Z,K,1,#5043/G00,G01,G02,G03/G19/true/mill/X,X,I,1,#5041" & vbCrLf)
+            Click(f, "ジオメトリToolStripMenuItem")
+            Assert.That(Geom.GetDimNameArray, Does.Contain("YZ(G19)"))
+            ' 設定: the settings grid, a value changed and saved.
+            Dim s As New OnDialog(Of FormConfig)(
+                Sub(c)
+                    Dim row = c.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells(0).Value) = "SaveExt")
+                    row.Cells(1).Value = "tap"
+                    c.Button1.PerformClick()
+                End Sub)
+            Click(f, "設定ToolStripMenuItem")
+            If s.Failure IsNot Nothing Then Throw s.Failure
+            Assert.That(GetCnf("SaveExt", ""), [Is].EqualTo("tap"))
+            Assert.That(IO.File.ReadAllText(IO.Path.Combine(BridaLixStart.FilesDir, "Config.ini")), Does.Contain("SaveExt=tap"))
+            ' 主要項目セット: extension, omissions, file name, EOL and code asked in turn.
+            Dim a As New Answers("nc", "Yes", "No", "No", "=1", "=0")
+            Click(f, "主要項目セットToolStripMenuItem")
+            a.Stop()
+            Assert.That({GetCnf("SaveExt", ""), GetCnf("ModalOmit", ""), GetCnf("EOL", "")}, [Is].EqualTo({"nc", "ON", "Lf"}))
+            ' 親フォルダ展開 (no file manager here) and 実行パス表示 (a message with the exe path).
+            Click(f, "親フォルダ展開ToolStripMenuItem")
+            a = New Answers("OK")
+            Click(f, "実行パス表示ToolStripMenuItem")
+            a.Stop()
+            Assert.That(a.Asked, [Is].EqualTo({"実行パス"}))
+        Finally
+            IO.File.WriteAllText(GeomFile, GeomText)
+            Geom.FilePath = GeomFile
+            Config.SetValue("SaveExt", "nc") : Config.SetValue("ModalOmit", "OFF") : Config.SetValue("EOL", "CrLf")
+            Config.SetValue("EditorPath", Editor)
+            Config.DataSaveing()
+        End Try
+    End Sub
+End Class
