@@ -5,7 +5,7 @@ Imports BridaLix.ModuleOutPut
 
 ''' <summary>
 ''' Custom output through the template editor (FormRepEdit, FormMenu's Button1) and Form1's
-''' maintenance menu.
+''' maintenance menu and vendor library templates (save, clip, export with the process picker).
 ''' </summary>
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class BridaLixOutputTests
@@ -190,6 +190,80 @@ Public Class BridaLixOutputTests
             Config.SetValue("SaveExt", "nc") : Config.SetValue("ModalOmit", "OFF") : Config.SetValue("EOL", "CrLf")
             Config.SetValue("EditorPath", Editor)
             Config.DataSaveing()
+        End Try
+    End Sub
+
+    ''' <summary>Clicks the first row of Form1's list, as the user picks a vendor template.</summary>
+    Private Shared Sub PickFirstTemplate(f As Form1)
+        Dim r As Drawing.Rectangle = f.ListBox1.GetItemRectangle(0)
+        Call_(f, "ListBox1_MouseClick", f.ListBox1, New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0))
+    End Sub
+
+    <Test>
+    Public Sub B14_VendorTemplateSavedAndClipped()
+        Dim f = BridaLixStart.MainForm()
+        Dim Asm As String = IO.File.ReadAllText(IO.Path.Combine(BridaLixStart.FilesDir, "Library", "01_Drill.Asm"))
+        Dim Nc As String = GetFullPath("Drill.nc", "\Files\")
+        Dim log As String = IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.log")
+        IO.File.Delete(Nc) : IO.File.Delete(log)
+        Dim dir As String = GetCnf("Directory", "")
+        Dim Editor As String = GetCnf("EditorPath", "")
+        Config.SetValue("Directory", "Files")
+        Config.SetValue("EditorPath", IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.exe"))
+        Dim a As New EditAnswers
+        Try
+            ' 保存: the template goes through the editor (the temp file) into <caption>.nc.
+            Click(f, "Button5")
+            Assert.That(f.ListBox1.Items(0).ToString, [Is].EqualTo("   Drill"))
+            PickFirstTemplate(f)
+            Assert.That(IO.File.ReadAllText(Nc), [Is].EqualTo(Asm))
+            ' クリップ: the same text on the clipboard.
+            Clipboard.SetText("-")
+            Click(f, "Button2")
+            PickFirstTemplate(f)
+            Assert.That(Clipboard.GetText, [Is].EqualTo(Asm))
+        Finally
+            a.Stop()
+            IO.File.Delete(Nc)
+            Config.SetValue("Directory", dir)
+            Config.SetValue("EditorPath", Editor)
+        End Try
+        Assert.That(IO.File.ReadAllText(log), Does.Contain("Tmp.txt -Y=1"))
+        Assert.That(IO.File.Exists(GetFullPath("Tmp.txt", "\Files\")), [Is].False)
+        Assert.That(a.Asked, [Is].EqualTo({"MomentMsg:Information", "MomentMsg:Information"}))
+    End Sub
+
+    <Test>
+    Public Sub B14_ExportPickerAndItsMenu()
+        Dim f = BridaLixStart.MainForm()
+        Dim Exclude As String = GetCnf("ExcludeProcess", "")
+        Dim LastSend As String = GetCnf("LastSend", "")
+        Config.SetValue("ExcludeProcess", "bash")
+        Dim a As New EditAnswers
+        Try
+            ' 出力: the picker opens at Form1's right edge. Mono tells of no process with a main window.
+            Click(f, "Button11")
+            Dim Picker = Application.OpenForms.OfType(Of FormSelect).Single(Function(x) x.Text = "実行中プロセス")
+            Assert.That(Picker.Left, [Is].EqualTo(f.Left + f.Width))
+            Assert.That(Picker.ListBox1.Items, [Is].EqualTo({"表示可能なプロセスがありません"}))
+            ' 除外 with no process chosen leaves the list alone; すべて表示 clears it.
+            Click(f, "除外ToolStripMenuItem")
+            Assert.That(GetCnf("ExcludeProcess", ""), [Is].EqualTo("bash"))
+            Click(f, "すべて表示ToolStripMenuItem")
+            Assert.That(GetCnf("ExcludeProcess", "-"), [Is].EqualTo(""))
+            ' A template without a target application only asks for one.
+            Clipboard.SetText("-")
+            PickFirstTemplate(f)
+            Assert.That(a.Asked.Single, Does.StartWith("MessageBox"))
+            Assert.That(Clipboard.GetText, [Is].EqualTo("-"))
+            Assert.That(GetCnf("LastSend", ""), [Is].EqualTo(LastSend))
+            ' Another mode closes the picker.
+            Click(f, "Button2")
+            Assert.That(Picker.IsDisposed)
+        Finally
+            a.Stop()
+            Click(f, "Button2")
+            Config.SetValue("ExcludeProcess", Exclude)
         End Try
     End Sub
 End Class

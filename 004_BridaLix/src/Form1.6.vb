@@ -19,7 +19,8 @@ Partial Public Class Form1
         Dim MyId As Integer = Process.GetCurrentProcess.Id
         For Each Proc As Process In Process.GetProcesses
             If Proc.Id = MyId Then Continue For
-            If Proc.MainWindowTitle = "" Then Continue For
+            ' Mono gives every process the title "null" but no window handle.
+            If Proc.MainWindowTitle = "" OrElse Proc.MainWindowHandle = IntPtr.Zero Then Continue For
             Ret.Add(Proc)
         Next
         Return Ret
