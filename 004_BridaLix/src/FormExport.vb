@@ -35,7 +35,8 @@ Public Class FormExport
         ListBox1.BeginUpdate()
         ListBox1.Items.Clear()
         For Each Proc As Process In Process.GetProcesses
-            If Proc.Id = MyId OrElse Proc.MainWindowTitle = "" Then Continue For
+            ' Mono gives every process the title "null" but no window handle.
+            If Proc.Id = MyId OrElse Proc.MainWindowTitle = "" OrElse Proc.MainWindowHandle = IntPtr.Zero Then Continue For
             If ExcludeList.IndexOf(Proc.ProcessName) <> -1 Then Continue For
             SendList.Add(Proc)
             ListBox1.Items.Add(Proc.ProcessName)
