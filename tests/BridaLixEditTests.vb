@@ -49,6 +49,15 @@ Public Class BridaLixEditTests
         e = PickU()
         Run(e.現データを複写正順ToolStripMenuItem, "=0", "0")      '上下, about Y0
         Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 0,0 40,0 40,-20 0,-20"))
+        e = PickU()
+        Run(e.右InOutToolStripMenuItem1, "5", "5")                'R5 CW arcs in and out
+        Assert.That(Pts, [Is].EqualTo("-5,-5 0,0 40,0 40,20 0,20 -5,25"))
+        Assert.That({Code(1), Code(5)}, [Is].EqualTo({"2", "2"}))
+        e = PickU(0)
+        Dim AsPath As Boolean = PntList.TgrPath
+        Run(e.バラ順ToolStripMenuItem1)                           'as points, spread: farthest first
+        Assert.That(Pts, [Is].EqualTo("0,0 40,20 0,20 40,0"))
+        PntList.TgrPath = AsPath
     End Sub
 
     <Test>
@@ -66,6 +75,15 @@ Public Class BridaLixEditTests
         e = PickU()
         Run(e.ToolStripMenuItem6, "90", "2", "0", "0", "OK")      '回転複写 〇⇒, two copies
         Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 0,0 0,-40 20,-40 20,0 0,0 -40,0 -40,-20 0,-20"))
+        e = PickU()
+        Run(e.相対旋回複写ToolStripMenuItem1, "0", "0", "90", "0") '90 about X0 Y0, then 0 ends
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 0,0 0,-40 20,-40 20,0"))
+        e = PickU()
+        Run(e.ToolStripMenuItem4, "100", "0", "50", "No")         'スライド複写 〇⇒: X100 in steps of 50
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 50,0 90,0 90,20 50,20 100,0 140,0 140,20 100,20"))
+        e = PickU()
+        Run(e.ToolStripMenuItem5, "100", "0", "50", "No")         '⇒〇: the copies lead to the path
+        Assert.That(Pts, [Is].EqualTo("-100,0 -60,0 -60,20 -100,20 -50,0 -10,0 -10,20 -50,20 0,0 40,0 40,20 0,20"))
     End Sub
 
     <Test>
@@ -77,6 +95,12 @@ Public Class BridaLixEditTests
         e = PickU()
         Run(e.左にオフセット移動ToolStripMenuItem, "5")
         Assert.That(Pts, [Is].EqualTo("0,5 35,5 35,15 0,15"))
+        e = PickU()
+        Run(e.現パスから右にオフセット複写ToolStripMenuItem, "5", "1", "No")   'one copy after the path
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 0,-5 40,-5 45,0 45,20 40,25 0,25"))
+        e = PickU()
+        Run(e.現パスに右オフセット複写ToolStripMenuItem, "5", "1", "No")       'one copy before it, right side too
+        Assert.That(Pts, [Is].EqualTo("0,-5 40,-5 45,0 45,20 40,25 0,25 0,0 40,0 40,20 0,20"))
     End Sub
 
     <Test>
@@ -95,6 +119,10 @@ Public Class BridaLixEditTests
         Assert.That(Pts, [Is].EqualTo("0,0 40,20 0,20"))
         Run(e.UndoToolStripMenuItem1)
         Assert.That(Pts, [Is].EqualTo("0,0 45,5 40,20 0,20"))
+        e = PickU(1)
+        Run(e.ToolStripMenuItem3)                                 'block down (PageDown)
+        Assert.That(Pts, [Is].EqualTo("0,0 40,20 40,0 0,20"))
+        Assert.That(NcdIndex, [Is].EqualTo(2))
     End Sub
 
     <Test>
@@ -105,6 +133,38 @@ Public Class BridaLixEditTests
         Assert.That(PntList.RichTextBox1.Lines(1), Does.StartWith("G91"))
         e.Button3.PerformClick()                                  'again: the following blocks
         Assert.That(IncH.Take(4), [Is].EqualTo({False, True, True, True}))
+        e = PickU(0)
+        e.Button6.PerformClick()                                  '前ブロック from the first wraps to the last
+        e.ComboBox1.SelectedIndex = 1                             'its other code alternative: rapid
+        Assert.That({NcdIndex.ToString, Code(3)}, [Is].EqualTo({"3", "0"}))
+    End Sub
+
+    <Test>
+    Public Sub ConsoleMenuSavesClipsAndClears()
+        Dim e = PickU()
+        Dim Dir As String = GetCnf("Directory", "")
+        Dim Open As String = GetCnf("FileOpen", "ON")
+        Config.SetValue("Directory", "Files")
+        Config.SetValue("FileOpen", "OFF")
+        Dim f As String = IO.Path.Combine(BridaLixStart.FilesDir, "EditSave.nc")
+        IO.File.Delete(f)
+        MenuConsole.Capt = "EditSave"                                 'the file is named after the caption
+        Try
+            Run(e.座標系ToolStripMenuItem, "=1")                       'XZ(G18)
+            Run(e.保存ToolStripMenuItem, "=0")                         'そのまま出力
+            Run(e.クリップボードにコピーToolStripMenuItem, "=0")
+            Assert.That(Clipboard.GetText, Does.Contain(" X40.0 Z20.0"))
+            Assert.That(IO.File.ReadAllText(f), [Is].EqualTo(Clipboard.GetText))
+            Run(e.ストックしてクリアToolStripMenuItem, "=0")
+            Assert.That({MenuConsole.StockData.Last, Pts()}, [Is].EqualTo({Clipboard.GetText, ""}))
+            Run(e.UndoToolStripMenuItem1)
+            Run(e.クリアToolStripMenuItem)
+            Assert.That({Pts(), PntList.RichTextBox1.Text}, [Is].EqualTo({"", ""}))
+        Finally
+            Run(e.座標系ToolStripMenuItem, "=0")
+            Config.SetValue("Directory", Dir)
+            Config.SetValue("FileOpen", Open)
+        End Try
     End Sub
 
     ''' <summary>Runs one of EditForm's own routines behind a menu entry, answering its dialogs.</summary>

@@ -13,10 +13,6 @@ Partial Public Class EditForm
             ' approach, and section breaks are used instead.
             VarArcR = Abs(Val(NumInput("アプローチ半径をセットしてください", NumNC(Abs(VarPitch * 2)), 1)))
         End If
-        ' Internally the pitch is negated, so a positive entered pitch gives negative offsets.
-        ' Every later check of "VarPitch > 0" or "Pitch > 0" is therefore true only for a negative
-        ' entered pitch, and it picks arc code 3 instead of 2.
-        VarPitch *= -1
         Dim VarPickPnt As New List(Of Point2D)
         Dim VarPathCode As New List(Of String)
         Dim VarSelect As New List(Of Integer)
@@ -43,7 +39,7 @@ Partial Public Class EditForm
         Next
         Dim XacList As New List(Of List(Of String))
         For P As Integer = 0 To VarKaisu - 1
-            ' The outermost copy comes first. Example: VarKaisu 3 and entered pitch 0.5 give
+            ' The outermost copy comes first. Example: VarKaisu 3 and pitch -0.5 give
             ' offsets -1.5, -1.0, -0.5. Offset 0 is the existing path, which stays after the
             ' inserted copies.
             Dim Pitch As Double = (VarKaisu - P) * VarPitch

@@ -291,6 +291,7 @@ SKIP:
         Else
             StrStockData = MenuConsole.PointData
         End If
+        MenuConsole.StockData.Add(StrStockData)
         'データのクリア
         SetOld()
         PickPnt = New List(Of Point2D)
