@@ -250,6 +250,9 @@ Public Class BridaLixEditTests
         Run(e.左OffOnサイクルToolStripMenuItem, "5", "5", "Yes", "10")   'with a break 10 off
         Assert.That(Pts, [Is].EqualTo("0,0 40,0 45,5 32.929,7.071 35,-5 40,0 40,20 0,20"))
         Assert.That(ExtPathCode(3), [Is].EqualTo(SB))
+        e = PickU(2)
+        Run(e.XacToolStripMenuItem, "=0")                         'Xac挿入: the right cycle again, from X40 Y20
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 45,15 45,15 40,20 0,20"))
         ' 区切りOnOff needs a block between two others (block 1 has no way in to read).
         e = PickU(2)
         Run(e.右区切りOnOffToolStripMenuItem, "5", "5")
