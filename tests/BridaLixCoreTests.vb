@@ -18,17 +18,6 @@ Public Class BridaLixCoreTests
         Return f
     End Function
 
-    ''' <summary>A key pressed in the drawing window's command box (FormDraw.TextBox1_KeyDown).</summary>
-    Private Shared Sub Press(k As Keys, Optional x As Double = 0, Optional y As Double = 0)
-        SnapPnt = New Point2D With {.X = x, .Y = y}
-        GetType(FormDraw).GetMethod("TextBox1_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).
-            Invoke(MyPict, {MyPict.TextBox1, New KeyEventArgs(k)})
-    End Sub
-
-    Private Shared Function Call_(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
-    End Function
-
     <Test>
     Public Sub B1_StartReadsSettingsAndShipsTemplates()
         Dim f = BridaLixStart.MainForm()
@@ -89,7 +78,7 @@ Public Class BridaLixCoreTests
     <Test>
     Public Sub B2_NcDataOpensInTheChosenGeometry()
         Dim f = BridaLixStart.MainForm()
-        Using New Answers(0)
+        Using New EditAnswers("=0")
             f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Square.nc")))
         End Using
         Assert.That(PickPnt.Count, [Is].EqualTo(5))
@@ -156,7 +145,7 @@ Public Class BridaLixCoreTests
         OpenPlate()
         Press(Keys.L, 0, 0)
         Dim path As String
-        Using New Answers(1, "1234")
+        Using New EditAnswers("=1", "1234")
             path = MenuConsole.PathData
         End Using
         Dim p = Split(path, vbCrLf)
@@ -166,7 +155,7 @@ Public Class BridaLixCoreTests
         Assert.That(p(6), [Is].EqualTo("(03) G90 G03 X30.0 Y50.0 R20.0"))
         Assert.That(path, Does.EndWith("M30" & vbCrLf & "%" & vbCrLf))
         Dim pnt As String
-        Using New Answers(1)
+        Using New EditAnswers("=1")
             pnt = MenuConsole.PointData
         End Using
         Assert.That(pnt, Does.Contain("G81 G99 Z-5.0 R2.0 F100"))
@@ -182,7 +171,7 @@ Public Class BridaLixCoreTests
         mode.SetValue(MenuConsole, 1)
         Try
             Clipboard.Clear()
-            Using New Answers(1, "77")
+            Using New EditAnswers("=1", "77")
                 Call_(MenuConsole, "Button8_MouseUp", MenuConsole.Button8, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             End Using
             Assert.That(Clipboard.GetText, Does.StartWith("%" & vbCrLf & "O0077" & vbCrLf))
@@ -254,38 +243,4 @@ Public Class BridaLixCoreTests
         Assert.That(PickPnt.Count, [Is].EqualTo(5))
         Assert.That(MyPict.Visible)
     End Sub
-
-    ''' <summary>
-    ''' Answers BridaLix's modal pickers in order: a number picks that FormSelect row, a string is
-    ''' typed into the VolConsole or FormInput and confirmed.
-    ''' </summary>
-    Private Class Answers
-        Implements IDisposable
-        Private WithEvents Tick As New Timer With {.Interval = 30}
-        Private ReadOnly Queue As Queue(Of Object)
-
-        Public Sub New(ParamArray Values() As Object)
-            Queue = New Queue(Of Object)(Values)
-            Tick.Start()
-        End Sub
-
-        Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
-            If Queue.Count = 0 Then Tick.Stop() : Exit Sub
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                If Not f.Visible OrElse Not f.Modal Then Continue For
-                If TypeOf f Is FormSelect AndAlso TypeOf Queue.Peek Is Integer Then
-                    DirectCast(f, FormSelect).ListBox1.SelectedIndex = CInt(Queue.Dequeue())
-                    f.Close()
-                ElseIf TypeOf f Is VolConsole AndAlso TypeOf Queue.Peek Is String Then
-                    DirectCast(f, VolConsole).TextBox1.Text = CStr(Queue.Dequeue())
-                    DirectCast(f, VolConsole).Button1.PerformClick()
-                End If
-                Exit For
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Tick.Stop()
-        End Sub
-    End Class
 End Class

@@ -170,7 +170,7 @@ Public Class BridaLixEditTests
     ''' <summary>Runs one of EditForm's own routines behind a menu entry, answering its dialogs.</summary>
     Private Shared Sub Act(e As EditForm, Name As String, ParamArray Answers() As String)
         Dim a As New EditAnswers(Answers)
-        GetType(EditForm).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(e, Nothing)
+        Call_(e, Name)
         a.Stop()
     End Sub
 

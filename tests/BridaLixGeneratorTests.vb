@@ -127,8 +127,7 @@ Public Class BridaLixGeneratorTests
         f.Button8.PerformClick()
         Dim i As Integer = f.ListBox1.Items.IndexOf(f.ListBox1.Items.Cast(Of Object).First(Function(x) x.ToString.Contains("カスタム出力")))
         Dim r As Drawing.Rectangle = f.ListBox1.GetItemRectangle(i)
-        Dim click = GetType(BridaLix.Form1).GetMethod("ListBox1_MouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        click.Invoke(f, {f.ListBox1, New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0)})
+        Call_(f, "ListBox1_MouseClick", f.ListBox1, New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0))
         Assert.That(BridaLix.Common.HelpConsole.rtb.SelectedText, [Is].EqualTo("カスタム出力"))
         BridaLix.Common.HelpConsole.Close()
     End Sub

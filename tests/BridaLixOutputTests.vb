@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports BridaLix
 Imports BridaLix.Common
 Imports BridaLix.ModuleOutPut
@@ -10,16 +9,6 @@ Imports BridaLix.ModuleOutPut
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class BridaLixOutputTests
     Private Shared ReadOnly Data As String = IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "data")
-
-    Private Shared Sub Press(k As Keys, Optional x As Double = 0, Optional y As Double = 0)
-        SnapPnt = New Point2D With {.X = x, .Y = y}
-        GetType(FormDraw).GetMethod("TextBox1_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).
-            Invoke(MyPict, {MyPict.TextBox1, New KeyEventArgs(k)})
-    End Sub
-
-    Private Shared Function Call_(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
-    End Function
 
     Private Shared Function Click(target As Object, button As String) As Object
         Return Call_(target, button & "_Click", Nothing, EventArgs.Empty)
@@ -49,45 +38,6 @@ Public Class BridaLixOutputTests
         End Sub
     End Class
 
-    ''' <summary>Answers the modal prompts other than the template editor: text for a VolConsole or
-    ''' InputBox, "=n" picks a FormSelect row, a button text clicks that message box button.</summary>
-    Private Class Answers
-        Private WithEvents Tick As New Timer With {.Interval = 40}
-        Private ReadOnly Queue As Queue(Of String)
-        Public ReadOnly Asked As New List(Of String)
-        Public Sub New(ParamArray Values() As String)
-            Queue = New Queue(Of String)(Values)
-            Tick.Start()
-        End Sub
-        Public Sub [Stop]()
-            Tick.Stop()
-        End Sub
-        Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                If Not f.Visible OrElse Not f.Modal OrElse TypeOf f Is FormRepEdit OrElse Queue.Count = 0 Then Continue For
-                Dim a As String = Queue.Dequeue()
-                Asked.Add(f.Text)
-                If TypeOf f Is VolConsole Then
-                    DirectCast(f, VolConsole).TextBox1.Text = a
-                    DirectCast(f, VolConsole).Button1.PerformClick()
-                ElseIf TypeOf f Is FormSelect Then
-                    DirectCast(f, FormSelect).TgrDontClose = True
-                    DirectCast(f, FormSelect).ListBox1.SelectedIndex = CInt(a.TrimStart("="c))
-                    f.Close()
-                Else
-                    Dim tb = f.Controls.OfType(Of TextBox).FirstOrDefault
-                    Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = a)
-                    If b Is Nothing Then
-                        If tb IsNot Nothing Then tb.Text = a
-                        b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = "OK")
-                    End If
-                    b.PerformClick()
-                End If
-                Exit For
-            Next
-        End Sub
-    End Class
-
     <Test>
     Public Sub B10_TemplateEditorOutputsSavesAndSwitchesGeometry()
         Dim f = BridaLixStart.MainForm()
@@ -107,7 +57,7 @@ Public Class BridaLixOutputTests
             Sub(r)
                 ' Path mode (the first with templates): the clipboard output asks the template's <ONo>.
                 r.ListBox1.SelectedIndex = 0
-                Dim a As New Answers("55")
+                Dim a As New EditAnswers("55")
                 Click(r, "Button5")
                 Clips.Add(Clipboard.GetText)
                 ' The coordinate switch to XZ(G18), then the NC file (opened in the editor).
@@ -120,7 +70,8 @@ Public Class BridaLixOutputTests
                 r.RichTextBox1.SelectionStart = r.RichTextBox1.Text.IndexOf("M30")
                 r.ListBox2.SelectedItem = "<パス始点>"
                 Call_(r, "ListBox2_MouseUp", r.ListBox2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-                a = New Answers("Yes")
+                a.Stop()
+                a = New EditAnswers("Yes")
                 Click(r, "Button11")
                 a.Stop()
                 Saved = IO.File.ReadAllText(Contour)
@@ -174,16 +125,16 @@ Public Class BridaLixOutputTests
             Assert.That(GetCnf("SaveExt", ""), [Is].EqualTo("tap"))
             Assert.That(IO.File.ReadAllText(IO.Path.Combine(BridaLixStart.FilesDir, "Config.ini")), Does.Contain("SaveExt=tap"))
             ' 主要項目セット: extension, omissions, file name, EOL and code asked in turn.
-            Dim a As New Answers("nc", "Yes", "No", "No", "=1", "=0")
+            Dim a As New EditAnswers("nc", "Yes", "No", "No", "=1", "=0")
             Click(f, "主要項目セットToolStripMenuItem")
             a.Stop()
             Assert.That({GetCnf("SaveExt", ""), GetCnf("ModalOmit", ""), GetCnf("EOL", "")}, [Is].EqualTo({"nc", "ON", "Lf"}))
             ' 親フォルダ展開 (no file manager here) and 実行パス表示 (a message with the exe path).
             Click(f, "親フォルダ展開ToolStripMenuItem")
-            a = New Answers("OK")
+            a = New EditAnswers("OK")
             Click(f, "実行パス表示ToolStripMenuItem")
             a.Stop()
-            Assert.That(a.Asked, [Is].EqualTo({"実行パス"}))
+            Assert.That(a.Asked.Single, Does.EndWith(":実行パス"))
         Finally
             IO.File.WriteAllText(GeomFile, GeomText)
             Geom.FilePath = GeomFile

@@ -25,4 +25,15 @@ Public Module BridaLixStart
         End If
         Return f
     End Function
+
+    ''' <summary>A key pressed in the drawing window's command box (FormDraw.TextBox1_KeyDown).</summary>
+    Public Sub Press(k As Keys, Optional x As Double = 0, Optional y As Double = 0)
+        BridaLix.Common.SnapPnt = New BridaLix.Point2D With {.X = x, .Y = y}
+        GetType(BridaLix.FormDraw).GetMethod("TextBox1_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(BridaLix.Common.MyPict, {BridaLix.Common.MyPict.TextBox1, New KeyEventArgs(k)})
+    End Sub
+
+    Public Function Call_(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(target, args)
+    End Function
 End Module

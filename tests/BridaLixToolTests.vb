@@ -18,7 +18,7 @@ Public Class BridaLixToolTests
         NcdIndex = 0
         PicTool = New List(Of String) From {xad}
         Dim a As New EditAnswers("=0")
-        GetType(FormDraw).GetMethod("ActToolUse", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyPict, Nothing)
+        Call_(MyPict, "ActToolUse")
         a.Stop()
         Return String.Join(" ", PickPnt.Select(Function(p) $"{Math.Round(p.X, 3)},{Math.Round(p.Y, 3)}"))
     End Function

@@ -1,10 +1,12 @@
 ''' <summary>
 ''' Answers the modal dialogs an edit operation opens, in order, as a user would: a number typed
-''' into BridaLix's VolConsole or a text typed into FormInput and OK, a NinePanel panel index ("#4"), or a message box button
-''' ("Yes", "No", "OK"). With no answer left, a VolConsole keeps its default and a message box
-''' takes its first button. Asked lists each dialog's title.
+''' into BridaLix's VolConsole or a text typed into FormInput or an input box and OK, a NinePanel
+''' panel index ("#4"), a FormSelect row ("=1"), or a message box button ("Yes", "No", "OK").
+''' With no answer left, a VolConsole keeps its default and a message box takes OK or its first
+''' button. Asked lists each dialog's title.
 ''' </summary>
 Public Class EditAnswers
+    Implements IDisposable
     Private WithEvents Tick As New Timer With {.Interval = 40}
     Private ReadOnly Answers As Queue(Of String)
     Public ReadOnly Asked As New List(Of String)
@@ -14,7 +16,7 @@ Public Class EditAnswers
         Tick.Start()
     End Sub
 
-    Public Sub [Stop]()
+    Public Sub [Stop]() Implements IDisposable.Dispose
         Tick.Stop()
     End Sub
 
@@ -25,7 +27,8 @@ Public Class EditAnswers
 
     Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not f.Visible OrElse Not f.Modal Then Continue For
+            ' The template editor stays open under its prompts; the test drives it itself.
+            If Not f.Visible OrElse Not f.Modal OrElse TypeOf f Is BridaLix.FormRepEdit Then Continue For
             Asked.Add(f.GetType.Name & ":" & f.Text)
             Dim a As String = NextAnswer()
             If TypeOf f Is BridaLix.VolConsole Then
@@ -50,7 +53,10 @@ Public Class EditAnswers
             Else
                 Dim Btns = AllControls(f).OfType(Of Button).ToList
                 Dim b = Btns.FirstOrDefault(Function(x) a IsNot Nothing AndAlso x.Text.Replace("&", "") = a)
-                If b Is Nothing Then b = Btns.FirstOrDefault
+                ' An input box takes an answer that names no button as its text, confirmed with OK.
+                Dim t = AllControls(f).OfType(Of TextBox).FirstOrDefault
+                If b Is Nothing AndAlso a IsNot Nothing AndAlso t IsNot Nothing Then t.Text = a
+                If b Is Nothing Then b = If(Btns.FirstOrDefault(Function(x) x.Text.Replace("&", "") = "OK"), Btns.FirstOrDefault)
                 If b Is Nothing Then f.Close() Else b.PerformClick()
             End If
         Next
