@@ -199,7 +199,7 @@ Public Class BridaLixCoreTests
                 If IO.File.Exists(log) Then Exit For
                 Threading.Thread.Sleep(50)
             Next
-            Assert.That(IO.File.ReadAllText(log), Does.EndWith("Save.nc -n" & vbLf))
+            Assert.That(IO.File.ReadAllText(log), [Is].EqualTo(f & " -n" & vbLf))
         Finally
             Config.SetValue("Directory", dir)
         End Try

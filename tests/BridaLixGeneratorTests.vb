@@ -98,15 +98,19 @@ Public Class BridaLixGeneratorTests
     End Sub
 
     <Test>
-    Public Sub FSCodesAndCornerSplitOnTheSelectedBlock()
-        BridaLix.Common.NcdIndex = 1
-        Run(Sub() BridaLix.Common.MyPict.FセットToolStripMenuItem.PerformClick(), "200")
-        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(1), [Is].EqualTo("F200"))
+    Public Sub FSCodesOnTheLastPickAndCornerSplit()
+        ' Right after a pick the caret is on the append line: F and S set the last picked point,
+        ' from the drawing, the point list and the edit console alike.
+        BridaLixStart.Press(Keys.Space, 20, 50)
+        Run(Sub() BridaLixStart.Press(Keys.F), "200")
+        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(4), [Is].EqualTo("F200"))
         ' The value set before is the default next time: keeping it changes nothing.
         Run(Sub() BridaLix.Common.MyPict.FセットToolStripMenuItem.PerformClick(), "")
-        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(1), [Is].EqualTo("F200"))
-        Run(Sub() BridaLix.Common.MyPict.SセットToolStripMenuItem.PerformClick(), "3000")
-        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(1), [Is].EqualTo("F200 S3000"))
+        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(4), [Is].EqualTo("F200"))
+        Run(Sub() BridaLixStart.Call_(BridaLix.Common.PntList, "RichTextBox1_KeyUp", BridaLix.Common.PntList.RichTextBox1, New KeyEventArgs(Keys.S)), "3000")
+        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(4), [Is].EqualTo("F200 S3000"))
+        Run(Sub() Call New BridaLix.EditForm().FコードセットToolStripMenuItem.PerformClick(), "300")
+        Assert.That(BridaLix.ModuleOutPut.ExtPathCode(4), [Is].EqualTo("F300 S3000"))
         ' Corner split of the slanted last block (0,50)-(50,80): vertical first, then horizontal first.
         PickPath()
         BridaLix.ModuleOutPut.SetPickPnt(New BridaLix.Point2D With {.X = 50, .Y = 80})

@@ -458,7 +458,7 @@ Partial Public Class EditForm
 
     Private Sub ExtCodeSet(Key As String, Optional VarUnit As Single = 100)
         If PickPnt Is Nothing OrElse PickPnt.Count = 0 Then Exit Sub
-        Dim n = Common.PntList.GetIndex
+        Dim n = Math.Min(Common.PntList.GetIndex, PickPnt.Count - 1) ' the append line takes the last point
         Dim StmpStr As String = ""
         For i = 0 To n
             Dim Id = n - i

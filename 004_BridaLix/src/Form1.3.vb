@@ -482,7 +482,7 @@ Partial Public Class Form1
             Dim myProcess As New System.Diagnostics.Process()
             With myProcess.StartInfo
                 .FileName = TeighaPath 'フルパス指定
-                .Arguments = tmpPrm
+                .Arguments = Replace(tmpPrm, "\", IO.Path.DirectorySeparatorChar)
                 .UseShellExecute = True
                 .WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden
             End With

@@ -240,7 +240,7 @@ Partial Public Class FormDraw
     Private Sub ExtCodeSet(Key As String, Optional VarUnit As Single = 100)
         If PickPnt Is Nothing OrElse PickPnt.Count = 0 Then Exit Sub
 
-        Dim Crt As Integer = PntList.GetIndex
+        Dim Crt As Integer = Math.Min(PntList.GetIndex, PickPnt.Count - 1) ' the append line takes the last point
         Dim Now As String = ""
 
         ' Walks back from the current point towards 0 and uses the most recent "Key\value"

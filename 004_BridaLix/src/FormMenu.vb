@@ -138,7 +138,7 @@ Public Class FormMenu
                     NowFn = Replace(NowFn, CLean_IN(IND), CLean_OU(IND))
                 Next
                 Dim SaveExt As String = "." & GetCnf("SaveExt", "nc")
-                Dim Path1 As String = GetOutPutPath(GetCnf("Directory", "Desktop")) & "\"
+                Dim Path1 As String = GetOutPutPath(GetCnf("Directory", "Desktop")) & System.IO.Path.DirectorySeparatorChar
                 Dim FileName As String = Path1 & NowFn & SaveExt
                 Dim Num As Integer = 0
                 ' A taken name gets a suffix: "_00", "_01", and so on. The probing stops after
@@ -953,7 +953,7 @@ Public Class FormMenu
 
         Dim OutPath1 As String = GetCnf("Directory", "Desktop")
         Dim SaveExt As String = "." & GetCnf("SaveExt", "nc")
-        OutPath1 = GetOutPutPath(OutPath1) & "\"
+        OutPath1 = GetOutPutPath(OutPath1) & System.IO.Path.DirectorySeparatorChar
         Dim FullPath_Save As String = OutPath1 & CapSt & SaveExt
 
         For Num = 0 To 9999

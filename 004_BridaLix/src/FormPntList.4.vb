@@ -327,7 +327,7 @@ Partial Public Class FormPntList
     Private Sub ExtCodeSet(Key As String, Optional VarUnit As Single = 100)
 
         If PickPnt Is Nothing OrElse PickPnt.Count = 0 Then Exit Sub
-        Dim CrtIndex As Integer = PntList.GetIndex
+        Dim CrtIndex As Integer = Math.Min(PntList.GetIndex, PickPnt.Count - 1) ' the append line takes the last point
         Dim OldVal As String = ""
         ' Searches from the current point back to the first one for the last value set for Key.
         ' Within one entry the last matching token wins.

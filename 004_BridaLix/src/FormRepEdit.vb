@@ -1486,7 +1486,7 @@ Public Class FormRepEdit
         FileNm = Replace(FileNm, ".", "．")
         Dim Ext As String = "." & GetCnf("SaveExt", "nc")
         Dim SaveDir As String = GetCnf("Directory", "Desktop")
-        SaveDir = GetOutPutPath(SaveDir) & "\"
+        SaveDir = GetOutPutPath(SaveDir) & System.IO.Path.DirectorySeparatorChar
         Dim SavePath As String = SaveDir & FileNm & Ext
         Dim Enc As Encoding
         ' An existing name gets a four-digit suffix, tried from 0000 upward; after 9999 tries

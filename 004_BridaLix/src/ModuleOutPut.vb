@@ -1259,7 +1259,7 @@ MainLoop:
                 RetPath = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
             Case "AppPath", "Files"
                 ' The Files folder beside the executable; its existence is not checked.
-                RetPath = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location) & "\Files"
+                RetPath = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location) & IO.Path.DirectorySeparatorChar & "Files"
             Case "マイドキュメント", "ﾏｲﾄﾞｷｭﾒﾝﾄ", "MyDocument"
                 RetPath = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             Case Else
