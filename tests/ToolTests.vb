@@ -3,11 +3,7 @@ Public Class ToolTests
 
     <Test>
     Public Sub EllipseOkWritesArcsToXac()
-        Dim f As New 楕円.Form1
-        f.Show()
-        f.TextBox1.Text = "100"
-        f.TextBox2.Text = "120/2"
-        f.TextBox6.Text = "4"
+        Dim f = Ellipse("100", "120/2", "4")
         f.Button3.PerformClick()
         Dim l = Prompts.XacLines()
         ' long axis 100 along X, short 60, start ↑, clockwise, 4 segments
@@ -21,12 +17,8 @@ Public Class ToolTests
 
     <Test>
     Public Sub EllipseCounterClockwiseUsesCode3AndTurnsTheOtherWay()
-        Dim f As New 楕円.Form1
-        f.Show()
+        Dim f = Ellipse("100", "60", "4")
         f.Button2.PerformClick()
-        f.TextBox1.Text = "100"
-        f.TextBox2.Text = "60"
-        f.TextBox6.Text = "4"
         f.Button3.PerformClick()
         Dim l = Prompts.XacLines()
         Assert.That(l(2), Does.StartWith("-50.0000000a" & vbTab & "0.0000000a" & vbTab & "3,R"))
@@ -34,10 +26,7 @@ Public Class ToolTests
 
     <Test>
     Public Sub EllipseCancelWritesEmptyXac()
-        Dim f As New 楕円.Form1
-        f.Show()
-        f.TextBox1.Text = "100"
-        f.TextBox2.Text = "60"
+        Dim f = Ellipse("100", "60", "4")
         f.Button4.PerformClick()
         Assert.That(Prompts.XacLines(), [Is].EqualTo({""}))
     End Sub
@@ -58,6 +47,15 @@ Public Class ToolTests
         Assert.That(Val(last(1)), [Is].EqualTo(50).Within(0.0001))
         Assert.That(last(2), Does.StartWith("3,R"))
     End Sub
+
+    ''' <summary>The ellipse form after clicks on 長軸長さ (which asks 短軸長さ too) and 分割数, answered as typed</summary>
+    Private Shared Function Ellipse(ParamArray answers() As String) As 楕円.Form1
+        Dim f As New 楕円.Form1, p As New Prompts(answers)
+        f.Show()
+        Call_(f.TextBox1, "OnClick", EventArgs.Empty)
+        Call_(f.TextBox6, "OnClick", EventArgs.Empty)
+        Return f
+    End Function
 
     ''' <summary>Radius through three points, to 7 decimals</summary>
     Private Shared Function R3(x1 As Double, y1 As Double, x2 As Double, y2 As Double, x3 As Double, y3 As Double) As String

@@ -417,10 +417,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub TextBox4_GotFocus(sender As Object, e As EventArgs) Handles TextBox4.GotFocus
-        ' With focus cleared, focus returning from the modal prompt does not raise GotFocus again,
-        ' and a later click reopens the prompt.
-        Me.ActiveControl = Nothing
+    Private Sub TextBox4_Click(sender As Object, e As EventArgs) Handles TextBox4.Click
         TextBox4.Text = SuGetStr(Label2.Text & "をセットしてください", TextBox4.Text)
         If K3TB(TextBox4) = 0 Then Exit Sub
         If K3TB(TextBox3) = 0 Then
@@ -436,8 +433,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub TextBox3_GotFocus(sender As Object, e As EventArgs) Handles TextBox3.GotFocus
-        Me.ActiveControl = Nothing
+    Private Sub TextBox3_Click(sender As Object, e As EventArgs) Handles TextBox3.Click
         TextBox3.Text = SuGetStr(Label1.Text & "をセットしてください", TextBox3.Text)
         If K3TB(TextBox3) = 0 Then Exit Sub
         If K3TB(TextBox4) = 0 Then
@@ -451,8 +447,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub TextBox1_GotFocus(sender As Object, e As EventArgs) Handles TextBox1.GotFocus
-        Me.ActiveControl = Nothing
+    Private Sub TextBox1_Click(sender As Object, e As EventArgs) Handles TextBox1.Click
         TextBox1.Text = SuGetStr(Label4.Text & "をセットしてください", TextBox1.Text)
         If K3TB(TextBox1) = 0 Then Exit Sub
         If K3TB(TextBox2) = 0 Then
@@ -467,8 +462,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub TextBox2_GotFocus(sender As Object, e As EventArgs) Handles TextBox2.GotFocus
-        Me.ActiveControl = Nothing
+    Private Sub TextBox2_Click(sender As Object, e As EventArgs) Handles TextBox2.Click
         TextBox2.Text = SuGetStr(Label6.Text & "をセットしてください", TextBox2.Text)
         If K3TB(TextBox2) = 0 Then Exit Sub
         If K3TB(TextBox1) = 0 Then
@@ -482,24 +476,21 @@ Public Class Form1
     End Sub
 
 
-    Private Sub TextBox8_GotFocus(sender As Object, e As EventArgs) Handles TextBox8.GotFocus
-        Me.ActiveControl = Nothing
+    Private Sub TextBox8_Click(sender As Object, e As EventArgs) Handles TextBox8.Click
         TextBox8.Text = SuGetStr(Label9.Text & "をセットしてください", TextBox8.Text)
 
         PictAct()
     End Sub
 
 
-    Private Sub TextBox6_GotFocus(sender As Object, e As EventArgs) Handles TextBox6.GotFocus
-        Me.ActiveControl = Nothing
+    Private Sub TextBox6_Click(sender As Object, e As EventArgs) Handles TextBox6.Click
         TextBox6.Text = SuGetStr(Label7.Text & "をセットしてください", TextBox6.Text)
 
         PictAct()
     End Sub
 
 
-    Private Sub TextBox5_GotFocus(sender As Object, e As EventArgs) Handles TextBox5.GotFocus
-        Me.ActiveControl = Nothing
+    Private Sub TextBox5_Click(sender As Object, e As EventArgs) Handles TextBox5.Click
         TextBox5.Text = SuGetStr(Label3.Text & "をセットしてください", TextBox5.Text)
 
         PictAct()
