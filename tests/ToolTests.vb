@@ -36,16 +36,20 @@ Public Class ToolTests
         Dim p As New Prompts("0", "100", "25")
         Dim f As New Uzu.Form1
         f.Show()
+        ' 0 to 100 in diameter, at most 25 per turn: 2 turns. Typed 2.1 turns (756°) of 15° steps: 50 arcs and one of the 6° left over,
+        ' counterclockwise from ↑, the radius growing evenly with the angle up to 50
+        Assert.That(f.TextBox6.Text, [Is].EqualTo("2"))
+        f.TextBox6.Text = "2.1"
         f.Button3.PerformClick()
         Dim l = Prompts.XacLines()
-        ' 0 to 100 in diameter, at most 25 per turn: 2 turns of 15° steps, 48 arcs, counterclockwise
         Assert.That(l(0), [Is].EqualTo("UZU 0～100"))
-        Assert.That(l.Length, [Is].EqualTo(1 + 49))
+        Assert.That(l.Length, [Is].EqualTo(1 + 52))
         Assert.That(l(1), [Is].EqualTo("0a" & vbTab & "0a" & vbTab & "0"))
-        Dim last = l(49).Split(vbTab)
-        Assert.That(Val(last(0)), [Is].EqualTo(0).Within(0.000001))
-        Assert.That(Val(last(1)), [Is].EqualTo(50).Within(0.0001))
-        Assert.That(last(2), Does.StartWith("3,R"))
+        For k = 1 To 52
+            Dim a As Double = Math.Min((k - 1) * 15, 756), r As Double = 50 * a / 756, c = l(k).Split(vbTab)
+            Assert.That({Val(c(0)), Val(c(1))}, [Is].EqualTo({-r * Math.Sin(a * Math.PI / 180), r * Math.Cos(a * Math.PI / 180)}).Within(0.0001))
+        Next
+        Assert.That(l(52).Split(vbTab)(2), Does.StartWith("3,R"))
     End Sub
 
     ''' <summary>The ellipse form after clicks on 長軸長さ (which asks 短軸長さ too) and 分割数, answered as typed</summary>

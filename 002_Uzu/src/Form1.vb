@@ -95,7 +95,7 @@ Public Class Form1
             If TgrCCW = False Then VolGen *= -1   'CW
             VolGen += FixedGen 'Degree方向
             '''''''''''　半径方向
-            VarStep = (EndRadius - StartRadius) / CakeDiv_Normal  '半径間隔
+            VarStep = (EndRadius - StartRadius) / (VarAngTotal / AngStep)  '半径間隔
             VolRadius = i * VarStep + StartRadius       '半径
             '以下で座標と半径指示を本体にして返す
             '半径の指示は引数が3か2
