@@ -63,6 +63,7 @@ Partial Class VolConsole
         'Button1
         '
         Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button1.Font = New System.Drawing.Font("Consolas", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Button1.Location = New System.Drawing.Point(246, 110)
         Me.Button1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.Button1.Name = "Button1"
@@ -194,6 +195,8 @@ Partial Class VolConsole
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        ' the caption before ClientSize: Mono keeps the outer size when a caption comes later, and the client loses its height
+        Me.Text = "数値入力"
         Me.ClientSize = New System.Drawing.Size(338, 141)
         Me.ControlBox = False
         Me.Controls.Add(Me.Button7)
@@ -213,7 +216,6 @@ Partial Class VolConsole
         Me.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.Name = "VolConsole"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "数値入力"
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox1.PerformLayout()
         Me.ResumeLayout(False)

@@ -70,6 +70,7 @@ Partial Class VolConsole
         '
         Me.Button1.FlatAppearance.BorderColor = System.Drawing.Color.Gray
         Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button1.Font = New System.Drawing.Font("Consolas", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Button1.Location = New System.Drawing.Point(302, 126)
         Me.Button1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.Button1.Name = "Button1"
@@ -299,6 +300,8 @@ Partial Class VolConsole
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        ' the caption before ClientSize: Mono keeps the outer size when a caption comes later, and the client loses its height
+        Me.Text = "数値入力"
         Me.ClientSize = New System.Drawing.Size(384, 161)
         Me.ControlBox = False
         Me.Controls.Add(Me.Button16)
@@ -326,7 +329,6 @@ Partial Class VolConsole
         Me.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.Name = "VolConsole"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "数値入力"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
