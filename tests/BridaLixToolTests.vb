@@ -35,6 +35,14 @@ Public Class BridaLixToolTests
     End Sub
 
     <Test>
+    Public Sub ToolListHoldsOnlyTheTools()
+        Dim f = BridaLixStart.MainForm()
+        Call_(f, "Standard_FormLoad") ' lists Files/Tools again, as at start
+        f.Button7.PerformClick()
+        Assert.That(f.ListBox1.Items.Cast(Of String).Select(Function(s) s.Trim), [Is].EquivalentTo({"part", "Uzu"}))
+    End Sub
+
+    <Test>
     Public Sub HeaderOnlyResultAddsNothing()
         Assert.That(PlaceModule("UZU 0～0"), [Is].EqualTo(""))
     End Sub
