@@ -45,7 +45,7 @@ Public Class ClsViewPort
             Return (S_Top - S_Bottom)
         End Get
         Set(ByVal value As Double)
-            Dim Ydif As Double = (S_Top - S_Bottom) / 2
+            Dim Ydif As Double = (S_Top + S_Bottom) / 2
             ScaleTop = Ydif + (value * 0.5)
             ScaleBottom = Ydif - (value * 0.5)
         End Set
@@ -71,7 +71,7 @@ Public Class ClsViewPort
             Return S_Right - S_Left
         End Get
         Set(ByVal value As Double)
-            Dim Xdif As Double = (S_Right - S_Left) / 2
+            Dim Xdif As Double = (S_Right + S_Left) / 2
             ScaleRight = Xdif + (value * 0.5)
             ScaleLeft = Xdif - (value * 0.5)
         End Set
