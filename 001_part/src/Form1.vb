@@ -67,17 +67,18 @@ Public Class Form1
 
 
     Private Function SuGetStr(VarMsg As String, VarStd As String, Optional VarStep As Double = 1) As String
-        Dim Ans As New VolConsole
-        With Ans
-            If VarMsg = "" Then
-                VarMsg = "数値を入力してください"
-            End If
-            .Title = VarMsg
-            .TextBox1.Text = VarStd
-            .VolStep = Val(VarStep)
-            .ShowDialog(Me)
-        End With
-        Return Ans.ResultCstr
+        Using Ans As New VolConsole
+            With Ans
+                If VarMsg = "" Then
+                    VarMsg = "数値を入力してください"
+                End If
+                .Title = VarMsg
+                .TextBox1.Text = VarStd
+                .VolStep = Val(VarStep)
+                .ShowDialog(Me)
+            End With
+            Return Ans.ResultCstr
+        End Using
     End Function
 
 
@@ -229,6 +230,10 @@ Public Class Form1
         ' The cap only limits the step size. The loop below still takes its count from TextBox6,
         ' and ActOutPut has no cap.
         If SplAng > 40 Then SplAng = 40
+        If SplAng = 0 Then
+            MyPict.PictClear()
+            Exit Sub
+        End If
         Dim DegStep As Double = 360 / SplAng
         If TgrCCW = False Then
             DegStep *= -1
@@ -284,6 +289,7 @@ Public Class Form1
         If rA = rB Then Exit Sub
 
         Dim iAng As Double = gAng(K3TB(TextBox5))
+        If Math.Abs(Math.Round(K3TB(TextBox6))) = 0 Then Exit Sub
         Dim DegStep As Double = 360 / Math.Abs(Math.Round(K3TB(TextBox6)))
         If TgrCCW = False Then
             DegStep *= -1
