@@ -208,12 +208,16 @@ Public Class ClsViewPort
 		pn.Dispose()
 		g.Dispose()
 
+		Dim Old As Image = Pict.Image
 		Pict.Image = Stage
+		If Old IsNot Nothing Then Old.Dispose()
 
 	End Sub
 
 	Public Sub RestoreImg()
+		Dim Old As Image = Pict.Image
 		Pict.Image = CType(MasterImg.Clone, Image)
+		If Old IsNot Nothing Then Old.Dispose()
 	End Sub
 
 	Public Sub DrawFrame()
