@@ -40,12 +40,12 @@ Public Class VolConsole
             ' Truncates toward zero to two decimals before comparing with the button captions, so
             ' 0.456 becomes 0.45 and -1.239 becomes -1.23. The button whose caption equals the
             ' step is painted yellow and the others get the form colour.
-            value = Math.Truncate(value * 100) / 100
+            value = Math.Truncate(CDec(value) * 100) / 100
             Dim VolBtns() As Button = {Button3, Button2, Button4, Button7, Button5, Button6}
             For i As Integer = 0 To UBound(VolBtns)
                 If value = Val(VolBtns(i).Text) Then VolBtns(i).BackColor = Color.Yellow Else VolBtns(i).BackColor = BackColor
             Next
-            TextBox2.Text = value
+            If Val(TextBox2.Text) <> value Then TextBox2.Text = value
         End Set
     End Property
 
@@ -61,10 +61,10 @@ Public Class VolConsole
 
     Private Sub Button3_MouseEnter(sender As Object, e As EventArgs) Handles Button3.MouseEnter
         With Button3
-            ' The step is previewed while hovering. LastStep is saved only when the step actually
-            ' changes, so hovering the current step keeps the step to restore on leave.
+            ' The step is previewed while hovering. LastStep is saved on every enter, so leaving
+            ' restores the step that was current then.
+            LastStep = VolStep
             If VolStep <> Val(.Text) Then
-                LastStep = VolStep
                 VolStep = Val(.Text)
                 ' Painted after the VolStep setter, because the setter resets every step button's
                 ' colour.
@@ -87,8 +87,8 @@ Public Class VolConsole
 
     Private Sub Button2_MouseEnter(sender As Object, e As EventArgs) Handles Button2.MouseEnter
         With Button2
+            LastStep = VolStep
             If VolStep <> Val(.Text) Then
-                LastStep = VolStep
                 VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -109,8 +109,8 @@ Public Class VolConsole
 
     Private Sub Button4_MouseEnter(sender As Object, e As EventArgs) Handles Button4.MouseEnter
         With Button4
+            LastStep = VolStep
             If VolStep <> Val(.Text) Then
-                LastStep = VolStep
                 VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -131,8 +131,8 @@ Public Class VolConsole
 
     Private Sub Button7_MouseEnter(sender As Object, e As EventArgs) Handles Button7.MouseEnter
         With Button7
+            LastStep = VolStep
             If VolStep <> Val(.Text) Then
-                LastStep = VolStep
                 VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -153,8 +153,8 @@ Public Class VolConsole
 
     Private Sub Button5_MouseEnter(sender As Object, e As EventArgs) Handles Button5.MouseEnter
         With Button5
+            LastStep = VolStep
             If VolStep <> Val(.Text) Then
-                LastStep = VolStep
                 VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -175,8 +175,8 @@ Public Class VolConsole
 
     Private Sub Button6_MouseEnter(sender As Object, e As EventArgs) Handles Button6.MouseEnter
         With Button6
+            LastStep = VolStep
             If VolStep <> Val(.Text) Then
-                LastStep = VolStep
                 VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
