@@ -55,6 +55,7 @@ Public Class ClsHistory
     End Property
     Public ReadOnly Property DatList() As List(Of String)
         Get
+            If MyHistory Is Nothing Then Return New List(Of String)
             Dim StrAry() As String = MyHistory.ToArray
             Array.Reverse(StrAry)
             Return StrAry.ToList
