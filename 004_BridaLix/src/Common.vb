@@ -415,7 +415,7 @@ Module Common
                 Dim Szr() As String = Split(Clm, "_")
                 Dim MyList As New List(Of String)
                 For Cnt2nd As Integer = 0 To UBound(Szr)
-                    Dim trg As String = Szr(Cnt2nd).Substring(0, 1)
+                    Dim trg As String = Split(Szr(Cnt2nd), "\")(0)
                     If trg = "G" Then
                         Dim TT As Integer = CInt(Val(Split(Szr(Cnt2nd), "\")(1)))          'Data section
 
@@ -432,7 +432,7 @@ Module Common
                                     If UBound(Szr) > Cnt2nd Then
                                         For TFCnt As Integer = Cnt2nd + 1 To UBound(Szr)
                                             Dim Wks() As String = Split(Szr(TFCnt), "\")
-                                            If Wks(0) = "G" Then If TgtModal(CInt(Val(Wks(1)))) = TF Then Exit For
+                                            If Wks(0) = "G" AndAlso CInt(Val(Wks(1))) <= UBound(TgtModal) Then If TgtModal(CInt(Val(Wks(1)))) = TF Then Exit For
                                         Next
                                     End If
                                     PreModal(TF) = TT
@@ -710,7 +710,8 @@ Module Common
         ' Blocks until the dialog closes and returns whatever it left in VarRet, which starts as
         ' Deff.
         FormInput.ShowDialog()
-        Return FormInput.VarRet
+        InputStr = FormInput.VarRet
+        FormInput.Dispose()
     End Function
 
 
@@ -731,6 +732,7 @@ Module Common
             .StartPosition = FormStartPosition.CenterScreen
         End With
         PopInfo.ShowDialog()
+        PopInfo.Dispose()
     End Sub
 
     '180506
