@@ -136,7 +136,7 @@ Partial Public Class EditForm
                 End If
             Next
             ' A layer with no feed or arc move counts as empty even when it had crossings.
-            If CMD.IndexOf("1") = -1 And CMD.IndexOf("2") = -1 And CMD.IndexOf("3") = -1 Then ChkStData = True
+            If CMD.IndexOf("1") = -1 And CMD.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then ChkStData = True
             ' Stop only when the layer is empty and its start has already passed the boundary.
             ' Otherwise empty layers short of the boundary are still kept.
             If ChkStData And NextX < thMax - ErrRng Then Exit Do
@@ -301,7 +301,7 @@ Partial Public Class EditForm
                     CMD.Add(EntCmd)
                 End If
             Next
-            If CMD.IndexOf("1") = -1 And CMD.IndexOf("2") = -1 And CMD.IndexOf("3") = -1 Then ChkStData = True
+            If CMD.IndexOf("1") = -1 And CMD.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then ChkStData = True
             If ChkStData And NextX > thMax + ErrRng Then Exit Do
             If GetAftXY(XY).Y <> Y Then
                 If GetAftXY(XY).X < thMax - ErrRng Then
