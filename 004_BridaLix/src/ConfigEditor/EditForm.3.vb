@@ -151,7 +151,7 @@ Partial Public Class EditForm
                                 ' recomputed H and V.
                                 newPathCode.Add(Join({ItemArr(0), "H" & ArcH, "V" & ArcV}, ","))
                             End If
-                            newPickPnt.Add(CrossPnt(1).ShiftPnt(0, EscMargin))
+                            newPickPnt.Add(CrossPnt(1).ShiftPnt(EscMargin, 0))
                             newPathCode.Add(IIf(Selector = "0", "0", "1"))
 
                         End If
@@ -164,7 +164,8 @@ Partial Public Class EditForm
 
                             Dim flg_leaveCurrentINO As Boolean = False
                             ' Same rule as above: a straight or R code is kept, and an H/V code is
-                            ' rewritten relative to CrossPnt(1).
+                            ' rewritten relative to the last crossing, or kept as is with none.
+                            Dim ArcStart As Point2D = If(CrossPnt.Count > 0, CrossPnt.Last, PickPnt(i - 1))
                             For j As Integer = 0 To UBound(ItemArr)
                                 Dim itm As String = ItemArr(j)
                                 If itm = "0" Or itm = "1" Then
@@ -177,10 +178,10 @@ Partial Public Class EditForm
                                         flg_leaveCurrentINO = True
                                         Exit For
                                     Case "H"
-                                        Dim ArcR As Double = PickPnt(i - 1).X - CrossPnt(1).X
+                                        Dim ArcR As Double = PickPnt(i - 1).X - ArcStart.X
                                         BlkArcH = Val(Opt_Category(1)) - ArcR
                                     Case "V"
-                                        Dim ArcR As Double = PickPnt(i - 1).Y - CrossPnt(1).Y
+                                        Dim ArcR As Double = PickPnt(i - 1).Y - ArcStart.Y
                                         BlkArcV = Val(Opt_Category(1)) - ArcR
                                 End Select
                             Next
