@@ -79,7 +79,9 @@ Partial Public Class FormDraw
             .ShowDialog(Me)
         End With
 
-        Return VolCon.ResultCstr
+        Dim D_Result As String = VolCon.ResultCstr
+        VolCon.Dispose()
+        Return D_Result
     End Function
 
     Private Function NumInputThrough(Title As String, Deff As String, Optional VarStep As Single = 1) As String
@@ -92,7 +94,9 @@ Partial Public Class FormDraw
             .VolStep = Val(VarStep)
             .ShowDialog(Me)
         End With
-        Return VolCon.ThroughReturn
+        Dim D_Result As String = VolCon.ThroughReturn
+        VolCon.Dispose()
+        Return D_Result
     End Function
 
     Private Sub FormDraw_Load(sender As Object, e As EventArgs) Handles MyBase.Load
