@@ -313,12 +313,12 @@ Partial Public Class FormPntList
                             ' the new part is appended.
                             For j = 0 To UBound(List.ToArray)
                                 If Split(List(j), "\")(0) = H Then
-                                    List(j) = Var
+                                    List(j) = element
                                     CheckFlg = False
                                     Exit For
                                 End If
                             Next
-                            If CheckFlg Then List.Add(Var)
+                            If CheckFlg Then List.Add(element)
                             ' Parts are stored space-separated with backslashes removed.
                             ExtPathCode(Index) = Replace(Join(List.ToArray, " "), "\", "")
                     End Select
