@@ -47,7 +47,7 @@ Public Class DimensionSet
     If LCase(Dat(5)) = "true" Then
       Order = True
     End If
-    If LCase(Dat(6)).Substring(0, 1) = "t" Then
+    If LCase(Dat(6)).StartsWith("t", StringComparison.Ordinal) Then
       Turn = True
     End If
     If UBound(Dat) >= 7 Then
