@@ -97,6 +97,7 @@ Partial Public Class EditForm
         ID = NcdIndex
         ' The past-end index is clamped to the last point, as no block lies beyond it.
         If NcdIndex = PickPnt.Count Then ID -= 1
+        If ID < 1 Then Exit Sub
         Dim Ang As Double
         Ang = DegClk(ToDegree(GetExAng(ID)))
         Dim Ang2 As Double = ToRadian(GrfAng(Val(NumInput("仰角", NumNC(Ang), 1))))
@@ -161,6 +162,7 @@ Partial Public Class EditForm
         ORD = NcdIndex
         ' Same past-end clamp as the vector extension.
         If NcdIndex = PickPnt.Count Then ORD -= 1
+        If ORD < 1 Then Exit Sub
         Dim PntRad As Double
         PntRad = GetExAng(ORD)
         PntRad = ToRadian(Val(NumInput("仰角確認", NumNC(ToDegree(PntRad)), 1)))
@@ -206,6 +208,7 @@ Partial Public Class EditForm
         End If
         ORD = NcdIndex
         If NcdIndex = PickPnt.Count Then ORD -= 1
+        If ORD < 1 Then Exit Sub
         Dim PntRad As Double
         PntRad = GetExAng(ORD)
         PntRad = ToRadian(Val(NumInput("仰角確認", NumNC(ToDegree(PntRad)), 1)))
@@ -266,6 +269,7 @@ Partial Public Class EditForm
             NP.ShowDialog()
             Dim ID As Integer
             ID = NP.RetIndex
+            NP.Dispose()
 
             ' Buttons are indexed 0 to 8 in PanelCaptArray order; adding 1 gives keypad digits 2
             ' down, 4 left, 6 right, 8 up. The center cross and any other result exit.
@@ -296,6 +300,7 @@ Partial Public Class EditForm
             NP.ShowDialog()
             Dim ID As Integer
             ID = NP.RetIndex
+            NP.Dispose()
 
             Select Case ID + 1
                 Case 2
@@ -402,7 +407,7 @@ Partial Public Class EditForm
 
         Dim ID As Integer = NcdIndex
         ' Index 0 is rejected because each split reads the previous point.
-        If ID = PickPnt.Count + 1 Or ID = 0 Then Exit Sub
+        If ID = PickPnt.Count Or ID = 0 Then Exit Sub
         Dim Da() As String
         Dim Dummy() As String = Split(PathCode(ID), vbTab)
         Da = Split(Dummy(PathCodeSelect(ID)), ",")
