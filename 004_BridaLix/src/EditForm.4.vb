@@ -23,7 +23,7 @@ Partial Public Class EditForm
                 WkEnt.Pos = New List(Of Point2D)
                 WkEnt.Pos.Add(PntStart)
                 WkEnt.Pos.Add(PntEnd)
-                If CDbl(MySplit(0)) = 0 Then WkEnt.L_Width = -1
+                If Val(MySplit(0)) = 0 Then WkEnt.L_Width = -1
             Case "2", "3"
                 '円弧を作成
                 Dim ArcR As Double
@@ -136,7 +136,6 @@ Partial Public Class EditForm
                 ' The sign of the radius change depends on whether PosStart meets the arc's end
                 ' point.
                 Dim ChkRv As Boolean = IsOnPoint(RtEnt.PosEnd, PosStart)
-                RtEnt.Radius += CDbl(IIf(ChkRv, VarOS, -VarOS))
                 RtEnt.Radius += CDbl(IIf(ChkRv, VarOS, -VarOS))
                 RtEnt.Pos(1) = RtEnt.PosStart
                 RtEnt.Pos(2) = RtEnt.PosEnd
