@@ -460,8 +460,8 @@ Partial Public Class EditForm
     End Function
 
     Private Function GetMinX(VarList As List(Of EntDraw)) As Double
-        ' Seeded from the first entity's first point, so the list must not be empty.
-        Dim ReVar As Double = VarList(0).Pos(0).X
+        ' Seeded from the first entity's extent, so the list must not be empty.
+        Dim ReVar As Double = VarList(0).MinX
 
         For Each EN1 In VarList
             If EN1.MinX < ReVar Then ReVar = EN1.MinX
@@ -469,7 +469,7 @@ Partial Public Class EditForm
         Return ReVar
     End Function
     Private Function GetMaxX(VarList As List(Of EntDraw)) As Double
-        Dim ReVar As Double = VarList(0).Pos(0).X
+        Dim ReVar As Double = VarList(0).MaxX
 
         For Each EN1 In VarList
             If EN1.MaxX > ReVar Then ReVar = EN1.MaxX
@@ -478,7 +478,7 @@ Partial Public Class EditForm
     End Function
 
     Private Function GetMinY(VarList As List(Of EntDraw)) As Double
-        Dim ReVar As Double = VarList(0).Pos(0).Y
+        Dim ReVar As Double = VarList(0).MinY
 
         For Each EN1 In VarList
             If EN1.MinY < ReVar Then ReVar = EN1.MinY
@@ -486,7 +486,7 @@ Partial Public Class EditForm
         Return ReVar
     End Function
     Private Function GetMaxY(VarList As List(Of EntDraw)) As Double
-        Dim ReVar As Double = VarList(0).Pos(0).Y
+        Dim ReVar As Double = VarList(0).MaxY
 
         For Each EN1 In VarList
             If EN1.MaxY > ReVar Then ReVar = EN1.MaxY
@@ -533,18 +533,18 @@ Partial Public Class EditForm
             End If
         Next
 
-        ' With one point or none, the list is returned as given.
-        If VarList.Count <= 1 Then
-            Return VarList
+        ' With one distinct point or none, the deduplicated list is returned.
+        If wList.Count <= 1 Then
+            Return wList
         End If
 
         Dim SearchRadius As Double = VarArc.Radius
 
 
-        For RC1 As Integer = 0 To VarList.Count - 1
-            For RC2 As Integer = 0 To VarList.Count - 1
+        For RC1 As Integer = 0 To wList.Count - 1
+            For RC2 As Integer = 0 To wList.Count - 1
                 If RC1 <> RC2 Then
-                    Dim W_Rng As Double = VarList(RC1).Distance(VarList(RC2))
+                    Dim W_Rng As Double = wList(RC1).Distance(wList(RC2))
                     If W_Rng < SearchRadius Then
                         SearchRadius = W_Rng
                     End If
