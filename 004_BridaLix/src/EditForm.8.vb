@@ -292,6 +292,7 @@ Partial Public Class EditForm
 
                 If FlgOver Then
                     Dim RepPathXY() As String = Split(RepPath, ",")
+                    Dim RefPt As Point2D = If(CrossPt.Count = 0, PickPnt(N - 1), CrossPt(CrossPt.Count - 1))
                     Dim FreePath As Boolean = False
                     For I = 0 To UBound(RepPathXY)
                         If RepPathXY(I) = "0" Or RepPathXY(I) = "1" Then
@@ -304,10 +305,10 @@ Partial Public Class EditForm
                                 FreePath = True
                                 Exit For
                             Case "H"
-                                Dim Dis As Double = PickPnt(N - 1).X - CrossPt(1).X
+                                Dim Dis As Double = PickPnt(N - 1).X - RefPt.X
                                 HTo = Val(RepPathES(1)) - Dis
                             Case "V"
-                                Dim Dis As Double = PickPnt(N - 1).Y - CrossPt(1).Y '座標は基本進捗ごとに比例するので進捗は関係ない
+                                Dim Dis As Double = PickPnt(N - 1).Y - RefPt.Y '座標は基本進捗ごとに比例するので進捗は関係ない
                                 VTo = Val(RepPathES(1)) - Dis
                         End Select
                     Next
@@ -480,6 +481,7 @@ Partial Public Class EditForm
                 BeforeFlg = CheckBorder(PickPnt(N).Y, Thre, False)
                 If BeforeFlg Then
                     Dim RepPathXY() As String = Split(RepPath, ",")
+                    Dim RefPt As Point2D = If(CrossPt.Count = 0, PickPnt(N - 1), CrossPt(CrossPt.Count - 1))
                     Dim FreePath As Boolean = False
                     For I = 0 To UBound(RepPathXY)
                         If RepPathXY(I) = "0" Or RepPathXY(I) = "1" Then
@@ -492,10 +494,10 @@ Partial Public Class EditForm
                                 FreePath = True
                                 Exit For
                             Case "H"
-                                Dim Dis As Double = PickPnt(N - 1).X - CrossPt(1).X
+                                Dim Dis As Double = PickPnt(N - 1).X - RefPt.X
                                 HTo = Val(RepPathES(1)) - Dis
                             Case "V"
-                                Dim Dis As Double = PickPnt(N - 1).Y - CrossPt(1).Y '座標は基本進捗ごとに比例するので進捗は関係ない
+                                Dim Dis As Double = PickPnt(N - 1).Y - RefPt.Y '座標は基本進捗ごとに比例するので進捗は関係ない
                                 VTo = Val(RepPathES(1)) - Dis
                         End Select
                     Next
