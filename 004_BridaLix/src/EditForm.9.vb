@@ -144,7 +144,7 @@ Partial Public Class EditForm
                     ' the last value set.
                     NewRouteStr.Add(Join({StrClm(0), "H" & HH, "V" & VV}, ","))
                 End If
-                NewRoute.Add(NewPnt(1).ShiftPnt(0, Ret))
+                NewRoute.Add(NewPnt(1).ShiftPnt(Ret, 0))
                 NewRouteStr.Add(IIf(Str = "0", "0", "1"))
             Else
                 '規定に該当せず
@@ -169,11 +169,11 @@ Partial Public Class EditForm
                             Pick = True
                             Exit For
                         Case Is = "H"
-                            Dim ShiftV As Double = ModuleOutPut.PickPnt(i - 1).X - NewPnt(1).X
+                            Dim ShiftV As Double = If(NewPnt.Count = 0, 0.0, ModuleOutPut.PickPnt(i - 1).X - NewPnt(NewPnt.Count - 1).X)
                             H = Val(ItmSep(1)) - ShiftV
                             Continue For
                         Case Is = "V"
-                            Dim ShiftV As Double = ModuleOutPut.PickPnt(i - 1).Y - NewPnt(1).Y
+                            Dim ShiftV As Double = If(NewPnt.Count = 0, 0.0, ModuleOutPut.PickPnt(i - 1).Y - NewPnt(NewPnt.Count - 1).Y)
                             V = Val(ItmSep(1)) - ShiftV
                             Continue For
                     End Select
@@ -347,7 +347,7 @@ SKIP:
                         NewRoute.Add(EntCrossList(1))
                         NewRouteStr.Add(Join({StrClm(0), "H" & HH, "V" & VV}, ","))
                     End If
-                    NewRoute.Add(EntCrossList(1).ShiftPnt(0, Ret))
+                    NewRoute.Add(EntCrossList(1).ShiftPnt(Ret, 0))
                     NewRouteStr.Add(IIf(Str = "0", "0", "1"))
                 Else
                     '規定に該当せず
@@ -370,11 +370,11 @@ SKIP:
                                 Pick = True
                                 Exit For
                             Case Is = "H"
-                                Dim ShiftV As Double = ModuleOutPut.PickPnt(i - 1).X - EntCrossList(1).X
+                                Dim ShiftV As Double = If(EntCrossList.Count = 0, 0.0, ModuleOutPut.PickPnt(i - 1).X - EntCrossList(EntCrossList.Count - 1).X)
                                 H = Val(ItmSep(1)) - ShiftV
                                 Continue For
                             Case Is = "V"
-                                Dim ShiftV As Double = ModuleOutPut.PickPnt(i - 1).Y - EntCrossList(1).Y
+                                Dim ShiftV As Double = If(EntCrossList.Count = 0, 0.0, ModuleOutPut.PickPnt(i - 1).Y - EntCrossList(EntCrossList.Count - 1).Y)
                                 V = Val(ItmSep(1)) - ShiftV
                                 Continue For
                         End Select
