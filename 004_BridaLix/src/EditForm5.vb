@@ -60,7 +60,7 @@ Partial Public Class EditForm
     End Sub
 
     Private Sub EditForm_Resize(sender As Object, e As EventArgs) Handles Me.Resize
-        ToolTips = New ToolTip
+        If ToolTips Is Nothing Then ToolTips = New ToolTip
         ' Zero delay makes a tip appear as soon as the pointer rests on a control.
         ToolTips.InitialDelay = 0
 
