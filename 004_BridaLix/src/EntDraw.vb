@@ -52,7 +52,7 @@ Public Structure EntDraw
             If PosEnd.X < Buf Then Buf = PosEnd.X
             If UCase(EntType) <> "ARC" Then Return Buf
             If StartAngle <= Math.PI And EndAngle >= Math.PI Then Return Pos(0).X - Radius
-            If StartAngle > EndAngle And EndAngle >= Math.PI Then Return Pos(0).X - Radius
+            If StartAngle > EndAngle And (EndAngle >= Math.PI Or StartAngle <= Math.PI) Then Return Pos(0).X - Radius
             Return Buf
         End Get
     End Property
@@ -70,7 +70,7 @@ Public Structure EntDraw
                     Ret.SetXY(PosStart.X, PosStart.Y)
                     If PosEnd.X < Ret.X Then Ret.SetXY(PosEnd.X, PosEnd.Y)
                 Case "ARC" '円弧は要注意
-                    If StartAngle <= Math.PI And EndAngle >= Math.PI Or StartAngle > EndAngle And EndAngle >= Math.PI Then
+                    If StartAngle <= Math.PI And EndAngle >= Math.PI Or StartAngle > EndAngle And (EndAngle >= Math.PI Or StartAngle <= Math.PI) Then
                         Ret.SetXY(Pos(0).X - Radius, Pos(0).Y)
                     Else
                         Ret.SetXY(PosStart.X, PosStart.Y)
@@ -90,7 +90,7 @@ Public Structure EntDraw
             If PosEnd.Y < Buf Then Buf = PosEnd.Y
             If UCase(EntType) <> "ARC" Then Return Buf
             If StartAngle <= Math.PI * 3 / 2 And EndAngle >= Math.PI * 3 / 2 Then Return Pos(0).Y - Radius
-            If StartAngle > EndAngle And EndAngle >= Math.PI * 3 / 2 Then Return Pos(0).Y - Radius
+            If StartAngle > EndAngle And (EndAngle >= Math.PI * 3 / 2 Or StartAngle <= Math.PI * 3 / 2) Then Return Pos(0).Y - Radius
             Return Buf
         End Get
     End Property
@@ -111,14 +111,15 @@ Public Structure EntDraw
     ReadOnly Property MidWay() As Point2D       '各中央
         Get
             Dim Ret As New Point2D
-            Select Case EntType
-                Case "Line"     'Tagは入れない
+            Select Case UCase(EntType)
+                Case "LINE"     'Tagは入れない
                     Ret.X = (PosStart.X + PosEnd.X) * 0.5
                     Ret.Y = (PosStart.Y + PosEnd.Y) * 0.5
-                Case "Arc"
+                Case "ARC"
                     ' The middle angle is the average of the two angles. For example, 0 and π/2
-                    ' give π/4.
+                    ' give π/4. An arc that wraps past 0 has its middle on the opposite side.
                     Dim ArcAng As Double = (StartAngle + EndAngle) * 0.5
+                    If StartAngle > EndAngle Then ArcAng += Math.PI
                     Ret.X = Pos(0).X + Math.Cos(ArcAng) * Radius
                     Ret.Y = Pos(0).Y + Math.Sin(ArcAng) * Radius
                 Case Else
@@ -159,7 +160,7 @@ Public Structure EntDraw
             If PosEnd.Y > Buf Then Buf = PosEnd.Y
             If UCase(EntType) <> "ARC" Then Return Buf
             If StartAngle <= Math.PI / 2 And EndAngle >= Math.PI / 2 Then Return Pos(0).Y + Radius
-            If StartAngle > EndAngle And EndAngle > Math.PI / 2 Then Return Pos(0).Y + Radius
+            If StartAngle > EndAngle And (EndAngle > Math.PI / 2 Or StartAngle <= Math.PI / 2) Then Return Pos(0).Y + Radius
             Return Buf
         End Get
     End Property
