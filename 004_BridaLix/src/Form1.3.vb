@@ -115,6 +115,7 @@ Partial Public Class Form1
         If PictLayer Is Nothing = False Then
             PictLayer = Nothing
         End If
+        PictEnt = Nothing
 
         If ModuleOutPut.PickPnt Is Nothing = False Then ModuleOutPut.PickPnt = Nothing
     End Sub
@@ -166,6 +167,7 @@ Partial Public Class Form1
             .FileName = GetFullPath("JwwAnalyze\jwa.bat", "\Files\"),
             .WindowStyle = ProcessWindowStyle.Hidden
             }
+        If System.IO.File.Exists(GetFullPath("JwwAnalyze\Temp.txt", "\Files\")) = True Then System.IO.File.Delete(GetFullPath("JwwAnalyze\Temp.txt", "\Files\"))
         Dim p1p As System.Diagnostics.Process = System.Diagnostics.Process.Start(MyPsi)
         ' Blocks the UI thread until the batch exits.
         p1p.WaitForExit()
@@ -525,7 +527,7 @@ Partial Public Class Form1
             Dim myProcess As New System.Diagnostics.Process()
             With myProcess.StartInfo
                 .FileName = VarFlNm(1) 'フルパス指定
-                .Arguments = VarDwgDst(0) & " DXF"
+                .Arguments = """" & VarDwgDst(0) & """ DXF"
                 .UseShellExecute = True
                 .WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden
             End With

@@ -70,6 +70,7 @@ Partial Public Class FormDraw
         End Get
     End Property
     Private Sub SetSnap(ByVal X As Integer, ByVal Y As Integer)
+        If PictEnt Is Nothing Then Exit Sub
         Dim NowPnt As Point2D = Nothing
         NowPnt.X = InvX(X)
         NowPnt.Y = InvY(Y)
@@ -137,7 +138,7 @@ Partial Public Class FormDraw
         If SnapConsole.Visible Then SnapConsole.Visible = False
     End Sub
     Public Sub DrawPict(Optional AreaXY As List(Of Point2D) = Nothing)
-        If Pict Is Nothing Then Exit Sub
+        If Pict Is Nothing OrElse PictEnt Is Nothing Then Exit Sub
         ' The range must be set before drawing, since every conversion reads MinEdge and MaxEdge.
         SetPictRange(AreaXY)
         Dim ReImg As New Bitmap(Pict.Width, Pict.Height)
