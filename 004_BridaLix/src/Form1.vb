@@ -371,7 +371,7 @@ Partial Public Class Form1
                             Next
                             If Dl = False Then
                                 MsgBox(TgrFile & " を削除してください")
-                                Me.Close()
+                                End
                             End If
                         End If
                         If IO.File.Exists(TargetPath) Then
@@ -413,7 +413,7 @@ Partial Public Class Form1
         ' Remaining arguments are either replacement data files or CAD files to open. The running
         ' executable's path is removed first so it is not treated as either.
         Dim LoadDarray As List(Of String) = Environment.GetCommandLineArgs.ToList
-        LoadDarray.Remove(Reflection.Assembly.GetExecutingAssembly.Location)
+        LoadDarray.RemoveAt(0)
         Dim DirLoad As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         DirLoad &= "\Files\"
         If LoadDarray.Count <> 0 Then
@@ -447,12 +447,14 @@ Partial Public Class Form1
                             If IO.File.Exists(OldPath) Then
                                 MsgBox("ファイル操作を失敗しました")
                                 Me.Close()
+                                Exit Sub
                             End If
                         End If
                         ' The old file is kept as the backup and the argument's file is copied
                         ' under the original name.
+                        Dim Src As String = If(String.Equals(Path.GetFullPath(St), Path.GetFullPath(width), StringComparison.OrdinalIgnoreCase), OldPath, St)
                         IO.File.Move(width, OldPath)
-                        IO.File.Copy(St, width)
+                        IO.File.Copy(Src, width)
                         MsgBox("ファイルを更新しました" & vbCrLf & St)
                         Me.Close()
                     Else
