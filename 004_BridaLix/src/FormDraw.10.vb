@@ -138,12 +138,14 @@ Partial Public Class FormDraw
         SetRouteData(RsltList, scode.ToList, Nothing)
     End Sub
     Private Sub 両サイドPickLineToolStripMenuItem_Click_1(sender As Object, e As EventArgs) Handles 両サイドPickLineToolStripMenuItem.Click
+        If PickPnt Is Nothing OrElse PickPnt.Count = 0 Then Exit Sub
         Dim SelectEntity As List(Of EntDraw) = GetEntFromPickPnt()
         'ピッチ計算
         Dim BPntA As Point2D = PickPnt(0).Clone
         Dim BPntB As Point2D = PickPnt(PickPnt.Count - 1).Clone
         Dim Lpch As Double = Val(EvaluateFormula(NumInput("Pitch", "0", 1)))
         Lpch = Math.Abs(Lpch)
+        If Lpch = 0 Then Exit Sub
         ' Dots are laid from both ends of the pick. Index n in ListB is read for every n in ListA,
         ' so ListB must hold at least as many points.
         Dim ListA As List(Of Point2D) = GetDotList(BPntA, SelectEntity, Lpch)
@@ -191,6 +193,7 @@ Partial Public Class FormDraw
         Dim BPntB As Point2D = PickPnt(PickPnt.Count - 1).Clone
         Dim Lpch As Double = Val(EvaluateFormula(NumInput("Pitch", "1", 1)))
         Lpch = Math.Abs(Lpch)
+        If Lpch = 0 Then Exit Sub
         Dim ListA As List(Of Point2D) = GetDotList(BPntA, SelectEntity, Lpch)
         Dim ListB As List(Of Point2D) = GetDotList(BPntB, SelectEntity, Lpch)
         Dim ResultList As New List(Of Point2D)
