@@ -134,7 +134,9 @@ Partial Public Class FormDraw
         g.DrawEllipse(l, zX, zY, WSize, WSize)
         l.Dispose()
         g.Dispose()
+        Dim OldImg As Image = Pict.Image
         Pict.Image = ReImg
+        If OldImg IsNot Nothing AndAlso OldImg IsNot Img Then OldImg.Dispose()
         If SnapConsole.Visible Then SnapConsole.Visible = False
     End Sub
     Public Sub DrawPict(Optional AreaXY As List(Of Point2D) = Nothing)
