@@ -60,7 +60,9 @@ Partial Public Class FormDraw
                 If Index = UBound(PickPnt.ToArray) Then
                     TgX = CInt(CnvX(PickPnt(Index).X) - (TgSize * 0.5))
                     TgY = CInt(CnvY(PickPnt(Index).Y) - (TgSize * 0.5))
-                    RefGrp.DrawEllipse(New Pen(Color.LightGreen), TgX, TgY, TgSize, TgSize)
+                    Using EndPen As New Pen(Color.LightGreen)
+                        RefGrp.DrawEllipse(EndPen, TgX, TgY, TgSize, TgSize)
+                    End Using
                     If TgrShowIndex Then RefGrp.DrawString("末尾", TextBox1.Font, New SolidBrush(Color.LightGreen), TgX + TgSize, TgY + TgSize)
                 End If
 
@@ -270,6 +272,7 @@ Partial Public Class FormDraw
                     If Index <> cIndex Then LinePen = CreatePenACI(Val(GetCnf("ExtColor", "211")))
 
                     RefGrp.DrawLine(LinePen, CnvX0, CnvY0, CnvX1, CnvY1)
+                    If Index <> cIndex Then LinePen.Dispose()
                 End If
 
             Next
