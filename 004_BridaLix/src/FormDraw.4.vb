@@ -366,15 +366,17 @@ Partial Public Class FormDraw
     Private Sub ActSearchID()
         If PickPnt Is Nothing OrElse PickPnt.Count = 0 Then Exit Sub
         Dim StrLst As New List(Of String)
+        Dim DistLst As New List(Of Double)
         For i As Integer = 0 To UBound(PickPnt.ToArray)
-            ' The fixed width of at least five integer digits lets a plain string sort order
-            ' entries by distance, so Lst(0) is the nearest point.
+            ' The entries are sorted by their numeric distance, so Lst(0) is the nearest
+            ' point.
             Dim Str As String = HangPnt.Distance(PickPnt(i)).ToString("00000.00000")
             StrLst.Add(Str & ControlChars.Tab & i)
+            DistLst.Add(HangPnt.Distance(PickPnt(i)))
         Next
 
         Dim Lst() As String = StrLst.ToArray
-        Array.Sort(Lst)
+        Array.Sort(DistLst.ToArray, Lst)
 
         NcdIndex = Val(Split(Lst(0), ControlChars.Tab)(1))
         PntList.IndexChange()
@@ -390,7 +392,8 @@ Partial Public Class FormDraw
             If Ext = ".exe" Or Ext = ".xad" Then
                 Dim Name As String = IO.Path.GetFileName(str)
                 RefFileNameClean(Name)
-                PicToole.Add(Name, str)
+                If PicToole.ContainsKey(Name) Then Name = str
+                If Not PicToole.ContainsKey(Name) Then PicToole.Add(Name, str)
             End If
         Next
 
@@ -432,6 +435,7 @@ Partial Public Class FormDraw
             p.Start()
             '終了を待つ
             p.WaitForExit()
+            p.Dispose()
 
             ' Once the tool exits, this polls up to about 5 s (101 × 50 ms) for the result
             ' file. For a ".xad" choice PCTool is still the picked file, so that file is read
@@ -500,7 +504,7 @@ Partial Public Class FormDraw
 
         Dim AryCrt() As EntDraw = Lst.ToArray : Lst = Nothing
 
-        Dim [Short] As Double = 99999
+        Dim [Short] As Double = Double.MaxValue
         Dim NearLst As New List(Of Integer)
         Dim ShortX As New Point2D
         Dim RLst As New List(Of Double)
