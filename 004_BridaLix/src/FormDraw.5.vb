@@ -13,7 +13,7 @@ Partial Public Class FormDraw
             If UCase(EntTmp.EntType) = "LWPOLYLINE" Then ListPlin.Add(EntTmp)
         Next
         If ListPlin.Count = 0 Then
-            MsgBox("ポリラインが見つかりませんでした (T_T)", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.YesNo, "見つかりません")
+            MsgBox("ポリラインが見つかりませんでした (T_T)", MsgBoxStyle.Information, "見つかりません")
             Exit Sub
         End If
         '
@@ -312,7 +312,8 @@ Partial Public Class FormDraw
         For Each tmpEnt As EntDraw In VarList
             If tmpEnt.MinX < LeftXY.X Then
                 LeftXY = tmpEnt.PosMinX
-            ElseIf tmpEnt.MaxX > RightXY.X Then
+            End If
+            If tmpEnt.MaxX > RightXY.X Then
                 RightXY = tmpEnt.PosMaxX
             End If
         Next
