@@ -9,7 +9,7 @@ Partial Public Class FormDraw
     Private Function CreateArc(ByVal PntStart As Point2D, ByVal PntEnd As Point2D, ByVal C_diffH As Double, ByVal C_DiffV As Double) As EntDraw
         Dim CirPnt As Point2D = PntStart.ShiftPnt(C_diffH, C_DiffV) '中心点
         CirPnt.Tag = "中心"
-        Return New EntDraw With {.EntType = "ARC", .Radius = CirPnt.Distance(PntStart), .EndAngle = GetAng(-C_diffH, -C_DiffV), .StartAngle = GetAng(PntStart.X - CirPnt.X, PntStart.Y - CirPnt.Y), .Pos = New List(Of Point2D) From {CirPnt, PntStart.Clone, PntEnd.Clone}}
+        Return New EntDraw With {.EntType = "ARC", .Radius = CirPnt.Distance(PntStart), .EndAngle = GetAng(-C_diffH, -C_DiffV), .StartAngle = GetAng(PntEnd.X - CirPnt.X, PntEnd.Y - CirPnt.Y), .Pos = New List(Of Point2D) From {CirPnt, PntStart.Clone, PntEnd.Clone}}
     End Function
 #End Region
 #Region "沢山文字列を動かす"
