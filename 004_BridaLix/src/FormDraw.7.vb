@@ -132,7 +132,7 @@ Partial Public Class FormDraw
                                     ListDot.Add(PosNow)
                                     Exit For
                                 End If
-                                EntNow = EntList_ProxEdge(0)
+                                EntNow = EntList_ProxEdge(0) : ListSearchEnt.Remove(EntNow)
                                 PosNow = GetProxEdge(EntNow, PosNow)
                             Loop
                         Case 1
@@ -221,6 +221,7 @@ Partial Public Class FormDraw
                         End Select
                         If MngEnt = 2 Then
                             ListBack.Add(IJK_ArcCCW(PickPnt(index - 1), PickPnt(index), BufH, BufV))
+                            Exit For
                         End If
                     Next
             End Select
@@ -445,6 +446,7 @@ Partial Public Class FormDraw
                 DSVUp = Abs(VarOffset)
             Case Else
         End Select
+        DlgSelect.Dispose()
         Dim StrTemp As String = XacConvert(PntTemp, CodeTemp, ListSTemp)
         StrTemp = OffSetLeftXac(StrTemp, VarOffset)
         Dim data As String() = Split(StrTemp, vbCrLf)
