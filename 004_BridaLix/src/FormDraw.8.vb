@@ -110,9 +110,9 @@ Partial Public Class FormDraw
                             Dim X1 As Double = Math.Cos(AngE) * VarOffSet
                             Dim Y1 As Double = Math.Sin(AngE) * VarOffSet
                             RefEntMove(EntN1C, X1, Y1)
-                            ' This is the same shortcut for a previous line, but its shifted end
-                            ' is compared with the unshifted current element.
-                            If ChkOnXY(EntN1C.PosEnd, EntN.PosStart) Or ChkOnXY(EntN1C.PosEnd, EntN.PosEnd) Then
+                            ' This is the same shortcut for a previous line: its shifted end is
+                            ' compared with the offset current element.
+                            If ChkOnXY(EntN1C.PosEnd, EntNC.PosStart) Or ChkOnXY(EntN1C.PosEnd, EntNC.PosEnd) Then
                                 O.Add(EntN1C.PosEnd.X & "a" & vbTab & EntN1C.PosEnd.Y & "a" & vbTab & PreE.ToString("0"))
                                 Continue For
                             End If
