@@ -222,6 +222,7 @@ Public Class FormMenu
         Dim TmpNow As DateTime = DateTime.Now
         Dim ts As TimeSpan = TmpNow - LastUpdateTime
         If ts.TotalMilliseconds < 4000 Then Exit Sub
+        LastUpdateTime = TmpNow
 
 
         If Not Export Is Nothing Then
@@ -1091,7 +1092,7 @@ Public Class FormMenu
                         OpenDlg.Title = "CADアプリケーションを指定してください"
                         If Not OpenDlg.ShowDialog = System.Windows.Forms.DialogResult.Cancel Then
                             JwwPath = OpenDlg.FileName
-                            If LCase(System.IO.Path.GetExtension(JwwPath)) = "lnk" Then
+                            If LCase(System.IO.Path.GetExtension(JwwPath)) = ".lnk" Then
                                 With CreateObject("WScript.Shell")
                                     JwwPath = .CreateShortcut(JwwPath).TargetPath
                                 End With
@@ -1116,7 +1117,7 @@ Public Class FormMenu
                             OpenDlg.Title = "CADアプリケーションを指定してください"
                             If Not OpenDlg.ShowDialog = System.Windows.Forms.DialogResult.Cancel Then
                                 JwwPath = OpenDlg.FileName
-                                If LCase(System.IO.Path.GetExtension(JwwPath)) = "lnk" Then
+                                If LCase(System.IO.Path.GetExtension(JwwPath)) = ".lnk" Then
                                     With CreateObject("WScript.Shell")
                                         JwwPath = .CreateShortcut(JwwPath).TargetPath
                                     End With
