@@ -104,13 +104,13 @@ Partial Public Class FormPntList
                 msg = "一回あたりの回転角度指定(反時計回り)"
             End If
             Dim angle As Double = Val(NumInput(msg, "0", 1.0F))
-            ' A zero angle or zero count ends the command without changes.
+            ' A zero angle or a count below one ends the command without changes.
             If angle <> 0 Then
                 If ccw Then
                     angle *= -1
                 End If
                 Dim count As Integer = CInt(Val(NumInput("複写回数を指定してください", "1", 1.0F)))
-                If count <> 0 Then
+                If count > 0 Then
                     Dim keyH As String = Common.Geom.KeyAbsArray()(0)
                     Dim keyV As String = Common.Geom.KeyAbsArray()(1)
                     Dim centerH As Double = Val(NumInput(keyH & "軸中心", "0", 1.0F))
