@@ -181,20 +181,20 @@ Partial Public Class FormPntList
         ModuleOutPut.SetOld()
         If m = ModuleOutPut.PickPnt.Count - 1 Then
             ModuleOutPut.PickPnt.Insert(0, ModuleOutPut.PickPnt(m))
-            ModuleOutPut.PickPnt.RemoveAt(m)
+            ModuleOutPut.PickPnt.RemoveAt(m + 1)
             ModuleOutPut.IncH.Insert(0, ModuleOutPut.IncH(m))
-            ModuleOutPut.IncH.RemoveAt(m)
+            ModuleOutPut.IncH.RemoveAt(m + 1)
             ModuleOutPut.IncV.Insert(0, ModuleOutPut.IncV(m))
-            ModuleOutPut.IncV.RemoveAt(m)
+            ModuleOutPut.IncV.RemoveAt(m + 1)
             ModuleOutPut.PathCode.Insert(0, ModuleOutPut.PathCode(m))
-            ModuleOutPut.PathCode.RemoveAt(m)
+            ModuleOutPut.PathCode.RemoveAt(m + 1)
             ModuleOutPut.PathCodeSelect.Insert(0, ModuleOutPut.PathCodeSelect(m))
-            ModuleOutPut.PathCodeSelect.RemoveAt(m)
+            ModuleOutPut.PathCodeSelect.RemoveAt(m + 1)
             ModuleOutPut.SetPathCode(m)
             ModuleOutPut.SetPathCode(0)
             If m >= 1 Then ModuleOutPut.SetPathCode(1)
             ModuleOutPut.ExtPathCode.Insert(0, ModuleOutPut.ExtPathCode(m))
-            ModuleOutPut.ExtPathCode.RemoveAt(m)
+            ModuleOutPut.ExtPathCode.RemoveAt(m + 1)
             ModuleOutPut.RefreshOutPut()
             NcdIndex = 0
         Else
@@ -398,11 +398,11 @@ Partial Public Class FormPntList
                     For k As Integer = 0 To UBound(Com)
                         Dim Tmp As String() = Split(SeparateClm(Com(k)), "\")
                         If Tmp(0) = "H" Then
-                            Dim Tmp1 As Double = Val(Tmp(1)) + ModuleOutPut.PickPnt(ii).X
-                            Tmp(1) = Tmp1 - ModuleOutPut.PickPnt(ii + 1).X
+                            Dim Tmp1 As Double = Val(Tmp(1)) + ModuleOutPut.PickPnt(Crt - 1).X
+                            Tmp(1) = Tmp1 - ModuleOutPut.PickPnt(Crt).X
                         ElseIf Tmp(0) = "V" Then
-                            Dim Tmp1 As Double = Val(Tmp(1)) + ModuleOutPut.PickPnt(ii).Y
-                            Tmp(1) = Tmp1 - ModuleOutPut.PickPnt(ii + 1).Y
+                            Dim Tmp1 As Double = Val(Tmp(1)) + ModuleOutPut.PickPnt(Crt - 1).Y
+                            Tmp(1) = Tmp1 - ModuleOutPut.PickPnt(Crt).Y
                         End If
                         Com(k) = Join(Tmp, "")
                     Next
