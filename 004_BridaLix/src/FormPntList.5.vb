@@ -58,8 +58,18 @@ Partial Public Class FormPntList
                     GeomSet.Add(CStr(PntB.PosEnd.X) & "a" & vbTab & CStr(PntB.PosEnd.Y) & "a" & vbTab & "0")
                 End If
             Else
-                ' The first point is always written with path code 0.
-                GeomSet.Add(GetGeomXac(CrossPnt.Item(0).X, CrossPnt.Item(0).Y) & "0")
+                ' The first point is always written with path code 0. Of several crossings, the
+                ' one nearest the original vertex is kept, the same choice made at the tail.
+                Dim MinusPnt As Point2D = GetXacXY(XacStr(0))
+                Dim GetPnt As Point2D = CrossPnt.Item(0)
+                Dim AbDist As Double = GetPnt.Distance(MinusPnt)
+                For Each CtPnt As Point2D In CrossPnt
+                    Dim TmpVal As Double = CtPnt.Distance(MinusPnt)
+                    If TmpVal > AbDist Then Continue For
+                    AbDist = TmpVal
+                    GetPnt = CtPnt
+                Next
+                GeomSet.Add(GetGeomXac(GetPnt.X, GetPnt.Y) & "0")
             End If
         Else
             Dim PntB As EntDraw = GetEntOffSet(EntSET.Item(0), VarOffset, PickPnt.Item(0))
