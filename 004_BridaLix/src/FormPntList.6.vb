@@ -301,7 +301,7 @@ Partial Public Class FormPntList
                 Ret.Pos = New List(Of Point2D)
                 Ret.Pos.Add(PntStart)
                 Ret.Pos.Add(PntEnd)
-                If Ary(0) = 0 Then Ret.L_Width = -1
+                If Ary(0) = "0" Then Ret.L_Width = -1
             Case "2", "3"
                 If UBound(Ary) <= 1 Then
                     ' With only a radius, the centre lies on the chord's perpendicular bisector.
