@@ -14,6 +14,8 @@ Partial Public Class FormPntList
         Dim n_ As Integer = GetIndex()
         ' Index 0 has no previous point to read at n_ - 1.
         If n_ = 0 Then Exit Sub
+        ' The last index has no next point to read at n_ + 1.
+        If n_ >= PickPnt.Count - 1 Then Exit Sub
         ' Only points whose selected code option starts with 0 or 1 take a junction.
         ' PathCodeSelect picks one of the tab-separated options.
         Select Case CInt(Val(Split(Split(PathCode(n_), vbTab)(PathCodeSelect(n_)), ",")(0)))
@@ -77,6 +79,7 @@ Partial Public Class FormPntList
         If PickPnt Is Nothing OrElse PickPnt.Count <= 1 Then Exit Sub
         Dim n_ As Integer = GetIndex()
         If n_ = 0 Then Exit Sub
+        If n_ >= PickPnt.Count - 1 Then Exit Sub
         Select Case CInt(Val(Split(Split(PathCode(n_), vbTab)(PathCodeSelect(n_)), ",")(0)))
             Case 0, 1
             Case Else
@@ -222,6 +225,7 @@ Partial Public Class FormPntList
             ' The UI thread blocks until the tool exits. The tool returns its result through the
             ' clipboard.
             p.WaitForExit()
+            p.Dispose()
 
             Dim tgt As String = Clipboard.GetText
             ' An empty or unchanged clipboard leaves the path as it is.
@@ -239,6 +243,7 @@ Partial Public Class FormPntList
                 For Each myv In strArray
                     If Not Trim(myv) = "" Then
                         Dim tmpArr() As String = Split(myv, vbTab)
+                        If UBound(tmpArr) < 2 Then Continue For
                         Dim X_ As Double = Val(tmpArr(0))
                         Dim Y_ As Double = Val(tmpArr(1))
                         NewPickPnt.Add(CreatePosXY(X_, Y_))
@@ -254,15 +259,18 @@ Partial Public Class FormPntList
                         End If
                     End If
                 Next
-                ' SetOld runs while the old lists are still in place.
-                SetOld()
-                PickPnt = NewPickPnt
-                IncH = NewIncH
-                IncV = NewIncV
-                PathCode = NewPathCode
-                PathCodeSelect = NewPathCodeSelect
-                ExtPathCode = NewExtPathCode
-                RefreshOutPut()
+                ' Text with no point line leaves the path as it is. SetOld runs while the old lists are
+                ' still in place.
+                If NewPickPnt.Count > 0 Then
+                    SetOld()
+                    PickPnt = NewPickPnt
+                    IncH = NewIncH
+                    IncV = NewIncV
+                    PathCode = NewPathCode
+                    PathCodeSelect = NewPathCodeSelect
+                    ExtPathCode = NewExtPathCode
+                    RefreshOutPut()
+                End If
             End If
 
             If Not data Is Nothing Then Clipboard.SetDataObject(data)
