@@ -182,7 +182,7 @@ Partial Public Class FormPntList
                                             tY = sX - fEdit.Height
                                             Me.Height = sX - Me.Top - fEdit.Height
                                         End If
-                                        If fEdit.Top + fEdit.Height > sX Then fEdit.Top = sX - fEdit.Height
+                                        If tY + fEdit.Height > sX Then tY = sX - fEdit.Height
                                         fEdit.Top = tY
                                         fEdit.Left = tX
                                         fEdit.Show(Me)
@@ -235,6 +235,8 @@ Partial Public Class FormPntList
                     End If
 
                 End If
+            Else
+                ResumeRedraw(CType(RichTextBox1, Control))
             End If
 
         End With
