@@ -43,9 +43,10 @@ Partial Public Class FormSelect
             Me.ListBox1.Width += dx
         End If
         Me.Height = ListBox1.Height + 45
-        ' Centres the form on the cursor. Only the top edge is clamped to the screen.
+        ' Centres the form on the cursor, then keeps it between the bottom and the top of the work area.
         Me.Left -= Me.Width * 0.5
         Me.Top -= Me.Height * 0.5
+        If Me.Top + Me.Height > Screen.PrimaryScreen.WorkingArea.Height Then Me.Top = Screen.PrimaryScreen.WorkingArea.Height - Me.Height
         If Me.Top < 0 Then Me.Top = 0
         Me.ShowDialog()
         If Me.ListBox1.SelectedIndex = -1 Then Return -1
@@ -240,6 +241,7 @@ Partial Public Class FormSelect
 
     Private Sub FormSelect_MouseLeave(sender As Object, e As EventArgs) Handles Me.MouseLeave
         If TgrDontClose Then Exit Sub
+        If Me.Bounds.Contains(Cursor.Position) Then Exit Sub
         If TgrMouseEnter = True Then
             ' Outside moment mode, leaving selects the last item, which is the cancel entry in the
             ' ReturnIndex functions.
