@@ -27,9 +27,9 @@ Public Class VolConsole
         With Button3
             ' Hovering a preset previews its step; the current step is kept in LastStep so
             ' MouseLeave can put it back.
+            LastStep = Me.VolStep
             If Me.VolStep <> Val(.Text) Then
                 'ボタンにマウスカーソルがあると値を変更
-                LastStep = Me.VolStep
                 Me.VolStep = Val(.Text)
                 ' Set after the VolStep setter so the hover colour replaces its yellow.
                 .BackColor = Color.GreenYellow
@@ -56,8 +56,8 @@ Public Class VolConsole
     Private Sub Button2_MouseEnter(sender As Object, e As EventArgs) Handles Button2.MouseEnter
         'ボタンにマウスカーソルがあると値を変更
         With Button2
+            LastStep = Me.VolStep
             If Me.VolStep <> Val(.Text) Then
-                LastStep = Me.VolStep
                 Me.VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -83,8 +83,8 @@ Public Class VolConsole
     Private Sub Button4_MouseEnter(sender As Object, e As EventArgs) Handles Button4.MouseEnter
         'ボタンにマウスカーソルがあると値を変更
         With Button4
+            LastStep = Me.VolStep
             If Me.VolStep <> Val(.Text) Then
-                LastStep = Me.VolStep
                 Me.VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -110,8 +110,8 @@ Public Class VolConsole
     Private Sub Button7_MouseEnter(sender As Object, e As EventArgs) Handles Button7.MouseEnter
         'ボタンにマウスカーソルがあると値を変更
         With Button7
+            LastStep = Me.VolStep
             If Me.VolStep <> Val(.Text) Then
-                LastStep = Me.VolStep
                 Me.VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -136,9 +136,9 @@ Public Class VolConsole
     End Sub
     Private Sub Button5_MouseEnter(sender As Object, e As EventArgs) Handles Button5.MouseEnter
         With Button5
+            LastStep = Me.VolStep
             If Me.VolStep <> Val(.Text) Then
                 'ボタンにマウスカーソルがあると値を変更
-                LastStep = Me.VolStep
                 Me.VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -164,9 +164,9 @@ Public Class VolConsole
     End Sub
     Private Sub Button6_MouseEnter(sender As Object, e As EventArgs) Handles Button6.MouseEnter
         With Button6
+            LastStep = Me.VolStep
             If Me.VolStep <> Val(.Text) Then
                 'ボタンにマウスカーソルがあると値を変更
-                LastStep = Me.VolStep
                 Me.VolStep = Val(.Text)
                 .BackColor = Color.GreenYellow
             End If
@@ -340,7 +340,7 @@ Public Class VolConsole
                         Nu = Nu & ch
                     End If
                 Case "-"c, ChrW(65293)
-                    If Nu.Contains("-") Then
+                    If Nu <> "" Then
                         Ri = VarText.Substring(Len(Lef) + Len(Nu))
                         Exit For
                     Else
@@ -359,9 +359,9 @@ Public Class VolConsole
         ' Math.Sign makes each wheel event move exactly one step, whatever the size of Delta.
         Dim VolTmp As Double = Val(TextBox2.Text) * Math.Sign(e.Delta)
         Dim VolReg As Double = Val(Nu) + VolTmp
-        ' When Nu is a bare minus, a non-negative result gets a "+" so an operator remains; "3-"
-        ' stepped up by 5 becomes "3+5".
-        If Nu = "-" AndAlso VolReg >= 0 Then
+        ' When Nu is a bare minus, or a minus that follows an operand, a non-negative result gets a
+        ' "+" so an operator remains; "3-" stepped up by 5 becomes "3+5".
+        If VolReg >= 0 AndAlso (Nu = "-" OrElse (Nu.StartsWith("-") AndAlso Strings.Right(Lef, 1) Like "[0-9.)）]")) Then
             Nu = "+" & CStr(VolReg)
         Else
             Nu = CStr(VolReg)
@@ -512,7 +512,7 @@ Public Class VolConsole
         End Get
         Set(value As Double)
             ' Truncates toward zero at two decimals: 0.015 becomes 0.01 and 12.349 becomes 12.34.
-            value = Math.Truncate(value * 100) / 100
+            value = CDbl(Math.Truncate(CDec(value) * 100) / 100)
             ' A value that truncates to 0, such as 0.004, is ignored and the current step stays.
             If value = 0 Then Exit Property
             Dim Butons() As Button = {Button3, Button2, Button4, Button7, Button5, Button6}
@@ -525,7 +525,7 @@ Public Class VolConsole
                     Butons(idx).BackColor = Me.BackColor
                 End If
             Next
-            TextBox2.Text = CStr(value)
+            If Val(TextBox2.Text) <> value Then TextBox2.Text = CStr(value)
         End Set
     End Property
 End Class
