@@ -286,7 +286,9 @@ Public Class Form1
         VoB.TextBox1.Text = VarStd
         VoB.VolStep = Val(VarStep)
         VoB.ShowDialog(Me)
-        Return VDo.ResultCstr
+        Dim D_Result As String = VDo.ResultCstr
+        VDo.Dispose()
+        Return D_Result
     End Function
 
     ''' <summary>

@@ -385,7 +385,9 @@ Partial Public Class EditForm
             .VolStep = Val(VarStep)
             .ShowDialog(Me)
         End With
-        Return f.ResultCstr
+        Dim D_Result As String = f.ResultCstr
+        f.Dispose()
+        Return D_Result
     End Function
 
     ''' <summary>
@@ -400,7 +402,9 @@ Partial Public Class EditForm
 
         f.VolStep = Val(VarStep)
         f.ShowDialog(Me)
-        Return f.ThroughReturn
+        Dim D_Result As String = f.ThroughReturn
+        f.Dispose()
+        Return D_Result
     End Function
 
     Private Sub 削除ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 削除ToolStripMenuItem.Click

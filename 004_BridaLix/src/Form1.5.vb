@@ -321,7 +321,9 @@ Partial Public Class Form1
             .VolStep = Val(VarStep)
             .ShowDialog(Me)
         End With
-        Return Vc.ResultCstr
+        Dim D_Result As String = Vc.ResultCstr
+        Vc.Dispose()
+        Return D_Result
     End Function
     ''' <summary>
     ''' Returns True for a point on the shape within ErrRng. Entity types other than LINE, ARC and

@@ -1017,7 +1017,9 @@ Public Class FormMenu
             .VolStep = Val(VarStep)
             .ShowDialog(Me)
         End With
-        Return NumVal.ResultCstr
+        Dim D_Result As String = NumVal.ResultCstr
+        NumVal.Dispose()
+        Return D_Result
     End Function
 
     Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click

@@ -391,6 +391,7 @@ Partial Public Class FormPntList
             Case 6, 7, 8
                 DiffY = Math.Abs(OffSetVal)
         End Select
+        CH.Dispose()
         ' SetOld runs before the points change, so it sees the unshifted positions.
         Call ModuleOutPut.SetOld()
         For N As Integer = 0 To ModuleOutPut.PickPnt.Count - 1

@@ -86,7 +86,9 @@ Partial Public Class FormPntList
             .VolStep = Val(VarStep)
             .ShowDialog(Me)
         End With
-        Return Vc.ResultCstr
+        Dim D_Result As String = Vc.ResultCstr
+        Vc.Dispose()
+        Return D_Result
     End Function
 
     ''' <summary>

@@ -628,7 +628,9 @@ Public Class FormRepEdit
             .VolStep = Val(VarStep)
             .ShowDialog(Me)
         End With
-        Return FC.ResultCstr
+        Dim D_Result As String = FC.ResultCstr
+        FC.Dispose()
+        Return D_Result
 
     End Function
 
