@@ -247,10 +247,10 @@ Partial Public Class EditForm
                     m_PntCode.Add(pcstr)
                 End If
             Next
-            ' The Integer arguments are converted to strings, so only entries exactly "1", "2" or
-            ' "3" count. A slice holding none of them is treated as having no cut, even if the
-            ' line was crossed.
-            If m_PntCode.IndexOf(1) = -1 And m_PntCode.IndexOf(2) = -1 And m_PntCode.IndexOf(3) = -1 Then b_End = True
+            ' The Integer argument is converted to a string, so a feed counts when exactly "1"; an
+            ' arc counts by its leading 2 or 3. A slice holding none of them is treated as having
+            ' no cut, even if the line was crossed.
+            If m_PntCode.IndexOf(1) = -1 And m_PntCode.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then b_End = True
             'No Need To Clean Up
             If b_End And d_W_Y < d_LmtY - ErrRng Then
                 Exit For
@@ -407,7 +407,7 @@ Partial Public Class EditForm
                     m_PntCode.Add(pcstr)
                 End If
             Next
-            If m_PntCode.IndexOf(1) = -1 And m_PntCode.IndexOf(2) = -1 And m_PntCode.IndexOf(3) = -1 Then b_End = True
+            If m_PntCode.IndexOf(1) = -1 And m_PntCode.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then b_End = True
             'No Need To Clean Up
             If b_End And d_W_Y > d_LmtY + ErrRng Then
                 Exit For

@@ -179,9 +179,9 @@ Partial Public Class FormDraw
 
             Next
 
-            ' A section with no flag exactly "1", "2" or "3" is treated as having no crossings,
-            ' whatever the crossing test found.
-            If SlideFlgArray.IndexOf(1) = -1 And SlideFlgArray.IndexOf(2) = -1 And SlideFlgArray.IndexOf(3) = -1 Then FIT = True
+            ' A section with no feed "1" and no arc code starting with 2 or 3 is treated as having
+            ' no crossings, whatever the crossing test found.
+            If SlideFlgArray.IndexOf(1) = -1 And SlideFlgArray.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then FIT = True
 
             ' Stop once a section touches nothing and its start already lies past the boundary,
             ' because the contour has fully left the work. That section is not added.
@@ -617,7 +617,7 @@ Partial Public Class FormDraw
 
             Next
 
-            If SlideFlgArray.IndexOf(1) = -1 And SlideFlgArray.IndexOf(2) = -1 And SlideFlgArray.IndexOf(3) = -1 Then FIT = True
+            If SlideFlgArray.IndexOf(1) = -1 And SlideFlgArray.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then FIT = True
 
             ' Stop once a section touches nothing and its start lies right of the boundary.
             If FIT = True And BaseStartPntX > ArrWrkLenX + ErrRng Then

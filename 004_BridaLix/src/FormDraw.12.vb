@@ -335,9 +335,9 @@ Partial Public Class FormDraw
                 End If
             Next
 
-            ' A pass with no flag exactly equal to "1", "2" or "3" counts as empty even if
+            ' A pass with no feed "1" and no arc code starting with 2 or 3 counts as empty even if
             ' crossings were found, so a pass of rapids alone can end the scan below.
-            If TgtVw.IndexOf("1") = -1 And TgtVw.IndexOf("2") = -1 And TgtVw.IndexOf("3") = -1 Then NoEntAtY = True
+            If TgtVw.IndexOf("1") = -1 And TgtVw.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then NoEntAtY = True
 
             If NoEntAtY And RefVal < y1 - Common.ErrRng Then Exit For '' 処理開始点の後方にエンティティ無し=スキャン完了
 

@@ -122,9 +122,8 @@ Partial Public Class FormDraw
                 End If
             Next
 
-            ' IndexOf matches whole strings, so arc codes such as "2,R5" never equal "2". Only a
-            ' "1" keeps the pass from counting as crossing-free.
-            If LpDwnStr1.IndexOf("1") = -1 And LpDwnStr1.IndexOf("2") = -1 And LpDwnStr1.IndexOf("3") = -1 Then CountZeroFlg = True
+            ' A feed "1" or an arc code such as "2,R5" keeps the pass from counting as crossing-free.
+            If LpDwnStr1.IndexOf("1") = -1 And LpDwnStr1.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then CountZeroFlg = True
             ' Passes still below the boundary continue even without crossings. Stopping needs both
             ' no crossings and a start above Slc + ErrRng.
             If CountZeroFlg And Yy > Slc + ErrRng Then Exit For '交点ゼロで且つしきい値を超えたら抜ける
