@@ -346,8 +346,8 @@ Partial Public Class FormDraw
     End Function
     '
     Private Function GetMinX(ByVal VarList As List(Of EntDraw)) As Double
-        ' Same precondition as GetAreaXY: the first entity needs at least one point.
-        Dim MinX As Double = VarList(0).Pos(0).X
+        ' Same precondition as GetAreaXY: the list must not be empty.
+        Dim MinX As Double = VarList(0).MinX
         For Each tmpEnt As EntDraw In VarList
             If tmpEnt.MinX < MinX Then
                 MinX = tmpEnt.MinX
@@ -357,7 +357,7 @@ Partial Public Class FormDraw
     End Function
     '
     Private Function GetMaxX(ByVal VarList As List(Of EntDraw)) As Double
-        Dim MaxX As Double = VarList(0).Pos(0).X
+        Dim MaxX As Double = VarList(0).MaxX
         For Each tmpEnt As EntDraw In VarList
             If tmpEnt.MaxX > MaxX Then
                 MaxX = tmpEnt.MaxX
@@ -367,7 +367,7 @@ Partial Public Class FormDraw
     End Function
     '
     Private Function GetMinY(ByVal VarList As List(Of EntDraw)) As Double
-        Dim MinY As Double = VarList(0).Pos(0).Y
+        Dim MinY As Double = VarList(0).MinY
         For Each tmpEnt As EntDraw In VarList
             If tmpEnt.MinY < MinY Then
                 MinY = tmpEnt.MinY
@@ -377,7 +377,7 @@ Partial Public Class FormDraw
     End Function
     '
     Private Function GetMaxY(ByVal VarList As List(Of EntDraw)) As Double
-        Dim MaxY As Double = VarList(0).Pos(0).Y
+        Dim MaxY As Double = VarList(0).MaxY
         For Each tmpEnt As EntDraw In VarList
             If tmpEnt.MaxY > MaxY Then
                 MaxY = tmpEnt.MaxY

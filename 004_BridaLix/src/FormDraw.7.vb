@@ -353,13 +353,13 @@ Partial Public Class FormDraw
         For Each DotAct In VarList
             If ChkExistListXY(DotAct, ListNoOver) = False Then ListNoOver.Add(DotAct)
         Next
-        ' With zero or one point there is nothing to order, and VarList comes back as given.
-        If VarList.Count <= 1 Then Return VarList
+        ' With zero or one distinct point there is nothing to order, and ListNoOver comes back.
+        If ListNoOver.Count <= 1 Then Return ListNoOver
         Dim PitchActual As Double = VarArc.Radius
-        For countA = 0 To VarList.Count - 1
-            For countB = 0 To VarList.Count - 1
+        For countA = 0 To ListNoOver.Count - 1
+            For countB = 0 To ListNoOver.Count - 1
                 If countA = countB Then Continue For
-                Dim DistActual As Double = VarList(countA).Distance(VarList(countB))
+                Dim DistActual As Double = ListNoOver(countA).Distance(ListNoOver(countB))
                 If DistActual < PitchActual Then PitchActual = DistActual
             Next
         Next
