@@ -177,6 +177,7 @@ Partial Public Class Form1
         XadAc.StartInfo.Arguments = "0,0"
         XadAc.Start()
         XadAc.WaitForExit()
+        XadAc.Dispose()
         ' About 5 s of polling for the file after the tool exits.
         For CCount As Integer = 0 To 100
             If File.Exists(AddPath) Then

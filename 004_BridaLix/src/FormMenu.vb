@@ -1238,6 +1238,7 @@ Public Class FormMenu
                     Next
                     XadAc.Start()
                     XadAc.WaitForExit()
+                    XadAc.Dispose()
 
                     Dim TgrXac As Boolean = False
                     For CCount As Integer = 0 To 100
