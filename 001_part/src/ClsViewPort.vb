@@ -191,10 +191,14 @@ Public Class ClsViewPort
         GRP.DrawEllipse(WPen, X_ - R_Ox2, Y_ - R_Ox2, R_, R_)
         WPen.Dispose()
         GRP.Dispose()
+        Dim Old As Image = Pict.Image
         Pict.Image = CType(WrkBtm, Image)
+        If Old IsNot Nothing Then Old.Dispose()
     End Sub
     Public Sub RestoreImg()
+        Dim Old As Image = Pict.Image
         Pict.Image = CType(MasterImg.Clone, Bitmap)
+        If Old IsNot Nothing Then Old.Dispose()
     End Sub
     ''' <summary>
     ''' Replaces the picture with a black bitmap. The border is inset 1 px, and SideLength - 3 keeps
