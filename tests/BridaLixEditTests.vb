@@ -76,6 +76,9 @@ Public Class BridaLixEditTests
         Run(e.ToolStripMenuItem6, "90", "2", "0", "0", "OK")      '回転複写 〇⇒, two copies
         Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 0,0 0,-40 20,-40 20,0 0,0 -40,0 -40,-20 0,-20"))
         e = PickU()
+        Run(e.ToolStripMenuItem7, "90", "-1")                     '⇒〇 with no copies leaves the path
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20"))
+        e = PickU()
         Run(e.相対旋回複写ToolStripMenuItem1, "0", "0", "90", "0") '90 about X0 Y0, then 0 ends
         Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 0,0 0,-40 20,-40 20,0"))
         e = PickU()
@@ -98,6 +101,11 @@ Public Class BridaLixEditTests
         e = PickU()
         Run(e.現パスから右にオフセット複写ToolStripMenuItem, "5", "1", "No")   'one copy after the path
         Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 0,-5 40,-5 45,0 45,20 40,25 0,25"))
+        e = PickU()
+        Run(e.ToolStripMenuItem1, "5")                            'a fillet R5: its copy 5 outside is R10
+        Run(e.現パスから右にオフセット複写ToolStripMenuItem, "5", "1", "No")
+        Assert.That(Pts, [Is].EqualTo("0,0 35,0 40,5 40,20 0,20 0,-5 35,-5 45,5 45,20 40,25 0,25"))
+        Assert.That(Split(PathCode(7), vbTab)(PathCodeSelect(7)), [Is].EqualTo("3,R10"))
         e = PickU()
         Run(e.現パスに右オフセット複写ToolStripMenuItem, "5", "1", "No")       'one copy before it, right side too
         Assert.That(Pts, [Is].EqualTo("0,-5 40,-5 45,0 45,20 40,25 0,25 0,0 40,0 40,20 0,20"))
@@ -123,6 +131,9 @@ Public Class BridaLixEditTests
         Run(e.ToolStripMenuItem3)                                 'block down (PageDown)
         Assert.That(Pts, [Is].EqualTo("0,0 40,20 40,0 0,20"))
         Assert.That(NcdIndex, [Is].EqualTo(2))
+        e = PickU(3)
+        Run(e.ToolStripMenuItem3)                                 'the last block goes to the front
+        Assert.That(Pts, [Is].EqualTo("0,20 0,0 40,0 40,20"))
     End Sub
 
     <Test>
@@ -212,6 +223,13 @@ Public Class BridaLixEditTests
         e = PickU()
         Act(e, "B_Left", "20", "0.5")
         Assert.That(Pts, [Is].EqualTo("0,0 20,0 20.5,0 20.5,20 20,20 0,20"))
+        ' A CW arc from X40 Y20 round X20 Y20 down to Y0 and back up to X0 Y20, wholly on the kept side.
+        For Each c As String() In {({"B_Up", "-10"}), ({"B_Right", "-10"}), ({"B_Left", "50"})}
+            e = PickU()
+            PathCode(3) = "2,H-20,V0"
+            Act(e, c(0), c(1), "0.5")
+            Assert.That({Pts(), PathCode(3)}, [Is].EqualTo({"0,0 40,0 40,20 0,20", "2,H-20,V0"}), c(0))
+        Next
         ' 旋削スライド: copies stepped by the pitch, cut off at the limit, furthest first.
         e = PickU()
         Run(e.上ToolStripMenuItem, "No", "No", "5", "0.5", "10")
@@ -222,6 +240,12 @@ Public Class BridaLixEditTests
         e = PickU()
         Run(e.右ToolStripMenuItem, "No", "No", "10", "0.5", "40")
         Assert.That(Pts, [Is].EqualTo("9.5,0 10,0 40,0 40,20 10,20 9.5,20"))
+        ' Rapids out and a CW half circle R10 back: each layer's only cut is the arc.
+        e = PickU()
+        Call_(e, "SetRouteData", New List(Of Point2D) From {New Point2D With {.X = 0, .Y = 0}, New Point2D With {.X = 20, .Y = 0}, New Point2D With {.X = 0, .Y = 0}},
+              New List(Of String) From {"0", "0", "2,R10"}, New List(Of String) From {"", "", ""})
+        Run(e.右ToolStripMenuItem, "No", "Yes", "10", "0.5", "5")  'climbing out, layers 5 apart
+        Assert.That(Pts, [Is].EqualTo("9.5,0 10,0 -10,0 9.5,0 10,0 15,0 10,-8.66 -5,0 9.5,0 10,0 20,0 10,-10 0,0"))
         e = PickU()
         Run(e.左ToolStripMenuItem, "No", "No", "30", "0.5", "40")
         Assert.That(Pts, [Is].EqualTo("30.5,0 0,0 30,0 30.5,0 30.5,20 30,20 0,20 0.5,20 30.5,20"))
