@@ -85,6 +85,11 @@ Public Class BridaLixGeneratorTests
         PickPath()
         Run(Sub() d.左Block参照ToolStripMenuItem.PerformClick(), "10", "5")
         Assert.That(Listing, [Is].EqualTo("0,10 90,10 90,40 0,40"))
+        ' The right side a CW arc bulging in (centre X100 Y25, R25): its offset on the left is R35.
+        PickPath()
+        BridaLix.ModuleOutPut.PathCode(2) = "2,H0,V25"
+        Run(Sub() d.左Block参照ToolStripMenuItem.PerformClick(), "10", "5")
+        Assert.That({Listing(), BridaLix.ModuleOutPut.PathCode(2)}, [Is].EqualTo({"0,10 68.377223,10 68.377223,40 0,40", "2,R35"}))
     End Sub
 
     <Test>
@@ -167,6 +172,7 @@ Public Class BridaLixGeneratorTests
             ({d.ドットスライド左ToolStripMenuItem, "100 25", "100,0 100,50 75,0 75,50 50,0 50,50 25,0 25,50 0,0 100,0 100,50 0,50"}),
             ({d.片サイドPickLineToolStripMenuItem, "30", "20,0 50,0 80,0 100,10 100,40 80,50 50,50 20,50 0,50"}),
             ({d.両サイドPickLineToolStripMenuItem, "30", "0,0 0,50 30,0 30,50 60,0 60,50 90,0 90,50 100,20 100,30"}),
+            ({d.両サイドPickLineToolStripMenuItem, "0", "0,0 100,0 100,50 0,50"}),
             ({d.スナップラインドットToolStripMenuItem, "30", "0,0 100,0 100,50 0,50 20,0 50,0 80,0 100,10 100,40 80,50 50,50 20,50 0,40 0,10 0,0"})}
             PickPath()
             Run(Sub() DirectCast(c(0), ToolStripMenuItem).PerformClick(), Split(CStr(c(1))))
