@@ -420,16 +420,16 @@ Partial Public Class Form1
             ' An argument whose file name already exists under the Files folder beside the
             ' executable replaces that file. Any other argument is loaded with SetFile.
             For Each St As String In LoadDarray
-                Dim width As String = System.IO.Path.GetFileName(St)
-                If width <> "" Then
-                    width = DirLoad & width
-                    If IO.File.Exists(width) Then
-                        Dim ext As String = Path.GetExtension(width)
+                Dim TgtPath As String = System.IO.Path.GetFileName(St)
+                If TgtPath <> "" Then
+                    TgtPath = DirLoad & TgtPath
+                    If IO.File.Exists(TgtPath) Then
+                        Dim ext As String = Path.GetExtension(TgtPath)
                         Dim InL As Integer = Len(ext)
                         ' Reversing, cutting the extension length and reversing back drops the
                         ' extension. For example, "C:\App\Files\part.dat" becomes
                         ' "C:\App\Files\partOld.dat".
-                        Dim OldPath As String = StrReverse(StrReverse(width).Substring(InL)) & "Old" & ext
+                        Dim OldPath As String = StrReverse(StrReverse(TgtPath).Substring(InL)) & "Old" & ext
                         If IO.File.Exists(OldPath) Then
                             System.IO.File.Delete(OldPath)
                         End If
@@ -452,9 +452,9 @@ Partial Public Class Form1
                         End If
                         ' The old file is kept as the backup and the argument's file is copied
                         ' under the original name.
-                        Dim Src As String = If(String.Equals(Path.GetFullPath(St), Path.GetFullPath(width), StringComparison.OrdinalIgnoreCase), OldPath, St)
-                        IO.File.Move(width, OldPath)
-                        IO.File.Copy(Src, width)
+                        Dim Src As String = If(String.Equals(Path.GetFullPath(St), Path.GetFullPath(TgtPath), StringComparison.OrdinalIgnoreCase), OldPath, St)
+                        IO.File.Move(TgtPath, OldPath)
+                        IO.File.Copy(Src, TgtPath)
                         MsgBox("ファイルを更新しました" & vbCrLf & St)
                         Me.Close()
                     Else
