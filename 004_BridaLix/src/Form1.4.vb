@@ -66,8 +66,8 @@ Partial Public Class Form1
             IDCount.Add(Val(gg.Substring(1)))
         Next
         Dim NowPs As New Point2D
-        Dim NowAbsH As Boolean = False
-        Dim NowAbsV As Boolean = False
+        Dim NowIncH As Boolean = False
+        Dim NowIncV As Boolean = False
         Dim NowGrp As String = "0"
         Dim NowXac As String = ""
         Dim TgrFirst As Boolean = True
@@ -82,17 +82,17 @@ Partial Public Class Form1
                 PointXY.X = NowPs.X
                 PointXY.Y = NowPs.Y
 
-                ' Despite the name, True means incremental: G91 sets it and the record marks such
+                ' True means incremental: G91 sets it and the record marks such
                 ' values with "i". Because G90/G91 are looked for before the words are read, they
                 ' govern every axis word on the line wherever they appear.
-                Dim NowAbsHw As Boolean = NowAbsH
-                Dim NowAbsVw As Boolean = NowAbsV
+                Dim NowIncHw As Boolean = NowIncH
+                Dim NowIncVw As Boolean = NowIncV
                 If V2.IndexOf("G\90") <> -1 Then
-                    NowAbsHw = False
-                    NowAbsVw = False
+                    NowIncHw = False
+                    NowIncVw = False
                 ElseIf V2.IndexOf("G\91") <> -1 Then
-                    NowAbsHw = True
-                    NowAbsVw = True
+                    NowIncHw = True
+                    NowIncVw = True
                 End If
 
                 Dim GrpL As New List(Of String)
@@ -110,7 +110,7 @@ Partial Public Class Form1
                             ' Ratio 2 gives 25.
                             If Dim1.Turn Then
                                 PointXY.X = Val(V5) / Dim1.AxisH.Ratio
-                            ElseIf NowAbsHw = False Then
+                            ElseIf NowIncHw = False Then
                                 PointXY.X = Val(V5) / Dim1.AxisH.Ratio
                             Else
                                 PointXY.X += Val(V5) / Dim1.AxisH.Ratio
@@ -128,7 +128,7 @@ Partial Public Class Form1
                         Case Dim1.AxisV.KeyAbs
                             If Dim1.Turn Then
                                 PointXY.Y = Val(V5) / Dim1.AxisV.Ratio
-                            ElseIf NowAbsVw = False Then
+                            ElseIf NowIncVw = False Then
                                 PointXY.Y = Val(V5) / Dim1.AxisV.Ratio
                             Else
                                 PointXY.Y += Val(V5) / Dim1.AxisV.Ratio
@@ -196,23 +196,23 @@ Partial Public Class Form1
                 ' least one point. Skipped lines still commit the G90/G91 state but leave the
                 ' position and path code unchanged.
                 If TgrRaid = True And TgrFirst = False Then
-                    NowAbsH = NowAbsHw
-                    NowAbsV = NowAbsVw
+                    NowIncH = NowIncHw
+                    NowIncV = NowIncVw
                     Continue For
                 End If
                 ' A line that OnCheck reports as lying on the current position adds no point, and
                 ' its path code is not carried forward.
                 If NowPs.OnCheck(PointXY) = True And TgrFirst = False Then
-                    NowAbsH = NowAbsHw
-                    NowAbsV = NowAbsVw
+                    NowIncH = NowIncHw
+                    NowIncV = NowIncVw
                     Continue For
                 End If
 
                 ' The record holds X, Y, the codes and a trailing tab, with each coordinate
                 ' suffixed "a" or "i", e.g. "12.5i<tab>0a<tab>1,R3<tab>". SetXacDat reads the
                 ' suffix back.
-                V2 = CStr(PointXY.X) & IIf(NowAbsHw, "i", "a") & vbTab
-                V2 &= CStr(PointXY.Y) & IIf(NowAbsVw, "i", "a") & vbTab
+                V2 = CStr(PointXY.X) & IIf(NowIncHw, "i", "a") & vbTab
+                V2 &= CStr(PointXY.Y) & IIf(NowIncVw, "i", "a") & vbTab
                 V2 &= Join(GrpL.ToArray, ",") & vbTab
 
 
@@ -234,8 +234,8 @@ Partial Public Class Form1
                 Rtn.Add(AddEnt)
                 NowPs.X = PointXY.X
                 NowPs.Y = PointXY.Y
-                NowAbsH = NowAbsHw
-                NowAbsV = NowAbsVw
+                NowIncH = NowIncHw
+                NowIncV = NowIncVw
                 NowGrp = Join(GrpL.ToArray, ",")
 
                 TgrFirst = False
