@@ -60,10 +60,10 @@ Partial Public Class Form1
         ' Cancelling the geometry choice returns before the point lists are touched.
         If GetID = -1 Then Exit Sub
         Dim Dim1 As DimensionSet = Geom.Dimension(GetID)
-        Dim IDCount As New List(Of Integer)
+        Dim GCodeNums As New List(Of Integer)
         ' Each entry drops its first character, so "G02" gives 2.
         For Each gg In Dim1.G_Act
-            IDCount.Add(Val(gg.Substring(1)))
+            GCodeNums.Add(Val(gg.Substring(1)))
         Next
         Dim NowPs As New Point2D
         Dim NowIncH As Boolean = False
@@ -146,15 +146,15 @@ Partial Public Class Form1
                         Case "G"
                             Dim VG As Double = Val(V5)
                             Select Case VG
-                                ' IDCount must hold at least four entries, because a G word that
-                                ' matches none of the first three reads IDCount(3).
-                                Case IDCount(0)
+                                ' GCodeNums must hold at least four entries, because a G word that
+                                ' matches none of the first three reads GCodeNums(3).
+                                Case GCodeNums(0)
                                     GrpL.Add("0")
-                                Case IDCount(1)
+                                Case GCodeNums(1)
                                     GrpL.Add("1")
-                                Case IDCount(2)
+                                Case GCodeNums(2)
                                     GrpL.Add("2")
-                                Case IDCount(3)
+                                Case GCodeNums(3)
                                     GrpL.Add("3")
                                 Case 4, 10, 65, 66, 67
                                     TgrRaid = True
