@@ -74,7 +74,7 @@ Partial Public Class Form1
         Dim Rtn As New List(Of EntDraw)
         For Each V1 In Split(VarStr, vbLf)
             If Trim(V1) <> "" Then
-                Dim TgrRaid As Boolean = False
+                Dim TgrSkip As Boolean = False
                 Dim V2 As String = SeparateClm(V1)
 
                 Dim PointXY As New Point2D
@@ -157,9 +157,9 @@ Partial Public Class Form1
                                 Case GCodeNums(3)
                                     GrpL.Add("3")
                                 Case 4, 10, 65, 66, 67
-                                    TgrRaid = True
+                                    TgrSkip = True
                                 Case 28, 30, 52, 53, 54, 55, 56, 57, 58, 59
-                                    If LCase(GetCnf("BlockSkipG28", "ON")) = "on" Then TgrRaid = True
+                                    If LCase(GetCnf("BlockSkipG28", "ON")) = "on" Then TgrSkip = True
                             End Select
                         Case "S", "M", "T", "D", "H", "L", "N", "O", "P"
                         Case "Q"
@@ -195,7 +195,7 @@ Partial Public Class Form1
                 ' The first line is never skipped, so any file with a non-blank line yields at
                 ' least one point. Skipped lines still commit the G90/G91 state but leave the
                 ' position and path code unchanged.
-                If TgrRaid = True And TgrFirst = False Then
+                If TgrSkip = True And TgrFirst = False Then
                     NowIncH = NowIncHw
                     NowIncV = NowIncVw
                     Continue For
