@@ -321,8 +321,8 @@ Partial Public Class Form1
                     tmp.Y = Val(FldTmp(9))
                     If tmpEnt.Pos Is Nothing = True Then tmpEnt.Pos = New List(Of Point2D)
                     ' Field 15 is 0 for an arc and 1 for a full circle.
-                    Dim EllPsi As Double = Val(FldTmp(15))
-                    If EllPsi = 0 Then
+                    Dim CircleFlg As Double = Val(FldTmp(15))
+                    If CircleFlg = 0 Then
                         tmpEnt.EntType = "ARC"
                         tmpEnt.StartAngle = Val(FldTmp(11))
                         ' Field 12 is the sweep, so a start of 90 with a sweep of 180 gives an end
@@ -341,7 +341,7 @@ Partial Public Class Form1
                         tmp3.Tag = tmpEnt.Tag & " 端点"
                         tmpEnt.Pos.Add(tmp3)
                     Else
-                        If EllPsi = 1 Then
+                        If CircleFlg = 1 Then
                             tmpEnt.EntType = "CIRCLE"
                             tmpEnt.Tag = "環 R=" & NumNC(tmpEnt.Radius)
                             tmp.Tag = tmpEnt.Tag & " 中心"
