@@ -507,11 +507,11 @@ Module Common
         Else
             ' Cuts at the last dot only: "a.b.nc" gives "a.b", ".nc" gives "", and a name with no
             ' dot is returned as is.
-            Dim FileExt As Integer = InStrRev(VarStr, ".")
-            If FileExt = 0 Then
+            Dim DotPos As Integer = InStrRev(VarStr, ".")
+            If DotPos = 0 Then
                 RemoveFileExt = VarStr
             Else
-                RemoveFileExt = VarStr.Substring(0, FileExt - 1)
+                RemoveFileExt = VarStr.Substring(0, DotPos - 1)
             End If
         End If
     End Function
