@@ -982,14 +982,14 @@ Module Common
         Dim PRE1ST As String = ""
         Dim ADDLING As String = ""
         Dim SumLing As String
-        Dim OmitMode As Boolean = False
+        Dim InComment As Boolean = False
         '
         'TagData Check And Seprate
         '------------------------------------------  
         For Cnt1st = 0 To IndexLast
             SumLing = VarClmNCD.Substring(Cnt1st, 1)
 
-            If OmitMode Then
+            If InComment Then
                 '[YES]Comment Character
                 '------------------------------------------
                 ADDLING &= SumLing
@@ -997,7 +997,7 @@ Module Common
                 ' unparsed. The closing ")" ends the section.
                 If SumLing = ")" Then
                     AddSect(RefClm, ADDLING)
-                    OmitMode = False
+                    InComment = False
                 End If
             Else
                 If AlpChk(SumLing) = True Then
@@ -1047,12 +1047,12 @@ Module Common
                             '------------------------------------------
                             If ADDLING <> "" Then AddSect(RefClm, ADDLING)
                             ADDLING &= SumLing
-                            OmitMode = True
+                            InComment = True
                         Case ")"
                             '[Owari]Comment Character
                             '------------------------------------------ 
                             ADDLING &= SumLing
-                            OmitMode = False
+                            InComment = False
 
                         ' "=" is followed by a value mark, so "#1=5" becomes "#1=\5".
                         Case "="
