@@ -80,7 +80,7 @@ Partial Public Class Form1
 
         '円弧中心を通る垂線と線の交点を求める
         Dim CrossXY As New Point2D
-        Dim Radmax As Double = -1
+        Dim FootDist As Double = -1
         ' CrossXY becomes the foot of the perpendicular from the arc center to the infinite line.
         ' Axis-aligned lines are handled first because GetAB cannot take a vertical line.
         If Math.Abs(LineDeltaX) <= Common.ErrRng Then
@@ -99,10 +99,10 @@ Partial Public Class Form1
         End If
 
         '交点と円弧の中心との距離を求める
-        Radmax = TgtArc.Pos(0).Distance(CrossXY)
-        If Math.Abs(Radmax - TgtArc.Radius) > Common.ErrRng AndAlso (Radmax > TgtArc.Radius) Then Return Nothing
+        FootDist = TgtArc.Pos(0).Distance(CrossXY)
+        If Math.Abs(FootDist - TgtArc.Radius) > Common.ErrRng AndAlso (FootDist > TgtArc.Radius) Then Return Nothing
         ' Within tolerance, the foot itself is the single touch point.
-        If Math.Abs(Radmax - TgtArc.Radius) <= Common.ErrRng Then
+        If Math.Abs(FootDist - TgtArc.Radius) <= Common.ErrRng Then
             '接していると仮定
             If CheckEntOn(VarLine, CrossXY) = False Then Return Nothing
             If CheckEntOn(TgtArc, CrossXY) = False Then Return Nothing
@@ -110,7 +110,7 @@ Partial Public Class Form1
             If TgtArc.EntType = "CIRCLE" Then CrossXY.Tag = "接点 線/環"
             CrossXY.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
             Return New List(Of Point2D)(New Point2D() {CrossXY})
-        ElseIf Radmax <= Common.ErrRng Then
+        ElseIf FootDist <= Common.ErrRng Then
             '交点に円弧の中心が来る場合）　中心を通る線であり、三平方で交点を計算
             Dim IDestHide As Double = (LineDeltaX ^ 2 + LineDeltaY ^ 2) ^ 0.5
             Dim DtsRate As Double = TgtArc.Radius / IDestHide
@@ -139,17 +139,17 @@ Partial Public Class Form1
             If RtnOnLst.Count = 0 Then Return Nothing
             Return RtnOnLst
 
-        ElseIf Radmax < TgtArc.Radius Then
+        ElseIf FootDist < TgtArc.Radius Then
             '①線上に円弧の中心から垂線を下ろし、座標を求める
             '②その座標と円弧の中心から円弧の半径の長さになる点
             Dim RtnLst As New List(Of Point2D)
             ' This is the half chord, by Pythagoras. Example: radius 5 and foot distance 3 give 4.
-            Dim OnLineVx As Double = (TgtArc.Radius ^ 2 - Radmax ^ 2) ^ 0.5
+            Dim OnLineVx As Double = (TgtArc.Radius ^ 2 - FootDist ^ 2) ^ 0.5
             Dim ArcCntr As Point2D = TgtArc.Pos(0)
             Dim ArcCros1 As New Point2D
             ' Points are built with the x axis running from the center through the foot, then
             ' rotated by that axis angle and moved onto the center.
-            ArcCros1.X = Radmax
+            ArcCros1.X = FootDist
             ArcCros1.Y = OnLineVx
             Dim CrtDeg As Double = GetAng(CrossXY.X - ArcCntr.X, CrossXY.Y - ArcCntr.Y)
             ArcCros1 = SpinXY(ArcCros1, CrtDeg)
@@ -159,7 +159,7 @@ Partial Public Class Form1
             ArcCros1.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
             RtnLst.Add(ArcCros1)
             Dim ArcCros2 As New Point2D
-            ArcCros2.X = Radmax
+            ArcCros2.X = FootDist
             ArcCros2.Y = -1 * (OnLineVx)
             ArcCros2 = SpinXY(ArcCros2, CrtDeg)
             ArcCros2 = ArcCros2.ShiftPnt(ArcCntr.X, ArcCntr.Y)
