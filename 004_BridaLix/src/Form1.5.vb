@@ -112,8 +112,8 @@ Partial Public Class Form1
             Return New List(Of Point2D)(New Point2D() {CrossXY})
         ElseIf FootDist <= Common.ErrRng Then
             '交点に円弧の中心が来る場合）　中心を通る線であり、三平方で交点を計算
-            Dim IDestHide As Double = (LineDeltaX ^ 2 + LineDeltaY ^ 2) ^ 0.5
-            Dim DtsRate As Double = TgtArc.Radius / IDestHide
+            Dim LineLen As Double = (LineDeltaX ^ 2 + LineDeltaY ^ 2) ^ 0.5
+            Dim DtsRate As Double = TgtArc.Radius / LineLen
             Dim RtnLst As New List(Of Point2D)
             Dim RtnXY1 As New Point2D
             RtnXY1.X = TgtArc.Pos(0).X + LineDeltaX * DtsRate
