@@ -196,7 +196,7 @@ Partial Public Class Form1
 
         Dim CrtArc As Point2D = VarArc.Pos(0)
         Dim TgtArcPos As Point2D = TgtArc.Pos(0)
-        Dim GraEp As Double = CrtArc.Distance(TgtArcPos)
+        Dim CenterDist As Double = CrtArc.Distance(TgtArcPos)
         Dim GraRad1 As Double = VarArc.Radius
         Dim GraRad2 As Double = TgtArc.Radius
         Dim RtnLst As New List(Of Point2D)
@@ -207,15 +207,15 @@ Partial Public Class Form1
         If CircleTyp = 1 Then EntCircleType = "弧/環"
         If CircleTyp = 2 Then EntCircleType = "環/環"
         ' Concentric circles of equal radius coincide, so no discrete points are returned.
-        If GraEp <= Common.ErrRng And HoboEq(GraRad1, GraRad2) = True Then
+        If CenterDist <= Common.ErrRng And HoboEq(GraRad1, GraRad2) = True Then
             Return Nothing
-        ElseIf HoboEq(GraEp, GraRad1 + GraRad2) = False And (GraEp > GraRad1 + GraRad2) Then
+        ElseIf HoboEq(CenterDist, GraRad1 + GraRad2) = False And (CenterDist > GraRad1 + GraRad2) Then
             Return Nothing
-        ElseIf HoboEq(GraEp, Math.Abs(GraRad1 - GraRad2)) = False And (GraEp < Math.Abs(GraRad1 - GraRad2)) Then
+        ElseIf HoboEq(CenterDist, Math.Abs(GraRad1 - GraRad2)) = False And (CenterDist < Math.Abs(GraRad1 - GraRad2)) Then
             Return Nothing
-        ElseIf HoboEq(GraEp, GraRad1 + GraRad2) = True Then
+        ElseIf HoboEq(CenterDist, GraRad1 + GraRad2) = True Then
             '接している場合の処理
-            Dim CalcRate As Double = GraRad1 / GraEp
+            Dim CalcRate As Double = GraRad1 / CenterDist
             ' For external tangency, the point lies on the center line at Rad1 from VarArc's
             ' center. Only the angle range is tested here, because the radius condition holds by
             ' construction.
@@ -247,9 +247,9 @@ Partial Public Class Form1
             TouchXY.Layer = Join({VarArc.Layer, TgtArc.Layer}, vbTab)
             RtnLst.Add(TouchXY)
             Return RtnLst
-        ElseIf HoboEq(GraEp, GraRad1 - GraRad2) = True Then
+        ElseIf HoboEq(CenterDist, GraRad1 - GraRad2) = True Then
             '接している場合の処理
-            Dim CalcRate As Double = GraRad1 / GraEp
+            Dim CalcRate As Double = GraRad1 / CenterDist
             ' This is internal tangency with VarArc larger. The point is on the ray from VarArc's
             ' center through TgtArc's center, Rad1 out. Example: radii 5 and 3 with centers 2
             ' apart give rate 2.5.
@@ -262,10 +262,10 @@ Partial Public Class Form1
             TouchXY.Layer = Join({VarArc.Layer, TgtArc.Layer}, vbTab)
             RtnLst.Add(TouchXY)
             Return RtnLst
-        ElseIf HoboEq(GraEp, GraRad2 - GraRad1) = True Then
+        ElseIf HoboEq(CenterDist, GraRad2 - GraRad1) = True Then
             ' This mirrors the case above with TgtArc larger, measured from TgtArc's center toward
             ' VarArc's.
-            Dim CalcRate As Double = GraRad2 / GraEp
+            Dim CalcRate As Double = GraRad2 / CenterDist
             Dim TouchX As Double = (CrtArc.X - TgtArcPos.X) * CalcRate
             Dim TouchY As Double = (CrtArc.Y - TgtArcPos.Y) * CalcRate
             Dim TouchXY As Point2D = TgtArcPos.ShiftPnt(TouchX, TouchY)
@@ -277,7 +277,7 @@ Partial Public Class Form1
             Return RtnLst
         Else
             '三平方がせんみつ、辺CとBの長さが分かった状態
-            Dim CalcCosA As Double = (GraEp ^ 2 + GraRad1 ^ 2 - GraRad2 ^ 2) / (2 * GraEp * GraRad1)
+            Dim CalcCosA As Double = (CenterDist ^ 2 + GraRad1 ^ 2 - GraRad2 ^ 2) / (2 * CenterDist * GraRad1)
             ' The law of cosines gives the angle at VarArc's center. BottomVx is the projection on
             ' the center line and AntiLineVx is the half chord. Example: distance 5 with radii 4
             ' and 3 gives cos 0.8, so 3.2 along and 2.4 across.
