@@ -532,12 +532,12 @@ Partial Public Class Form1
     ''' </summary>
     Private Function DeleteTemp() As String
         Dim TmpPath As String = Common.GetFullPath(Common.GetCnf("TempFile", "Tmp.txt"), "\Files\")
-        Dim TmpTmp As String = ""
+        Dim TmpText As String = ""
         If IO.File.Exists(TmpPath) = True Then
-            TmpTmp = IO.File.ReadAllText(TmpPath)
+            TmpText = IO.File.ReadAllText(TmpPath)
             IO.File.Delete(TmpPath)
         End If
-        Return TmpTmp
+        Return TmpText
     End Function
     ''' <summary>
     ''' Quotes the path unless it already starts or ends with a quote. With no editor configured,
