@@ -386,8 +386,7 @@ Partial Public Class Form1
         '[1]Y切片
         Dim dX As Double = PosE.X - PosS.X
         Dim AA As Double = (PosE.Y - PosS.Y) / dX
-        Dim AB() As Double = {AA, PosS.Y - AA * PosS.X}
-        Return AB
+        Return {AA, PosS.Y - AA * PosS.X}
     End Function
     Private Function GetAng(VarX As Double, VarY As Double) As Double
         ' Atan2 gives (-π, π], and negatives are shifted into [0, 2π). Example: (0,-1) gives 3π/2.
