@@ -387,7 +387,6 @@ Module Common
         '180105
         'Omit standby G-Code
         '------------------------------------------
-        Dim NewCode As String
         ' Drops a G-code whose modal group already holds it, so a repeated modal code appears
         ' once. The first explicit code of each group is kept even if it matches the default
         ' table. One-shot codes, codes with no group and codes past the table's upper bound are
@@ -447,8 +446,7 @@ Module Common
                 Row(Cnt1st) = Maniman & Replace(Join(MyList.ToArray, " "), "\", "")
             End If
         Next
-        NewCode = Join(Row, vbCrLf)
-        VarNCD = NewCode
+        VarNCD = Join(Row, vbCrLf)
     End Sub
     '
     '-------------------------------------------------------------------------
