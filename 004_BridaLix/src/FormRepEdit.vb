@@ -1321,7 +1321,6 @@ Public Class FormRepEdit
     Private ReadOnly Property CrtCompDat As String
         'リピ・パス・ポイントのダイアログの形式例)
         Get
-            Dim REFC As String
             Dim CrtVar As String = Join({RichTextBox2.Text, RichTextBox1.Text, RichTextBox3.Text}, vbLf & "\" & vbLf)
             If TgrCustomEdit = 2 Then CrtVar = RichTextBox1.Text
             CrtVar = Replace(CrtVar, " _ ", vbTab)
@@ -1333,8 +1332,7 @@ Public Class FormRepEdit
                     Return CrtVar
                 Else
                     Stop
-                    REFC = CrtVar
-                    Return REFC
+                    Return CrtVar
                 End If
             End If
         End Get
