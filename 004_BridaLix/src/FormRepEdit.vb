@@ -1342,9 +1342,9 @@ Public Class FormRepEdit
     ''' </summary>
     Private Sub RefGeomComp(ByRef Ref As String)
         Dim GeomKey() As String = {"<G17~G19>", "<KeyH>", "<KeyV>", "<深さKey>", "<ExtH>", "<ExtV>"}
-        Dim Geom() As String = {Common.Geom.CrtDimCode, Common.Geom.KeyAbsArray(0), Common.Geom.KeyAbsArray(1), Common.Geom.KeyDepth, Common.Geom.KeyExtArray(0), Common.Geom.KeyExtArray(1)}
+        Dim GeomVals() As String = {Common.Geom.CrtDimCode, Common.Geom.KeyAbsArray(0), Common.Geom.KeyAbsArray(1), Common.Geom.KeyDepth, Common.Geom.KeyExtArray(0), Common.Geom.KeyExtArray(1)}
         For i = 0 To UBound(GeomKey)
-            Ref = Replace(Ref, GeomKey(i), Geom(i))
+            Ref = Replace(Ref, GeomKey(i), GeomVals(i))
         Next
     End Sub
     ''' <summary>
