@@ -1521,7 +1521,6 @@ Public Class FormRepEdit
         System.IO.File.WriteAllText(SavePath, Var, Enc)
         If LCase(GetCnf("FileOpen", "ON")) = "on" Then
             If Not Common.Config.SearchIndex("EditerPath") = -1 Then
-                Dim Proc As New Process
                 Dim EditerPath As String = GetCnf("EditerPath", "")
                 ' The setting is split at ".exe" (any case). The part before is the program,
                 ' and anything after is passed, quoted, after the file name: "ed.exe -n" runs
