@@ -787,23 +787,23 @@ Public Class FormRepEdit
             GetRepeatDat = ""
             Exit Function
         End If
-        Dim Streak As Single = Val(NumInput(KEY & "の変化量をセットしてください", "0"))
+        Dim StepVal As Single = Val(NumInput(KEY & "の変化量をセットしてください", "0"))
         ' A step at or below Common.ErrRng cancels the output. The sign is set from the direction
         ' below.
-        If Streak <= Common.ErrRng Then
+        If StepVal <= Common.ErrRng Then
             GetRepeatDat = ""
             Exit Function
         End If
         '値の入れ替えと増分方向の決定
         If EndP < StartP Then
-            If Streak > 0 Then Streak *= -1
+            If StepVal > 0 Then StepVal *= -1
         Else
-            If Streak < 0 Then Streak *= -1
+            If StepVal < 0 Then StepVal *= -1
         End If
         Dim YN As MsgBoxResult = MsgBoxResult.Yes
 
         ' More than 500 passes asks for confirmation; 0 to -10 by 0.01 is 1000 passes.
-        If Math.Abs(StartP - EndP) / Math.Abs(Streak) > 500 Then
+        If Math.Abs(StartP - EndP) / Math.Abs(StepVal) > 500 Then
             YN = MsgBox("データが非常に大きくなります" & vbCrLf & "実行してよいですか？", MsgBoxStyle.YesNo, "確認")
         End If
         If YN = MsgBoxResult.No Then
@@ -877,11 +877,11 @@ Public Class FormRepEdit
             ' equality exit is exact. From 0 to -1 by 0.3 the passes are 0, -0.3, -0.6, -0.9 and
             ' -1.
             If StartP = EndP Then Exit Do 'リピート終了
-            If Math.Abs(StartP - EndP) <= Math.Abs(Streak) Then
+            If Math.Abs(StartP - EndP) <= Math.Abs(StepVal) Then
                 '範囲外に行こうとしたらば  
                 StartP = EndP
             Else
-                StartP += Streak
+                StartP += StepVal
             End If
         Loop
 
