@@ -362,17 +362,17 @@ Public Class FormRepEdit
     End Sub
     ''' <summary>
     ''' Files may name placeholders in English. They are turned into the Japanese keys used by
-    ''' KeyRep, KeyPath and KeyPoint, pairing JpComp(i) with JpRep(i), so &lt;KeyDepth&gt; becomes
+    ''' KeyRep, KeyPath and KeyPoint, pairing EngKeys(i) with JpRep(i), so &lt;KeyDepth&gt; becomes
     ''' &lt;深さKey&gt;. Saving writes the Japanese form, and nothing maps it back.
     ''' </summary>
     Private Function ReadCompFile(VarPath As String) As String
         Dim CrtComp = System.IO.File.ReadAllText(VarPath)
-        Dim JpComp() As String = {"SysVarSet", "PosHome", "DepthRelease", "KeyDepth",
+        Dim EngKeys() As String = {"SysVarSet", "PosHome", "DepthRelease", "KeyDepth",
                                   "PosMacro", "PosOrigin", "DimCode"}
         Dim JpRep() As String = {"座標Set", "パス始点", "深さ復帰", "深さKey",
                                 "マ位置", "座標復帰", "G17~G19"}
-        For i = 0 To UBound(JpComp)
-            Dim CrtEng As String = "<" & JpComp(i) & ">"
+        For i = 0 To UBound(EngKeys)
+            Dim CrtEng As String = "<" & EngKeys(i) & ">"
             Dim CrtJp As String = "<" & JpRep(i) & ">"
             CrtComp = Replace(CrtComp, CrtEng, CrtJp)
         Next
