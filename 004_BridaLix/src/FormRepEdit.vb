@@ -906,14 +906,14 @@ Public Class FormRepEdit
 
 
         Dim FinData As String = Join(VarList, vbCrLf)
-        ' REPACE and BOZA are paired by index; keep both in the same order.
-        Dim REPACE() As String = {"<深さ復帰>", "<パス始点>", "<座標復帰>", "<PosStart>"}
+        ' Tags and Vals are paired by index; keep both in the same order.
+        Dim Tags() As String = {"<深さ復帰>", "<パス始点>", "<座標復帰>", "<PosStart>"}
         Dim StartNCD As String = SeparateClm(GetZahyouNCD_Clm(0))
         StartNCD = Replace(Replace(StartNCD, "\", ""), "_", " ")
-        Dim BOZA() As String = {DepthRelease_(), PosHome_(), PosOrigin_(), StartNCD}
+        Dim Vals() As String = {DepthRelease_(), PosHome_(), PosOrigin_(), StartNCD}
 
-        For i = 0 To UBound(REPACE)
-            FinData = Replace(FinData, REPACE(i), BOZA(i))
+        For i = 0 To UBound(Tags)
+            FinData = Replace(FinData, Tags(i), Vals(i))
         Next
         ' RefComp prompts only for user keys still present after all fixed substitutions above.
         RefGeomComp(FinData)
