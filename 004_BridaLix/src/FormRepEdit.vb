@@ -972,8 +972,8 @@ Public Class FormRepEdit
         Dim CrtLi As String = Replace(RichTextBox1.Text, " _ ", vbTab)
 
         Dim VarList As String() = Split(CrtLi, vbLf)
-        Dim REPACE() As String = {"<Path>", "<座標Set>"}
-        Dim BOZA() As String = {PathNCD, SysVarSet_()}
+        Dim Tags() As String = {"<Path>", "<座標Set>"}
+        Dim Vals() As String = {PathNCD, SysVarSet_()}
 
         For Flex = 0 To UBound(VarList)
             Dim S As String = VarList(Flex)
@@ -1018,14 +1018,14 @@ Public Class FormRepEdit
         Next
 
 
-        ' The lookup uses Array.IndexOf, so REPACE entries must be unique and aligned with BOZA.
-        REPACE = {"<深さ復帰>", "<パス始点>", "<座標復帰>", "<PosStart>", "<StartH>", "<StartV>"}
+        ' The lookup uses Array.IndexOf, so Tags entries must be unique and aligned with Vals.
+        Tags = {"<深さ復帰>", "<パス始点>", "<座標復帰>", "<PosStart>", "<StartH>", "<StartV>"}
         ' <StartH> and <StartV> are replaced only in their exact form here; GetPointDat also
         ' accepts an expression after them.
-        BOZA = {DepthRelease_(), PosHome_(), PosOrigin_(), StartLine, Common.Geom.KeyAbsArray(0) & ZahyouX(0), Common.Geom.KeyAbsArray(1) & ZahyouY(0)}
+        Vals = {DepthRelease_(), PosHome_(), PosOrigin_(), StartLine, Common.Geom.KeyAbsArray(0) & ZahyouX(0), Common.Geom.KeyAbsArray(1) & ZahyouY(0)}
         Dim FinData As String = Join(VarList, vbCrLf)
-        For Each w In REPACE
-            FinData = Replace(FinData, w, BOZA(Array.IndexOf(REPACE, w)))
+        For Each w In Tags
+            FinData = Replace(FinData, w, Vals(Array.IndexOf(Tags, w)))
         Next
 
 
