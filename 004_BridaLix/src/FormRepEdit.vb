@@ -1056,20 +1056,20 @@ Public Class FormRepEdit
             ' Exact keys are replaced first, so the loops below handle only forms with an
             ' expression, such as <PosH+5>. With an H value of 10 that becomes KeyH &
             ' EvaluateFormula("10+5").
-            Dim REPACE() As String = {"<Pos>", "<PosH>", "<PosV>", "<Index>", "<マ位置>", "<Block>"}
+            Dim Tags() As String = {"<Pos>", "<PosH>", "<PosV>", "<Index>", "<マ位置>", "<Block>"}
             Dim ZH As String = KeyH & ZahyouX(i)
             Dim ZV As String = KeyV & ZahyouY(i)
-            Dim BOZA As String
-            BOZA = IIf(Common.Geom.Order, Join({ZH, ZV}, " "), Join({ZV, ZH}, " "))
+            Dim PosPair As String
+            PosPair = IIf(Common.Geom.Order, Join({ZH, ZV}, " "), Join({ZV, ZH}, " "))
             ' The macro form adds #14 and #15 to the coordinates: KeyH & "[10+#14] " & KeyV &
             ' "[20+#15]". The two parts swap when Order is false.
             Dim MACRO As String = Join({KeyH, "[", ZahyouX(i), "+#14]"}, "")
             MACRO = IIf(Common.Geom.Order, MACRO & Join({" ", KeyV, "[", ZahyouY(i), "+#15]"}, ""), Join({KeyV, "[", ZahyouY(i), "+#15] "}, "") & MACRO)
 
             ' <Index> is 1-based here, so the first point gives "(01)".
-            Dim BozaList() As String = {BOZA, ZH, ZV, (i + 1).ToString("(00)"), MACRO, GetZahyouNCD_Clm(i)}
-            For ii = 0 To UBound(REPACE)
-                Bf = Replace(Bf, REPACE(ii), BozaList(ii))
+            Dim Vals() As String = {PosPair, ZH, ZV, (i + 1).ToString("(00)"), MACRO, GetZahyouNCD_Clm(i)}
+            For ii = 0 To UBound(Tags)
+                Bf = Replace(Bf, Tags(ii), Vals(ii))
             Next
 #Region "<PosH"
             Do
@@ -1109,14 +1109,14 @@ Public Class FormRepEdit
             ' The first point has no previous point, so its <Last...> keys stay unreplaced.
             ' Likewise the last point keeps its <Next...> keys.
             If Not i = 0 Then
-                REPACE = {"<Last>", "<LastH>", "<LastV>"}
+                Tags = {"<Last>", "<LastH>", "<LastV>"}
                 Dim ZH2 As String = KeyH & ZahyouX(i - 1)
                 Dim ZV2 As String = KeyV & ZahyouY(i - 1)
-                Dim BozaNear As String
-                BozaNear = IIf(Common.Geom.Order, Join({ZH2, ZV2}, " "), Join({ZV2, ZH2}, " "))
-                BozaList = {BozaNear, ZH2, ZV2}
-                For ii = 0 To UBound(REPACE)
-                    Bf = Replace(Bf, REPACE(ii), BozaList(ii))
+                Dim NearPair As String
+                NearPair = IIf(Common.Geom.Order, Join({ZH2, ZV2}, " "), Join({ZV2, ZH2}, " "))
+                Vals = {NearPair, ZH2, ZV2}
+                For ii = 0 To UBound(Tags)
+                    Bf = Replace(Bf, Tags(ii), Vals(ii))
                 Next
 #Region "<LastH"
                 Do
@@ -1154,14 +1154,14 @@ Public Class FormRepEdit
 #End Region
             End If
             If Not i = UBound(PickPnt.ToArray) Then
-                REPACE = {"<Next>", "<NextH>", "<NextV>"}
+                Tags = {"<Next>", "<NextH>", "<NextV>"}
                 Dim ZH2 As String = KeyH & ZahyouX(i + 1)
                 Dim ZV2 As String = KeyV & ZahyouY(i + 1)
-                Dim BozaNear As String
-                BozaNear = IIf(Common.Geom.Order, Join({ZH2, ZV2}, " "), Join({ZV2, ZH2}, " "))
-                BozaList = {BozaNear, ZH2, ZV2}
-                For ii = 0 To UBound(REPACE)
-                    Bf = Replace(Bf, REPACE(ii), BozaList(ii))
+                Dim NearPair As String
+                NearPair = IIf(Common.Geom.Order, Join({ZH2, ZV2}, " "), Join({ZV2, ZH2}, " "))
+                Vals = {NearPair, ZH2, ZV2}
+                For ii = 0 To UBound(Tags)
+                    Bf = Replace(Bf, Tags(ii), Vals(ii))
                 Next
 
 #Region "<NextH"
@@ -1223,11 +1223,11 @@ Public Class FormRepEdit
 
         DATA = Join(VarList2, vbCrLf)
 
-        Dim REPACE2() As String = {"<深さ復帰>", "<パス始点>", "<座標復帰>", "<PosStart>"}
-        Dim BOZA2() As String = {DepthRelease_(), PosHome_(), PosOrigin_(), FixNC(GetZahyouNCD_Clm(0))}
+        Dim Tags2() As String = {"<深さ復帰>", "<パス始点>", "<座標復帰>", "<PosStart>"}
+        Dim Vals2() As String = {DepthRelease_(), PosHome_(), PosOrigin_(), FixNC(GetZahyouNCD_Clm(0))}
 
-        For ii = 0 To UBound(REPACE2)
-            DATA = Replace(DATA, REPACE2(ii), BOZA2(ii))
+        For ii = 0 To UBound(Tags2)
+            DATA = Replace(DATA, Tags2(ii), Vals2(ii))
         Next
 
 #Region "<StartH"
