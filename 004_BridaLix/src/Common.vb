@@ -108,7 +108,7 @@ Module Common
     Public Sub SilentSetCnf(ByVal VarKey As String, ByVal VarSet As String)
         ' Adds the key only when missing and never overwrites an existing value, so it acts as a
         ' default.
-        If CInt(Config.SearchIndex(VarKey)) = -1 Then Config.AddData(VarKey, VarSet, "")
+        If Config.SearchIndex(VarKey) = -1 Then Config.AddData(VarKey, VarSet, "")
     End Sub
     '--------------------------------------------------
 

@@ -137,7 +137,7 @@ Partial Public Class Form1
         If Common.HelpCaption.Count = 0 Then Button8.Visible = False
 
         Label1.Text = My.Application.Info.AssemblyName
-        Me.Text = My.Application.Info.AssemblyName : If CInt(Common.Config.SearchIndex("Title")) <> -1 Then
+        Me.Text = My.Application.Info.AssemblyName : If Common.Config.SearchIndex("Title") <> -1 Then
             Dim Caption As String = Common.GetCnf("Title", "BridaLix") : If Caption <> "" Then Label1.Text = Caption
         End If
 
