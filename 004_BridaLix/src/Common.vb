@@ -247,14 +247,13 @@ Module Common
         If Geom.FlgTurn Then TgtDefaultModal = TurnDefaultModal
         Dim TgtOneShotModal() As Integer = MillOneShotModal
         If Geom.FlgTurn Then TgtOneShotModal = TurnOneShotModal
-        Dim ModalCheck(UBound(TgtModal)) As Boolean
         Dim PreModal() As Integer = CType(TgtDefaultModal.Clone, Integer())
         ' PreX and PreY start at 0, so an X0 or Y0 on a later row with no X or Y before it counts
         ' as a repeat. PreZ starts at 999999, so the first absolute Z is kept.
         Dim PreX As Double = 0
         Dim PreY As Double = 0
         Dim PreZ As Double = 999999
-        Dim OneShot_ As New List(Of String)                                     '<This method is disability for Cutter Comp(G41,G42)
+        '<This method is disability for Cutter Comp(G41,G42)
 
         For Cnt1st As Integer = 0 To UBound(Row)
             If Trim(Row(Cnt1st)) <> "" Then
@@ -404,7 +403,6 @@ Module Common
         ' PreModal starts from the default table, indexed by group. ModalCheck marks groups
         ' already written once.
         Dim PreModal() As Integer = CType(TgtDefaultModal.Clone, Integer())
-        Dim OneShot_ As New List(Of String)
 
         For Cnt1st As Integer = 0 To UBound(Row)
             If Trim(Row(Cnt1st)) <> "" Then
