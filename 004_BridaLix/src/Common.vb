@@ -265,10 +265,10 @@ Module Common
                 'The system of NC is Modal System
                 '------------------------------------------
                 Dim Mrk As String = Clm.Substring(0, 1)
-                ' Maniman is the part of the raw row before the first occurrence of the separated
+                ' Indent is the part of the raw row before the first occurrence of the separated
                 ' line's first character, i.e. its indentation. It is put back in front of the
                 ' rebuilt row.
-                Dim Maniman As String = Row(Cnt1st).Substring(0, Row(Cnt1st).IndexOf(Mrk))
+                Dim Indent As String = Row(Cnt1st).Substring(0, Row(Cnt1st).IndexOf(Mrk))
                 Dim Szr() As String = Split(Clm, "_")
                 Dim MyList As New List(Of String)
                 For Cnt2nd As Integer = 0 To UBound(Szr)                'Szr(index) :Data section
@@ -374,7 +374,7 @@ Module Common
                 Next
                 ' Sections are joined by spaces and the value marks removed: "G\01" and "X\10."
                 ' become "G01 X10.".
-                Row(Cnt1st) = Maniman & Replace(Join(MyList.ToArray, " "), "\", "")
+                Row(Cnt1st) = Indent & Replace(Join(MyList.ToArray, " "), "\", "")
             End If
 
         Next
@@ -408,7 +408,7 @@ Module Common
             If Trim(Row(Cnt1st)) <> "" Then
                 Dim Clm As String = Replace(Replace(SeparateClm(Row(Cnt1st)), "<_", "<"), "\>", ">")
                 Dim Mrk As String = Clm.Substring(0, 1)
-                Dim Maniman As String = Row(Cnt1st).Substring(0, Row(Cnt1st).IndexOf(Mrk))
+                Dim Indent As String = Row(Cnt1st).Substring(0, Row(Cnt1st).IndexOf(Mrk))
                 Dim Szr() As String = Split(Clm, "_")
                 Dim MyList As New List(Of String)
                 For Cnt2nd As Integer = 0 To UBound(Szr)
@@ -441,7 +441,7 @@ Module Common
                         MyList.Add(Szr(Cnt2nd))
                     End If
                 Next
-                Row(Cnt1st) = Maniman & Replace(Join(MyList.ToArray, " "), "\", "")
+                Row(Cnt1st) = Indent & Replace(Join(MyList.ToArray, " "), "\", "")
             End If
         Next
         VarNCD = Join(Row, vbCrLf)
