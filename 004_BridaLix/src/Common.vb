@@ -269,10 +269,10 @@ Module Common
                 ' line's first character, i.e. its indentation. It is put back in front of the
                 ' rebuilt row.
                 Dim Indent As String = Row(Cnt1st).Substring(0, Row(Cnt1st).IndexOf(Mrk))
-                Dim Szr() As String = Split(Clm, "_")
+                Dim Sects() As String = Split(Clm, "_")
                 Dim MyList As New List(Of String)
-                For Cnt2nd As Integer = 0 To UBound(Szr)                'Szr(index) :Data section
-                    Dim M() As String = Split(Szr(Cnt2nd), "\")        'M(index) :Spliter
+                For Cnt2nd As Integer = 0 To UBound(Sects)              'Sects(index) :Data section
+                    Dim M() As String = Split(Sects(Cnt2nd), "\")      'M(index) :Spliter
                     If M(0) = "G" Then                                  'G, O
                         ' CInt rounds a fractional code, so G90.1 is tracked as G90. The value
                         ' indexes the modal table; its entry is a group index into PreModal, and
@@ -286,7 +286,7 @@ Module Common
                                 If TT <> -1 Then PreModal(TT) = T
                             End If
                         End If
-                        MyList.Add(Szr(Cnt2nd))
+                        MyList.Add(Sects(Cnt2nd))
                     Else
                         If Geom.FlgTurn Then
                             ' In turning, absolute and incremental moves use different letters
@@ -298,28 +298,28 @@ Module Common
                             Select Case M(0)
                                 Case KeyX
                                     If PreX <> Val(M(1)) Or Cnt1st = 0 Then
-                                        MyList.Add(Szr(Cnt2nd))
+                                        MyList.Add(Sects(Cnt2nd))
                                         PreX = Val(M(1))
                                     End If
                                 Case KeyY
                                     If PreY <> Val(M(1)) Or Cnt1st = 0 Then
-                                        MyList.Add(Szr(Cnt2nd))
+                                        MyList.Add(Sects(Cnt2nd))
                                         PreY = Val(M(1))
                                     End If
                                 Case KeyXInc
                                     If Val(M(1)) <> 0 Or Cnt1st = 0 Then
-                                        MyList.Add(Szr(Cnt2nd))
+                                        MyList.Add(Sects(Cnt2nd))
                                         ' Incremental words add to the tracked position, so a
                                         ' later absolute word is compared against the sum.
                                         PreX += Val(M(1))
                                     End If
                                 Case KeyYInc
                                     If Val(M(1)) <> 0 Or Cnt1st = 0 Then
-                                        MyList.Add(Szr(Cnt2nd))
+                                        MyList.Add(Sects(Cnt2nd))
                                         PreY += Val(M(1))
                                     End If
                                 Case Else
-                                    MyList.Add(Szr(Cnt2nd))
+                                    MyList.Add(Sects(Cnt2nd))
                             End Select
                         Else
                             Dim KeyX As String = Geom.KeyAbsArray()(0)
@@ -333,41 +333,41 @@ Module Common
                                     ' currently holds 91.
                                     If Clm.IndexOf("G\91") <> -1 OrElse PreModal(TgtModal(91)) = 91 Then
                                         If Val(M(1)) <> 0 Or Cnt1st = 0 Then
-                                            MyList.Add(Szr(Cnt2nd))
+                                            MyList.Add(Sects(Cnt2nd))
                                             PreX += Val(M(1))
                                         End If
                                     Else
                                         If PreX <> Val(M(1)) Or Cnt1st = 0 Then
-                                            MyList.Add(Szr(Cnt2nd))
+                                            MyList.Add(Sects(Cnt2nd))
                                             PreX = Val(M(1))
                                         End If
                                     End If
                                 Case KeyY
                                     If Clm.IndexOf("G\91") <> -1 OrElse PreModal(TgtModal(91)) = 91 Then
                                         If Val(M(1)) <> 0 Or Cnt1st = 0 Then
-                                            MyList.Add(Szr(Cnt2nd))
+                                            MyList.Add(Sects(Cnt2nd))
                                             PreY += Val(M(1))
                                         End If
                                     Else
                                         If PreY <> Val(M(1)) Or Cnt1st = 0 Then
-                                            MyList.Add(Szr(Cnt2nd))
+                                            MyList.Add(Sects(Cnt2nd))
                                             PreY = Val(M(1))
                                         End If
                                     End If
                                 Case KeyZ
                                     If Clm.IndexOf("G\91") <> -1 OrElse PreModal(TgtModal(91)) = 91 Then
                                         If Val(M(1)) <> 0 Or Cnt1st = 0 Then
-                                            MyList.Add(Szr(Cnt2nd))
+                                            MyList.Add(Sects(Cnt2nd))
                                             PreZ += Val(M(1))
                                         End If
                                     Else
                                         If PreZ <> Val(M(1)) Or Cnt1st = 0 Then
-                                            MyList.Add(Szr(Cnt2nd))
+                                            MyList.Add(Sects(Cnt2nd))
                                             PreZ = Val(M(1))
                                         End If
                                     End If
                                 Case Else
-                                    MyList.Add(Szr(Cnt2nd))
+                                    MyList.Add(Sects(Cnt2nd))
                             End Select
                         End If
                     End If
@@ -409,36 +409,36 @@ Module Common
                 Dim Clm As String = Replace(Replace(SeparateClm(Row(Cnt1st)), "<_", "<"), "\>", ">")
                 Dim Mrk As String = Clm.Substring(0, 1)
                 Dim Indent As String = Row(Cnt1st).Substring(0, Row(Cnt1st).IndexOf(Mrk))
-                Dim Szr() As String = Split(Clm, "_")
+                Dim Sects() As String = Split(Clm, "_")
                 Dim MyList As New List(Of String)
-                For Cnt2nd As Integer = 0 To UBound(Szr)
-                    Dim trg As String = Split(Szr(Cnt2nd), "\")(0)
+                For Cnt2nd As Integer = 0 To UBound(Sects)
+                    Dim trg As String = Split(Sects(Cnt2nd), "\")(0)
                     If trg = "G" Then
-                        Dim TT As Integer = CInt(Val(Split(Szr(Cnt2nd), "\")(1)))          'Data section
+                        Dim TT As Integer = CInt(Val(Split(Sects(Cnt2nd), "\")(1)))          'Data section
 
                         Dim TF As Integer = -1
                         If TT <= UBound(TgtModal) Then TF = TgtModal(TT)
                         If TF = -1 Then
-                            MyList.Add(Szr(Cnt2nd))
+                            MyList.Add(Sects(Cnt2nd))
                         Else
                             If TgtOneShotModal.ToList.IndexOf(TT) <> -1 Then
-                                MyList.Add(Szr(Cnt2nd))
+                                MyList.Add(Sects(Cnt2nd))
                             Else
                                 If PreModal(TF) <> TT Or ModalCheck(TF) = False Then
                                     ModalCheck(TF) = True
-                                    If UBound(Szr) > Cnt2nd Then
-                                        For TFCnt As Integer = Cnt2nd + 1 To UBound(Szr)
-                                            Dim Wks() As String = Split(Szr(TFCnt), "\")
+                                    If UBound(Sects) > Cnt2nd Then
+                                        For TFCnt As Integer = Cnt2nd + 1 To UBound(Sects)
+                                            Dim Wks() As String = Split(Sects(TFCnt), "\")
                                             If Wks(0) = "G" AndAlso CInt(Val(Wks(1))) <= UBound(TgtModal) Then If TgtModal(CInt(Val(Wks(1)))) = TF Then Exit For
                                         Next
                                     End If
                                     PreModal(TF) = TT
-                                    MyList.Add(Szr(Cnt2nd))
+                                    MyList.Add(Sects(Cnt2nd))
                                 End If
                             End If
                         End If
                     Else
-                        MyList.Add(Szr(Cnt2nd))
+                        MyList.Add(Sects(Cnt2nd))
                     End If
                 Next
                 Row(Cnt1st) = Indent & Replace(Join(MyList.ToArray, " "), "\", "")
