@@ -416,23 +416,23 @@ Module Common
                     If trg = "G" Then
                         Dim TT As Integer = CInt(Val(Split(Sects(Cnt2nd), "\")(1)))          'Data section
 
-                        Dim TF As Integer = -1
-                        If TT <= UBound(TgtModal) Then TF = TgtModal(TT)
-                        If TF = -1 Then
+                        Dim Grp As Integer = -1
+                        If TT <= UBound(TgtModal) Then Grp = TgtModal(TT)
+                        If Grp = -1 Then
                             MyList.Add(Sects(Cnt2nd))
                         Else
                             If TgtOneShotModal.ToList.IndexOf(TT) <> -1 Then
                                 MyList.Add(Sects(Cnt2nd))
                             Else
-                                If PreModal(TF) <> TT Or ModalCheck(TF) = False Then
-                                    ModalCheck(TF) = True
+                                If PreModal(Grp) <> TT Or ModalCheck(Grp) = False Then
+                                    ModalCheck(Grp) = True
                                     If UBound(Sects) > Cnt2nd Then
                                         For TFCnt As Integer = Cnt2nd + 1 To UBound(Sects)
                                             Dim Wks() As String = Split(Sects(TFCnt), "\")
-                                            If Wks(0) = "G" AndAlso CInt(Val(Wks(1))) <= UBound(TgtModal) Then If TgtModal(CInt(Val(Wks(1)))) = TF Then Exit For
+                                            If Wks(0) = "G" AndAlso CInt(Val(Wks(1))) <= UBound(TgtModal) Then If TgtModal(CInt(Val(Wks(1)))) = Grp Then Exit For
                                         Next
                                     End If
-                                    PreModal(TF) = TT
+                                    PreModal(Grp) = TT
                                     MyList.Add(Sects(Cnt2nd))
                                 End If
                             End If
