@@ -481,12 +481,12 @@ Module Common
                 ' The prefix grows until IsNumeric fails, so the tag is the longest numeric
                 ' prefix.
                 If IsNumeric(VarStr.Substring(0, Cnt1)) = False Then
-                    Dim MassOut As String = VarStr.Substring(Cnt1 - 1)
-                    For Cnt2 As Integer = 1 To Len(MassOut)
-                        If MassOut.Substring(0, 1) = "_" Then
-                            MassOut = MassOut.Substring(1)
+                    Dim RestStr As String = VarStr.Substring(Cnt1 - 1)
+                    For Cnt2 As Integer = 1 To Len(RestStr)
+                        If RestStr.Substring(0, 1) = "_" Then
+                            RestStr = RestStr.Substring(1)
                         Else
-                            Return MassOut
+                            Return RestStr
                         End If
                     Next
                 End If
