@@ -539,26 +539,26 @@ Module Common
         ' give the desktop.
         Dim Key As String = Trim(LCase(VarDirKey))
         If Key = "files" Then Return Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\Files"
-        Dim RRC() As String
+        Dim KeyWords() As String
         'Desktop
-        RRC = {"デスクトップ", "ﾃﾞｽｸﾄｯﾌﾟ", "desktop", "デフォルト", "ﾃﾞﾌｫﾙﾄ", "default", "auto", "", "-"}
-        For CNT1 As Integer = 0 To UBound(RRC)
-            If RRC(CNT1) = Key Then Return Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+        KeyWords = {"デスクトップ", "ﾃﾞｽｸﾄｯﾌﾟ", "desktop", "デフォルト", "ﾃﾞﾌｫﾙﾄ", "default", "auto", "", "-"}
+        For CNT1 As Integer = 0 To UBound(KeyWords)
+            If KeyWords(CNT1) = Key Then Return Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
         Next
         'App
-        RRC = {"app", "apppath", "application", "ｱﾌﾟﾘ", "アプリ"}
-        For CNT1 As Integer = 0 To UBound(RRC)
-            If RRC(CNT1) = Key Then Return Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
+        KeyWords = {"app", "apppath", "application", "ｱﾌﾟﾘ", "アプリ"}
+        For CNT1 As Integer = 0 To UBound(KeyWords)
+            If KeyWords(CNT1) = Key Then Return Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         Next
         'MyDocument
-        RRC = {"マイドキュメント", "ﾏｲﾄﾞｷｭﾒﾝﾄ", "mydocument"}
-        For CNT1 As Integer = 0 To UBound(RRC)
-            If RRC(CNT1) = Key Then Return Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        KeyWords = {"マイドキュメント", "ﾏｲﾄﾞｷｭﾒﾝﾄ", "mydocument"}
+        For CNT1 As Integer = 0 To UBound(KeyWords)
+            If KeyWords(CNT1) = Key Then Return Environment.GetFolderPath(Environment.SpecialFolder.Personal)
         Next
         'Current Dir
-        RRC = {"ｶﾚﾝﾄ", "カレント", "current"}
-        For CNT1 As Integer = 0 To UBound(RRC)
-            If RRC(CNT1) = Key Then Return Directory.GetCurrentDirectory
+        KeyWords = {"ｶﾚﾝﾄ", "カレント", "current"}
+        For CNT1 As Integer = 0 To UBound(KeyWords)
+            If KeyWords(CNT1) = Key Then Return Directory.GetCurrentDirectory
         Next
         'Specified Path(Desktop)
         Return Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & VarDirKey
