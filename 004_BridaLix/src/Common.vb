@@ -1696,8 +1696,8 @@ Module Common
             Case Else    'RGB(255, 255, 255)
                 AciCode = "255\255\255"
         End Select
-        Dim WBR() As String = Split(AciCode, "\")
-        Return {CType(Val(WBR(0)), Integer), CType(Val(WBR(1)), Integer), CType(Val(WBR(2)), Integer)}
+        Dim RgbParts() As String = Split(AciCode, "\")
+        Return {CType(Val(RgbParts(0)), Integer), CType(Val(RgbParts(1)), Integer), CType(Val(RgbParts(2)), Integer)}
     End Function
 
 
