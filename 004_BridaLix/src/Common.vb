@@ -150,11 +150,11 @@ Module Common
 
     Public Function AxisKey() As String()
         ' The reversal acts on the clone only, leaving the array held by Geom in its order.
-        Dim XiCK() As String = CType(Geom.KeyAbsArray.Clone, String())
+        Dim AxisKeys() As String = CType(Geom.KeyAbsArray.Clone, String())
         ' Reversed when Order is False, the opposite test to ArraySnapValue, because that one
         ' starts from {Y, X}.
-        If Geom.Order = False Then Array.Reverse(XiCK)
-        Return XiCK
+        If Geom.Order = False Then Array.Reverse(AxisKeys)
+        Return AxisKeys
     End Function
 
     Public Property SelectedUCS As Point2D
