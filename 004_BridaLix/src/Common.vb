@@ -180,8 +180,8 @@ Module Common
             EnhLayer_ = value
             Dim LstBox1 As ListBox = MyConsole.ListBox1
             LstBox1.SelectedItems.Clear()
-            For Each TgtIndex2 As String In value
-                If LstBox1.Items.IndexOf(TgtIndex2) <> -1 Then LstBox1.SelectedItems.Add(TgtIndex2)
+            For Each LayerName As String In value
+                If LstBox1.Items.IndexOf(LayerName) <> -1 Then LstBox1.SelectedItems.Add(LayerName)
             Next
             LstBox1 = Nothing
             PictRevAct()
@@ -195,8 +195,8 @@ Module Common
         ' present does nothing, and EnhLayer_ must not be Nothing.
         If EnhLayer_.IndexOf(TgtLayerName) = -1 Then
             Dim LstTemp As New List(Of String)
-            For Each TgtIndex As String In EnhLayer_
-                LstTemp.Add(TgtIndex)
+            For Each LayerName As String In EnhLayer_
+                LstTemp.Add(LayerName)
             Next
             LstTemp.Add(TgtLayerName)
             EnhLayer = LstTemp
@@ -206,9 +206,9 @@ Module Common
     Public Sub ReomveEnhLayer(ByVal TgtLayerName As String)
         If EnhLayer_.IndexOf(TgtLayerName) <> -1 Then
             Dim LstTemp As New List(Of String)
-            For Each TgtIndex As String In EnhLayer_
+            For Each LayerName As String In EnhLayer_
                 ' Every entry equal to the name is removed.
-                If TgtIndex <> TgtLayerName Then LstTemp.Add(TgtIndex)
+                If LayerName <> TgtLayerName Then LstTemp.Add(LayerName)
             Next
             EnhLayer = LstTemp
         End If
