@@ -612,7 +612,7 @@ Module Common
     '-------------------------------------------------------------------------
     Public Function EqCheck(ByVal Var1 As Double, ByVal Var2 As Double) As Boolean
         ' Inclusive tolerance; with ErrRng 0 only exact equality passes.
-        Return Math.Abs(CDbl(Var1 - Var2)) <= ErrRng
+        Return Math.Abs(Var1 - Var2) <= ErrRng
     End Function
     Public Function ChkZero(ByVal Var As Double) As Boolean
         Return Math.Abs(Var) <= ErrRng
@@ -1033,7 +1033,7 @@ Module Common
 
                     ' Skips the rest of a multi-letter word; the For step then moves past its last
                     ' letter.
-                    Cnt1st += CType((Len(SectCheckData) - 1), Integer)
+                    Cnt1st += Len(SectCheckData) - 1
                     SumLing = VarClmNCD.Substring(Cnt1st, 1)
                 Else
                     Select Case SumLing
