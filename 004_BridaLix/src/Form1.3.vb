@@ -417,10 +417,8 @@ Partial Public Class Form1
             VarFlNm(i) = GetFullPath(VarFlNm(i), "\Files\")
         Next
         Dim DxfPaht As String = ""
-        Dim tgrTeigha As Boolean = True
-        ' tgrTeigha is True, so this reads as "if the Teigha converter exists"; dconvert is tried
-        ' only when it does not.
-        If tgrTeigha = System.IO.File.Exists(VarFlNm(0)) Then '実行プロセスファイルの存在を確認
+        ' The Teigha converter is used if it exists; dconvert is tried only when it does not.
+        If System.IO.File.Exists(VarFlNm(0)) Then '実行プロセスファイルの存在を確認
             '処理させる内容
             Dim TeighaPath As String = VarFlNm(0)
             Dim tmpDat As String = System.IO.Path.GetFileName(VarPath)
@@ -511,7 +509,7 @@ Partial Public Class Form1
                 Threading.Thread.Sleep(50)
             Next
 
-        ElseIf tgrTeigha = System.IO.File.Exists(VarFlNm(1)) Then
+        ElseIf System.IO.File.Exists(VarFlNm(1)) Then
             ' Both targets are deleted first: File.Copy without overwrite throws if Tmp.dwg
             ' exists, and a leftover Tmp.dxf would end the wait below at once.
             Dim VarDwgDst() As String = {"Tmp.dwg", "Tmp.dxf"}
