@@ -191,7 +191,6 @@ Partial Public Class Form1
         Dim LineData As String = System.IO.File.ReadAllText(NewPath, enc)
 
         Dim Ent() As String = Split(LineData, vbCrLf)
-        Dim tmpMax As Long = UBound(Ent) '総行数
 
         ' Colour slots run from 0 to 356: the number before "RGB値:" is used as is, and the number
         ' before "画面表示色:" is offset by 100, so 5 goes to slot 105; "グレー" uses slot 9.
