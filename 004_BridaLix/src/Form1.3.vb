@@ -168,9 +168,9 @@ Partial Public Class Form1
             .WindowStyle = ProcessWindowStyle.Hidden
             }
         If System.IO.File.Exists(GetFullPath("JwwAnalyze\Temp.txt", "\Files\")) = True Then System.IO.File.Delete(GetFullPath("JwwAnalyze\Temp.txt", "\Files\"))
-        Dim p1p As System.Diagnostics.Process = System.Diagnostics.Process.Start(MyPsi)
+        Dim JwaProc As System.Diagnostics.Process = System.Diagnostics.Process.Start(MyPsi)
         ' Blocks the UI thread until the batch exits.
-        p1p.WaitForExit()
+        JwaProc.WaitForExit()
 
         Dim NewPath As String = GetFullPath("JwwAnalyze\Temp.txt", "\Files\")
         For i As Integer = 0 To 1000
