@@ -202,12 +202,12 @@ Partial Public Class Form1
 
         For Each v As String In Ent
             If v.IndexOf("の画面表示色") <> -1 Then
-                Dim kjs() As String = {"の画面表示色のRGB値:", "の画面表示色:"}
+                Dim ColorKeys() As String = {"の画面表示色のRGB値:", "の画面表示色:"}
                 Dim CNum() As String = Nothing
                 Dim kCnum As Integer = 0
                 For kj As Integer = 0 To 1
-                    If v.IndexOf(kjs(kj)) <> -1 Then
-                        CNum = Split(v, kjs(kj))
+                    If v.IndexOf(ColorKeys(kj)) <> -1 Then
+                        CNum = Split(v, ColorKeys(kj))
                         Select Case kj
                             Case 0 '00 00 00の表記のケース
                                 kCnum = Val(GetNum_R(CNum(0)))
