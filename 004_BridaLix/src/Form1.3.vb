@@ -688,10 +688,10 @@ Partial Public Class Form1
             If VarUCS.Tag = "" Then
                 VarUCS.Tag = "unknown"
             End If
-            Dim [iN] As Integer = CheckNameUCS(VarUCS.Tag)
-            If [iN] <> -1 Then
+            Dim UcsIdx As Integer = CheckNameUCS(VarUCS.Tag)
+            If UcsIdx <> -1 Then
                 '同名の既存データと照合
-                If PictUCS([iN]).OnCheck(VarUCS) = True Then
+                If PictUCS(UcsIdx).OnCheck(VarUCS) = True Then
                     SelectedUCS = VarUCS
                     Exit Sub
                 End If
