@@ -172,12 +172,12 @@ Partial Public Class Form1
         End If
         Dim AddPath As String = SelectTool.Substring(0, InStrRev(SelectTool, ".")) & "xac"
         If File.Exists(AddPath) Then File.Delete(AddPath)
-        Dim XadAc As New Process
-        XadAc.StartInfo.FileName = SelectTool
-        XadAc.StartInfo.Arguments = "0,0"
-        XadAc.Start()
-        XadAc.WaitForExit()
-        XadAc.Dispose()
+        Dim ToolProc As New Process
+        ToolProc.StartInfo.FileName = SelectTool
+        ToolProc.StartInfo.Arguments = "0,0"
+        ToolProc.Start()
+        ToolProc.WaitForExit()
+        ToolProc.Dispose()
         ' About 5 s of polling for the file after the tool exits.
         For CCount As Integer = 0 To 100
             If File.Exists(AddPath) Then

@@ -1222,9 +1222,9 @@ Public Class FormMenu
                     End If
                 Else
 
-                    Dim XadAc As New Process
-                    XadAc.StartInfo.FileName = SelectTool
-                    XadAc.StartInfo.Arguments = SnapPnt.X & "," & SnapPnt.Y
+                    Dim ToolProc As New Process
+                    ToolProc.StartInfo.FileName = SelectTool
+                    ToolProc.StartInfo.Arguments = SnapPnt.X & "," & SnapPnt.Y
                     ' An executable tool receives the snap point as "X,Y" and is expected to write
                     ' a .xac file beside itself. For example, "tool.exe" writes "tool.xac". Any
                     ' old file is deleted first, with up to about 50 s of waiting for it to
@@ -1236,9 +1236,9 @@ Public Class FormMenu
                         If Not System.IO.File.Exists(AddPath) Then Exit For
                         System.Threading.Thread.Sleep(50)
                     Next
-                    XadAc.Start()
-                    XadAc.WaitForExit()
-                    XadAc.Dispose()
+                    ToolProc.Start()
+                    ToolProc.WaitForExit()
+                    ToolProc.Dispose()
 
                     Dim TgrXac As Boolean = False
                     For CCount As Integer = 0 To 100
