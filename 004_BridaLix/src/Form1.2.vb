@@ -67,11 +67,11 @@ Partial Public Class Form1
             Dim Drv As String = IO.Path.GetPathRoot(System.Reflection.Assembly.GetExecutingAssembly().Location) : If IO.Path.GetDirectoryName(Exe) = Drv Then MsgBox("ルートディレクトリからの実行はできません('Д')" & vbCrLf & "フォルダに入れて実行してください") : End
             If MsgBox("作業フォルダを作成します", MsgBoxStyle.YesNo, "確認") = MsgBoxResult.No Then End
             IO.Directory.CreateDirectory(Dir)
-            Dim ICODir As String() = System.IO.Directory.GetFiles(System.Environment.GetFolderPath(System.Environment.SpecialFolder.DesktopDirectory), "*.lnk") '検索
+            Dim LnkFiles As String() = System.IO.Directory.GetFiles(System.Environment.GetFolderPath(System.Environment.SpecialFolder.DesktopDirectory), "*.lnk") '検索
             Dim WSObj = CreateObject("WScript.Shell") : Dim DetectedSK As Boolean = False
-            If ICODir.Length <> 0 Then
-                For n As Integer = 0 To UBound(ICODir)
-                    If WSObj.CreateShortcut(ICODir(n)).TargetPath = Exe Then DetectedSK = True
+            If LnkFiles.Length <> 0 Then
+                For n As Integer = 0 To UBound(LnkFiles)
+                    If WSObj.CreateShortcut(LnkFiles(n)).TargetPath = Exe Then DetectedSK = True
                     If DetectedSK = True Then Exit For
                 Next
             End If
