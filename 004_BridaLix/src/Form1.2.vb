@@ -125,12 +125,12 @@ Partial Public Class Form1
             ' A caption is any non-empty line whose first character is not space, hyphen, tab,
             ' "・", full-width space or "【". Example: "Intro\n- step\nUsage" gives captions Intro
             ' (0) and Usage (2).
-            Dim HLine As String() = Split(Common.HelpString, Chr(10)) : Dim Scanner As New List(Of String)({" ", "-", vbTab, "・", "　", "【"})
+            Dim HLine As String() = Split(Common.HelpString, Chr(10)) : Dim NonCaptionHeads As New List(Of String)({" ", "-", vbTab, "・", "　", "【"})
             For n As Integer = 0 To UBound(HLine)
                 Dim StringChk As String = HLine(n) : If StringChk <> "" Then
                     ' HelpIndex keeps the caption's zero-based line number in the split text.
                     ' Empty lines are skipped, so Substring(0, 1) always has a character to read.
-                    If Scanner.IndexOf(StringChk.Substring(0, 1)) = -1 Then Common.HelpCaption.Add(StringChk) : Common.HelpIndex.Add(n)
+                    If NonCaptionHeads.IndexOf(StringChk.Substring(0, 1)) = -1 Then Common.HelpCaption.Add(StringChk) : Common.HelpIndex.Add(n)
                 End If
             Next
         End If
