@@ -677,9 +677,9 @@ Public Class FormMenu
 
             Dim BlockArr() As String = Split(BlockStr, vbCrLf)
             Dim Base As String = ""
-            Dim LastCom As String = ""
-            Dim Last1 As String = ""
-            Dim Last2 As String = ""
+            Dim BodyTpl As String = ""
+            Dim FootTpl As String = ""
+            Dim PromptTpl As String = ""
             Dim S_Index As Integer = 0
             For Each Val As String In BlockArr
                 Dim S_Ch As String = ""
@@ -700,22 +700,22 @@ Public Class FormMenu
                             Base &= vbCrLf & Val
                         End If
                     Case 1
-                        If LastCom = "" Then
-                            LastCom = Val
+                        If BodyTpl = "" Then
+                            BodyTpl = Val
                         Else
-                            LastCom &= vbCrLf & Val
+                            BodyTpl &= vbCrLf & Val
                         End If
                     Case 2
-                        If Last1 = "" Then
-                            Last1 = Val
+                        If FootTpl = "" Then
+                            FootTpl = Val
                         Else
-                            Last1 &= vbCrLf & Val
+                            FootTpl &= vbCrLf & Val
                         End If
                     Case 3
-                        If Last2 = "" Then
-                            Last2 = Val
+                        If PromptTpl = "" Then
+                            PromptTpl = Val
                         Else
-                            Last2 &= vbCrLf & Val
+                            PromptTpl &= vbCrLf & Val
                         End If
                 End Select
             Next
@@ -727,7 +727,7 @@ Public Class FormMenu
             Dim Incremental As Boolean = UCase(GetCnf("Index", "")) = "ON"
             Dim InCrListSta As New List(Of String)
             For IndexNum As Integer = 0 To UBound(PickPnt.ToArray)
-                Dim TmpStr As String = LastCom
+                Dim TmpStr As String = BodyTpl
                 Dim NumIndex As String = (IndexNum + 1).ToString("(00)")
                 Dim MainPos As String = A1 & ZahyouX(IndexNum)
                 If Geom.Order Then
@@ -779,7 +779,7 @@ Public Class FormMenu
             Else
                 Ret &= vbCrLf & Join(InCrListSta.ToArray, vbCrLf)
             End If
-            If Not Last1 = "" Then Ret &= vbCrLf & Last1
+            If Not FootTpl = "" Then Ret &= vbCrLf & FootTpl
             Dim At_Ar() As String = Split(Ret, vbCrLf)
             For ind As Integer = 0 To UBound(At_Ar)
                 If Not At_Ar(ind).IndexOf("<座標Set>") = -1 Then
@@ -801,8 +801,8 @@ Public Class FormMenu
             ' Footer prompt lines use the same four-field format as the PathData prompts. Every
             ' line of this section must start with "?" or hold all four fields, and an empty line
             ' throws.
-            If Not Last2 = "" Then
-                Dim At_Last() As String = Split(Last2, vbCrLf)
+            If Not PromptTpl = "" Then
+                Dim At_Last() As String = Split(PromptTpl, vbCrLf)
                 For Each Val1 In At_Last
                     Val1 = Replace(Val1, ",", "\")
                     Dim Var3() As String = Split(Val1, "\")
