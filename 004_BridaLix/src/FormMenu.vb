@@ -288,10 +288,10 @@ Public Class FormMenu
 
             Dim S_SelIndex As Integer = 0
             If Disp.Count > 1 Then
-                Dim Val = New FormSelect
-                Val.Text = "出力形式を選択してください"
-                Val.Location = Cursor.Position
-                With Val
+                Dim Sel = New FormSelect
+                Sel.Text = "出力形式を選択してください"
+                Sel.Location = Cursor.Position
+                With Sel
                     .Top -= 30
                     If .Top < 0 Then .Top = 0
                     ' The selection form is centred horizontally on the cursor, placed 30 px above
@@ -300,10 +300,10 @@ Public Class FormMenu
                     .Left -= .Width / 2
                 End With
                 If TgrCentCheck = True Then
-                    Val.StartPosition = FormStartPosition.CenterScreen
+                    Sel.StartPosition = FormStartPosition.CenterScreen
                     TgrCentCheck = False
                 End If
-                S_SelIndex = Val.ReturnIndexPosAnc(Disp.ToArray, -1)
+                S_SelIndex = Sel.ReturnIndexPosAnc(Disp.ToArray, -1)
                 ' Cancel returns an empty string, which the callers treat as nothing to output.
                 If S_SelIndex = -1 Then Return ""
             End If
@@ -647,19 +647,19 @@ Public Class FormMenu
 
             Dim S_SelIndex As Integer = 0
             If Disp.Count > 1 Then
-                Dim Val = New FormSelect
-                Val.Text = "出力形式を選択してください"
-                Val.Location = Cursor.Position
-                With Val
+                Dim Sel = New FormSelect
+                Sel.Text = "出力形式を選択してください"
+                Sel.Location = Cursor.Position
+                With Sel
                     .Top -= 30
                     If .Top < 0 Then .Top = 0
                     .Left -= .Width / 2
                 End With
                 If TgrCentCheck = True Then
-                    Val.StartPosition = FormStartPosition.CenterScreen
+                    Sel.StartPosition = FormStartPosition.CenterScreen
                     TgrCentCheck = False
                 End If
-                S_SelIndex = Val.ReturnIndexPosAnc(Disp.ToArray, -1)
+                S_SelIndex = Sel.ReturnIndexPosAnc(Disp.ToArray, -1)
                 If S_SelIndex = -1 Then Return ""
             End If
 
