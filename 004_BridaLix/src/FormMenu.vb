@@ -681,11 +681,11 @@ Public Class FormMenu
             Dim FootTpl As String = ""
             Dim PromptTpl As String = ""
             Dim S_Index As Integer = 0
-            For Each Val As String In BlockArr
+            For Each Line As String In BlockArr
                 Dim S_Ch As String = ""
-                If Len(Trim(Val)) > 0 Then
+                If Len(Trim(Line)) > 0 Then
 
-                    S_Ch = Trim(Val).Substring(0, 1)
+                    S_Ch = Trim(Line).Substring(0, 1)
 
                 End If
                 ' Every line starting with "\" moves on to the next section. Section 0 is the
@@ -695,27 +695,27 @@ Public Class FormMenu
                 Select Case S_Index
                     Case 0
                         If Base = "" Then
-                            Base = Val
+                            Base = Line
                         Else
-                            Base &= vbCrLf & Val
+                            Base &= vbCrLf & Line
                         End If
                     Case 1
                         If BodyTpl = "" Then
-                            BodyTpl = Val
+                            BodyTpl = Line
                         Else
-                            BodyTpl &= vbCrLf & Val
+                            BodyTpl &= vbCrLf & Line
                         End If
                     Case 2
                         If FootTpl = "" Then
-                            FootTpl = Val
+                            FootTpl = Line
                         Else
-                            FootTpl &= vbCrLf & Val
+                            FootTpl &= vbCrLf & Line
                         End If
                     Case 3
                         If PromptTpl = "" Then
-                            PromptTpl = Val
+                            PromptTpl = Line
                         Else
-                            PromptTpl &= vbCrLf & Val
+                            PromptTpl &= vbCrLf & Line
                         End If
                 End Select
             Next
