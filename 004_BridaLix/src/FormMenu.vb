@@ -1179,10 +1179,10 @@ Public Class FormMenu
     Public Shared Function FindExecutableFile(ByVal fileName As String) As String
 
         Dim result As New StringBuilder(255)
-        ' Mono has no shell32: Val stays 0, read as no associated program.
+        ' Mono has no shell32: Ret stays 0, read as no associated program.
         On Error Resume Next
-        Dim Val As Integer = FindExecutable(fileName, Nothing, result)
-        If Val <= 32 Then Return String.Empty
+        Dim Ret As Integer = FindExecutable(fileName, Nothing, result)
+        If Ret <= 32 Then Return String.Empty
         Return result.ToString()
     End Function
 
