@@ -206,9 +206,9 @@ Public Class FormMenu
     ''' example, "a.b.dxf" becomes "a.b".
     ''' </summary>
     Private Function RemoveExt(Var As String) As String
-        Dim Lex As Integer = Len(System.IO.Path.GetExtension(Var))
+        Dim ExtLen As Integer = Len(System.IO.Path.GetExtension(Var))
         Dim N As String = StrReverse(Var)
-        N = N.Substring(Lex)
+        N = N.Substring(ExtLen)
         RemoveExt = StrReverse(N)
     End Function
 
