@@ -436,21 +436,21 @@ Public Class FormMenu
                         KeyWordF(INDEX1) = Replace(KeyWordF(INDEX1), ",", "\")
                         Dim OneReplace() As String = Split(KeyWordF(INDEX1), "\")
                         If OneReplace(0).Substring(0, 1) = "?" Then OneReplace(0) = OneReplace(0).Substring(1)
-                        Dim Gage As String = ""
+                        Dim InVal As String = ""
 
                         Select Case LCase(OneReplace(3))
                             Case "string"
-                                Gage = InputStr(OneReplace(0), OneReplace(1), ImeMode.NoControl)
+                                InVal = InputStr(OneReplace(0), OneReplace(1), ImeMode.NoControl)
                             Case "numnc"
-                                Gage = NumNC(Val(NumInput(OneReplace(0), OneReplace(1), 1)))
+                                InVal = NumNC(Val(NumInput(OneReplace(0), OneReplace(1), 1)))
                             Case Else
                                 ' Any other type is used as a numeric format. For example, "0.000"
                                 ' with an input of 1.5 gives "1.500".
-                                Gage = Val(NumInput(OneReplace(0), OneReplace(1), 1)).ToString(OneReplace(3))
+                                InVal = Val(NumInput(OneReplace(0), OneReplace(1), 1)).ToString(OneReplace(3))
                         End Select
                         For INDEX2 As Integer = 0 To UBound(KeyWordF)
                             If Not INDEX2 = INDEX1 Then
-                                KeyWordF(INDEX2) = Replace(KeyWordF(INDEX2), OneReplace(2), Gage)
+                                KeyWordF(INDEX2) = Replace(KeyWordF(INDEX2), OneReplace(2), InVal)
                             End If
                         Next
                         KeyWordF(INDEX1) = "----------"
@@ -807,16 +807,16 @@ Public Class FormMenu
                     Val1 = Replace(Val1, ",", "\")
                     Dim Var3() As String = Split(Val1, "\")
                     If Var3(0).Substring(0, 1) = "?" Then Var3(0) = Var3(0).Substring(1)
-                    Dim Gage As String = ""
+                    Dim InVal As String = ""
                     Select Case LCase(Var3(3))
                         Case "numnc"
-                            Gage = NumNC(Val(NumInput(Var3(0), Var3(1), 1)))
+                            InVal = NumNC(Val(NumInput(Var3(0), Var3(1), 1)))
                         Case "string"
-                            Gage = InputStr(Var3(0), Var3(1), ImeMode.NoControl)
+                            InVal = InputStr(Var3(0), Var3(1), ImeMode.NoControl)
                         Case Else
-                            Gage = Val(NumInput(Var3(0), Var3(1), 1)).ToString(Var3(3))
+                            InVal = Val(NumInput(Var3(0), Var3(1), 1)).ToString(Var3(3))
                     End Select
-                    Ret = Replace(Ret, Var3(2), Gage)
+                    Ret = Replace(Ret, Var3(2), InVal)
                 Next
             End If
 
