@@ -780,18 +780,18 @@ Public Class FormMenu
                 Ret &= vbCrLf & Join(InCrListSta.ToArray, vbCrLf)
             End If
             If Not FootTpl = "" Then Ret &= vbCrLf & FootTpl
-            Dim At_Ar() As String = Split(Ret, vbCrLf)
-            For ind As Integer = 0 To UBound(At_Ar)
-                If Not At_Ar(ind).IndexOf("<座標Set>") = -1 Then
-                    Dim Tgr As String = Split(At_Ar(ind), "<座標Set>")(0)
+            Dim RetLines() As String = Split(Ret, vbCrLf)
+            For ind As Integer = 0 To UBound(RetLines)
+                If Not RetLines(ind).IndexOf("<座標Set>") = -1 Then
+                    Dim Tgr As String = Split(RetLines(ind), "<座標Set>")(0)
                     Dim SysVarSet As String() = GetSetSysVarStr()
                     For ind2 As Integer = 0 To UBound(SysVarSet)
                         SysVarSet(ind2) = Tgr & SysVarSet(ind2)
                     Next
-                    At_Ar(ind) = Join(SysVarSet, vbCrLf)
+                    RetLines(ind) = Join(SysVarSet, vbCrLf)
                 End If
             Next
-            Ret = Join(At_Ar, vbCrLf)
+            Ret = Join(RetLines, vbCrLf)
 
             Dim CmpDat_Geo() As String = {"<G17~G19>", "<KeyH>", "<KeyV>", "<深さKey>", "<ExtH>", "<ExtV>"}
             Dim CmpKey_Geo() As String = {Geom.CrtDimCode, Geom.KeyAbsArray()(0), Geom.KeyAbsArray()(1), Geom.KeyDepth, Geom.KeyExtArray()(0), Geom.KeyExtArray()(1)}
@@ -802,8 +802,8 @@ Public Class FormMenu
             ' line of this section must start with "?" or hold all four fields, and an empty line
             ' throws.
             If Not PromptTpl = "" Then
-                Dim At_Last() As String = Split(PromptTpl, vbCrLf)
-                For Each Val1 In At_Last
+                Dim PromptLines() As String = Split(PromptTpl, vbCrLf)
+                For Each Val1 In PromptLines
                     Val1 = Replace(Val1, ",", "\")
                     Dim Var3() As String = Split(Val1, "\")
                     If Var3(0).Substring(0, 1) = "?" Then Var3(0) = Var3(0).Substring(1)
