@@ -1027,11 +1027,11 @@ Public Class FormMenu
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
-        Dim IN1 As String = LCase(IO.Path.GetExtension(BackGroundFilePath))
+        Dim Ext As String = LCase(IO.Path.GetExtension(BackGroundFilePath))
         Dim CmpList() As String = {".dxf", ".dwg", ".jww", ".jwc"}
         Dim TgrCAD As Boolean = False
         For Each Chk In CmpList
-            If IN1 = Chk Then TgrCAD = True : Exit For
+            If Ext = Chk Then TgrCAD = True : Exit For
         Next
 
         ' Only .dxf, .dwg, .jww and .jwc drawings are opened in CAD.
