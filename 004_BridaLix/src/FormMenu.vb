@@ -1079,8 +1079,8 @@ Public Class FormMenu
             ' With no program associated with the drawing, the CAD_Path setting is used. The entry
             ' is created on first use and stored as "None" when no existing file was chosen.
             If FindExecutableFile(BackGroundFilePath) = "" Then
-                Dim IsJww As Integer = Config.GetKeyIndex("CAD_Path"), JwwPath As String = ""
-                If IsJww = -1 Then
+                Dim CadKeyIdx As Integer = Config.GetKeyIndex("CAD_Path"), JwwPath As String = ""
+                If CadKeyIdx = -1 Then
                     Config.AddData("CAD_Path", "C:\jww\Jw_win.exe", "")
                     JwwPath = GetCnf("CAD_Path", "")
                     If MsgBox("CADアプリが設定されていません" & vbCrLf & "設定しますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
