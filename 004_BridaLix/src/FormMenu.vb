@@ -1190,9 +1190,9 @@ Public Class FormMenu
         If Not PicTool.Count = 0 Then
             Dim arr As String() = PicTool.ToArray
             For IND = 0 To UBound(arr)
-                Dim NAS As String = System.IO.Path.GetFileName(arr(IND))
-                RefFileNameClean(NAS)
-                arr(IND) = NAS
+                Dim ToolName As String = System.IO.Path.GetFileName(arr(IND))
+                RefFileNameClean(ToolName)
+                arr(IND) = ToolName
             Next
             Dim MySS As New FormSelect
             MySS.Text = "ツール一覧"
