@@ -22,9 +22,9 @@ Public Class FormHelp
     Public Sub SetHelpPos(ByVal VarCaptionID As Integer)
         If rtb.Text <> HelpString Then rtb.Text = HelpString
         Dim ReadIndex As Integer = 0
-        Dim Var11() As String = Split(HelpString, vbLf)
+        Dim HelpLines() As String = Split(HelpString, vbLf)
         For IND As Integer = 0 To HelpIndex(VarCaptionID) - 1
-            ReadIndex += Len(Var11(IND)) + 1
+            ReadIndex += Len(HelpLines(IND)) + 1
         Next
         rtb.SelectionStart = ReadIndex
         rtb.SelectionLength = Len(HelpCaption(VarCaptionID))

@@ -1530,11 +1530,11 @@ Public Class FormMenu
         Dim SelIndex As Integer = HelpIndex(Sel)
 
         Dim ReadIndex As Integer = 0
-        Dim Var11() As String = Split(HelpString, vbLf)
+        Dim HelpLines() As String = Split(HelpString, vbLf)
 
         If Not SelIndex = 0 Then
             For IND As Integer = 0 To SelIndex - 1
-                ReadIndex += Len(Var11(IND)) + 1
+                ReadIndex += Len(HelpLines(IND)) + 1
             Next
         End If
 
