@@ -834,9 +834,9 @@ Public Class FormMenu
                 Dim RestStr As String = Ret.Substring(FirstS + 7)
                 Dim FirstE As Integer = RestStr.IndexOf(">")
                 If FirstE = -1 Then Exit Do
-                Dim CStr_In As String = RestStr.Substring(0, FirstE)
-                CStr_In = A1 & EvaluateFormula(ZahyouX(0) & CStr_In)
-                Ret = LastS & CStr_In & RestStr.Substring(FirstE + 1)
+                Dim ExprStr As String = RestStr.Substring(0, FirstE)
+                ExprStr = A1 & EvaluateFormula(ZahyouX(0) & ExprStr)
+                Ret = LastS & ExprStr & RestStr.Substring(FirstE + 1)
             Loop
 
             Dim Code2 As String = "<StartV"
@@ -846,9 +846,9 @@ Public Class FormMenu
                 Dim RestStr As String = Ret.Substring(FirstS + 7)
                 Dim FirstE As Integer = RestStr.IndexOf(">")
                 If FirstE = -1 Then Exit Do
-                Dim CStr_In As String = RestStr.Substring(0, FirstE)
-                CStr_In = A2 & EvaluateFormula(ZahyouY(0) & CStr_In)
-                Ret = LastS & CStr_In & RestStr.Substring(FirstE + 1)
+                Dim ExprStr As String = RestStr.Substring(0, FirstE)
+                ExprStr = A2 & EvaluateFormula(ZahyouY(0) & ExprStr)
+                Ret = LastS & ExprStr & RestStr.Substring(FirstE + 1)
             Loop
 
             ' The End tags work on the last point, and the 5 is Len("<EndH").
@@ -859,9 +859,9 @@ Public Class FormMenu
                 Dim RestStr As String = Ret.Substring(FirstS + 5)
                 Dim FirstE As Integer = RestStr.IndexOf(">")
                 If FirstE = -1 Then Exit Do
-                Dim CStr_In As String = RestStr.Substring(0, FirstE)
-                CStr_In = A1 & EvaluateFormula(ZahyouX(UBound(PickPnt.ToArray)) & CStr_In)
-                Ret = LastS & CStr_In & RestStr.Substring(FirstE + 1)
+                Dim ExprStr As String = RestStr.Substring(0, FirstE)
+                ExprStr = A1 & EvaluateFormula(ZahyouX(UBound(PickPnt.ToArray)) & ExprStr)
+                Ret = LastS & ExprStr & RestStr.Substring(FirstE + 1)
             Loop
             Dim Code4 As String = "<EndV"
             Do Until Ret.IndexOf(Code4) = -1
@@ -870,9 +870,9 @@ Public Class FormMenu
                 Dim RestStr As String = Ret.Substring(FirstS + 5)
                 Dim FirstE As Integer = RestStr.IndexOf(">")
                 If FirstE = -1 Then Exit Do
-                Dim CStr_In As String = RestStr.Substring(0, FirstE)
-                CStr_In = A2 & EvaluateFormula(ZahyouY(UBound(PickPnt.ToArray)) & CStr_In)
-                Ret = LastS & CStr_In & RestStr.Substring(FirstE + 1)
+                Dim ExprStr As String = RestStr.Substring(0, FirstE)
+                ExprStr = A2 & EvaluateFormula(ZahyouY(UBound(PickPnt.ToArray)) & ExprStr)
+                Ret = LastS & ExprStr & RestStr.Substring(FirstE + 1)
             Loop
 
 
