@@ -273,10 +273,6 @@ Module ModuleOutPut
             Tgr = {IncH(Index - 1), IncV(Index - 1)}
         End If
         GetOffSetXY()
-        '路線判断に必要なオブジェクト量を起算点から終点に対し最大にする？
-        If Index <> 0 Then
-            Dim StartXY As Point2D = PickPnt(Index - 1)
-        End If
         For i As Integer = 0 To UBound(Var)
             Dim PutVar As Point2D = Var(i)
             Dim PutId As Integer = Index + i
