@@ -326,7 +326,6 @@ Module ModuleOutPut
         Dim PathCodeVar As New List(Of String)
         Dim PathSelect As New List(Of Integer)
         Dim ExtCodeVar As New List(Of String)
-        Dim DelVal As New List(Of Boolean)
         For Each LineStr1 As String In LineStr
             Dim VarLine() As String = Split(LineStr1, vbTab)
             If UBound(VarLine) < 1 Then Continue For '座標のない行（空の結果）
