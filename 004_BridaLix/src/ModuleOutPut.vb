@@ -491,20 +491,14 @@ Module ModuleOutPut
         If PathCode_Old Is Nothing Then PathCode_Old = New List(Of List(Of String))
         If PathCodeSelectOLD Is Nothing Then PathCodeSelectOLD = New List(Of List(Of Integer))
         If ExtPathCode_Old Is Nothing Then ExtPathCode_Old = New List(Of List(Of String))
-        ' ToArray followed by ToList gives each snapshot its own list, so later inserts and
-        ' removes on the live lists do not change it.
-        Dim Varb1 As Point2D() = PickPnt.ToArray
-        PickPnt_Old.Add(Varb1.ToList)
-        Dim VarbB2() As Boolean = IncH.ToArray
-        IncH_Old.Add(VarbB2.ToList)
-        VarbB2 = IncV.ToArray
-        IncV_Old.Add(VarbB2.ToList)
-        Dim VarStr1() As String = PathCode.ToArray
-        PathCode_Old.Add(VarStr1.ToList)
-        Dim VarInt1() As Integer = PathCodeSelect.ToArray
-        PathCodeSelectOLD.Add(VarInt1.ToList)
-        Dim VarStr2() As String = ExtPathCode.ToArray
-        ExtPathCode_Old.Add(VarStr2.ToList)
+        ' ToList gives each snapshot its own list, so later inserts and removes on the live
+        ' lists do not change it.
+        PickPnt_Old.Add(PickPnt.ToList)
+        IncH_Old.Add(IncH.ToList)
+        IncV_Old.Add(IncV.ToList)
+        PathCode_Old.Add(PathCode.ToList)
+        PathCodeSelectOLD.Add(PathCodeSelect.ToList)
+        ExtPathCode_Old.Add(ExtPathCode.ToList)
     End Sub
     Public Sub UndoAct()
         ' With no snapshot left, undo empties all six lists and the listing.
