@@ -664,7 +664,7 @@ Module ModuleOutPut
                 StPosition = PickPnt(VarID - 1).GetArrXY()
             End If
             ' True means absolute for that axis; each axis is decided separately here.
-            Dim IHIV() As Boolean = {Not IncH(VarID), Not IncV(VarID)}
+            Dim IsAbs() As Boolean = {Not IncH(VarID), Not IncV(VarID)}
             Dim VC As New List(Of String)
             Dim PC() As String = Split(PathCode(VarID), vbTab)
             Dim PC2 As New List(Of String)
@@ -720,7 +720,7 @@ Module ModuleOutPut
             RefStringLngth(PC(0), 5)  'PC(0)の整形(5桁区切りスペース)
             VC.Add(PC(0))
             For i As Integer = 0 To UBound(XYName)
-                If IHIV(i) Then
+                If IsAbs(i) Then
                     CrtPosition(i) -= OffSet(i)
                     XYName(i) &= NumNC(CrtPosition(i) * Geom.AxisRngArr()(i))
                 Else
@@ -882,9 +882,9 @@ Module ModuleOutPut
             If VarID <> 0 Then
                 PrePosition = PickPnt(VarID - 1).GetArrXY()
             End If
-            Dim IHIV() As Boolean = {Not IncH(VarID), Not IncV(VarID)}
+            Dim IsAbs() As Boolean = {Not IncH(VarID), Not IncV(VarID)}
             For i As Integer = 0 To UBound(XYName)
-                If IHIV(i) Then
+                If IsAbs(i) Then
                     CrtPosition(i) -= OffSet(i)
                     XYName(i) &= NumNC(CrtPosition(i) * AxisRng(i))
                 Else
