@@ -748,9 +748,9 @@ Module ModuleOutPut
             '直線ならば
             Dim XYName() As String = Geom.KeyAbsArray()
             ' Here only IncH decides: one G90 or G91 word covers both axes, and IncV is not read.
-            Dim tergH As Boolean = Not IncH(VarID)
+            Dim AbsH As Boolean = Not IncH(VarID)
             Dim AxisRng() As Single = Geom.AxisRngArr()
-            If tergH Then
+            If AbsH Then
                 KeiroVar = "G90 "
                 Dim ppnt() As Double = PickPnt(VarID).GetArrXY()
                 For i As Integer = 0 To UBound(XYName)
@@ -905,9 +905,9 @@ Module ModuleOutPut
         Else
             '直線ならば
             Dim XYName() As String = Geom.KeyAbsArray()
-            Dim tergH As Boolean = Not IncH(VarID)
+            Dim AbsH As Boolean = Not IncH(VarID)
             Dim AxisRng() As Single = Geom.AxisRngArr()
-            If tergH Then
+            If AbsH Then
                 KeiroVar = "G90"
                 KeiroVar &= StrDup(MojiLengthRegulation - Len(KeiroVar), " ")
                 Dim ppnt() As Double = PickPnt(VarID).GetArrXY()
