@@ -866,7 +866,7 @@ Module ModuleOutPut
     Public Function GetZahyouNCD_Clm(VarID As Integer) As String
 
         '変数宣言・初期化
-        Dim tergOrd As Boolean = Not Geom.Order
+        Dim RevOrder As Boolean = Not Geom.Order
         Dim KeiroVar As String = ""
         ' Width the G90/G91 word is padded to.
         Dim MojiLengthRegulation As Integer = 5
@@ -897,7 +897,7 @@ Module ModuleOutPut
                 If StrLength > 0 Then XYName(i) &= StrDup(StrLength, " ")
 
             Next
-            If tergOrd Then
+            If RevOrder Then
                 Array.Reverse(XYName)
             End If
 
@@ -936,7 +936,7 @@ Module ModuleOutPut
                     End If
                 Next
             End If
-            If tergOrd Then
+            If RevOrder Then
                 Array.Reverse(XYName)
             End If
 
