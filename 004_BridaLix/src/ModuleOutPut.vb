@@ -987,11 +987,11 @@ Module ModuleOutPut
                 Dim pName As String = LCase(Pr.ProcessName) 'プロセス名を指定
                 If SendApp.ToList.IndexOf(pName) <> -1 Then
                     Dim SendPnt As New Point2D
-                    Dim Osp() As Double = GetOffSet()
+                    Dim Ofs() As Double = GetOffSet()
                     ' The current snap point is sent in UCS coordinates, scaled and ordered like
                     ' the listing, followed by CRLF.
-                    SendPnt.X = SnapPnt.X - Osp(0)
-                    SendPnt.Y = SnapPnt.Y - Osp(1)
+                    SendPnt.X = SnapPnt.X - Ofs(0)
+                    SendPnt.Y = SnapPnt.Y - Ofs(1)
 
                     Dim tmpStr As String = Geom.KeyAbsArray()(0) & NumNC(SendPnt.X * Geom.AxisRngArr()(0))
                     If Geom.Order Then
