@@ -1176,15 +1176,15 @@ MainLoop:
     ''' &amp; vbTab &amp; "Y2" with Keta 4 gives "X1  Y2  ".
     ''' </summary>
     Private Sub LenSpl(ByRef Var As String, Keta As Integer, Optional Dlm As String = vbTab)
-        Dim Calc() As String = Split(Var, Dlm)
-        For tmpID As Integer = 0 To UBound(Calc)
-            Dim tmpLngth As Integer = Keta - Len(Calc(tmpID))
+        Dim Clms() As String = Split(Var, Dlm)
+        For tmpID As Integer = 0 To UBound(Clms)
+            Dim tmpLngth As Integer = Keta - Len(Clms(tmpID))
             If tmpLngth > 0 Then
                 Dim [StrinG] As String = StrDup(tmpLngth, Chr(32))
-                Calc(tmpID) &= [StrinG]
+                Clms(tmpID) &= [StrinG]
             End If
         Next
-        Var = Join(Calc, "")
+        Var = Join(Clms, "")
     End Sub
     ''' <summary>
     ''' Right-pads to VarDlm columns; never shortens.
