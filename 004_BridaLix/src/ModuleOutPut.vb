@@ -1180,8 +1180,8 @@ MainLoop:
         For tmpID As Integer = 0 To UBound(Clms)
             Dim tmpLngth As Integer = Keta - Len(Clms(tmpID))
             If tmpLngth > 0 Then
-                Dim [StrinG] As String = StrDup(tmpLngth, Chr(32))
-                Clms(tmpID) &= [StrinG]
+                Dim Pad As String = StrDup(tmpLngth, Chr(32))
+                Clms(tmpID) &= Pad
             End If
         Next
         Var = Join(Clms, "")
