@@ -493,12 +493,12 @@ Public Class VolConsole
             Label3.Visible = False
             Label3.Text = value
             'タイトル文字を中央
-            Dim Left = CInt((Me.Width - Label3.Width) / 2)
-            Label3.Left = Left
-            Dim LBorder = Label3.Height + Label3.Top
-            Dim RBorder = TextBox1.Top
+            Dim XCenter = CInt((Me.Width - Label3.Width) / 2)
+            Label3.Left = XCenter
+            Dim LabelBottom = Label3.Height + Label3.Top
+            Dim TextBoxTop = TextBox1.Top
             '重なるようならば上部メニュ下端より上部へ
-            If LBorder > RBorder Then Label3.Top -= LBorder - RBorder
+            If LabelBottom > TextBoxTop Then Label3.Top -= LabelBottom - TextBoxTop
             Label3.Visible = True
         End Set
     End Property
