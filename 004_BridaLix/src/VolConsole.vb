@@ -305,49 +305,49 @@ Public Class VolConsole
     Private Sub VolConsole_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
         Dim VarText As String = TextBox1.Text
         Dim VarIdx As Integer = TextBox1.SelectionStart 'キャレットの位置
-        Dim Lef As String = ""
-        Dim Nu As String = ""
-        Dim Ri As String = ""
+        Dim LeftStr As String = ""
+        Dim NumStr As String = ""
+        Dim RightStr As String = ""
         '文字列分解
         Dim WkVarL As String = StrReverse(VarText.Substring(0, VarIdx))
         For Each ch As Char In WkVarL
             Select Case ch
                 Case "0"c To "9"c, "."c
-                    Nu = ch & Nu
+                    NumStr = ch & NumStr
                 ' A minus directly before the digits is taken as the number's sign and kept out of
-                ' Lef.
+                ' LeftStr.
                 Case "-"c, ChrW(65293)
-                    Nu = "-" & Nu
-                    Lef = WkVarL.Substring(Len(Nu))
+                    NumStr = "-" & NumStr
+                    LeftStr = WkVarL.Substring(Len(NumStr))
                     Exit For
                 Case Else
-                    Lef = WkVarL.Substring(Len(Nu))
+                    LeftStr = WkVarL.Substring(Len(NumStr))
                     Exit For
             End Select
         Next
-        Lef = StrReverse(Lef)
+        LeftStr = StrReverse(LeftStr)
         WkVarL = VarText.Substring(VarIdx)
 
         For Each ch As Char In WkVarL
             Select Case ch
                 Case "0"c To "9"c
-                    Nu = Nu & ch
+                    NumStr = NumStr & ch
                 Case "."c
-                    If Nu.Contains(".") Then
-                        Ri = VarText.Substring(Len(Lef) + Len(Nu))
+                    If NumStr.Contains(".") Then
+                        RightStr = VarText.Substring(Len(LeftStr) + Len(NumStr))
                         Exit For
                     Else
-                        Nu = Nu & ch
+                        NumStr = NumStr & ch
                     End If
                 Case "-"c, ChrW(65293)
-                    If Nu <> "" Then
-                        Ri = VarText.Substring(Len(Lef) + Len(Nu))
+                    If NumStr <> "" Then
+                        RightStr = VarText.Substring(Len(LeftStr) + Len(NumStr))
                         Exit For
                     Else
-                        Nu &= "-"
+                        NumStr &= "-"
                     End If
                 Case Else
-                    Ri = VarText.Substring(Len(Lef) + Len(Nu))
+                    RightStr = VarText.Substring(Len(LeftStr) + Len(NumStr))
                     Exit For
             End Select
         Next
@@ -358,15 +358,15 @@ Public Class VolConsole
         End If
         ' Math.Sign makes each wheel event move exactly one step, whatever the size of Delta.
         Dim VolTmp As Double = Val(TextBox2.Text) * Math.Sign(e.Delta)
-        Dim VolReg As Double = Val(Nu) + VolTmp
-        ' When Nu is a bare minus, or a minus that follows an operand, a non-negative result gets a
-        ' "+" so an operator remains; "3-" stepped up by 5 becomes "3+5".
-        If VolReg >= 0 AndAlso (Nu = "-" OrElse (Nu.StartsWith("-") AndAlso Strings.Right(Lef, 1) Like "[0-9.)）]")) Then
-            Nu = "+" & CStr(VolReg)
+        Dim VolReg As Double = Val(NumStr) + VolTmp
+        ' When NumStr is a bare minus, or a minus that follows an operand, a non-negative result gets
+        ' a "+" so an operator remains; "3-" stepped up by 5 becomes "3+5".
+        If VolReg >= 0 AndAlso (NumStr = "-" OrElse (NumStr.StartsWith("-") AndAlso Strings.Right(LeftStr, 1) Like "[0-9.)）]")) Then
+            NumStr = "+" & CStr(VolReg)
         Else
-            Nu = CStr(VolReg)
+            NumStr = CStr(VolReg)
         End If
-        Dim VarResult As String = Join({Lef, Nu, Ri}, "")
+        Dim VarResult As String = Join({LeftStr, NumStr, RightStr}, "")
         ' A negative result after a plus yields "+-", which is folded to "-"; "5+3" stepped down
         ' by 10 becomes "5+-7", then "5-7".
         If VarResult.IndexOf("+-") = -1 Then
