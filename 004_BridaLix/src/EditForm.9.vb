@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports BridaLix.Globalization
 Imports System.Numerics
 Imports System.Math
 Imports Microsoft.VisualBasic.FileIO
