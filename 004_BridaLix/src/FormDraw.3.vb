@@ -299,12 +299,12 @@ Partial Public Class FormDraw
         Dim TgY As Integer = CInt(CnvY(PickPnt(0).Y) - (TgSize * 0.5))
         If cIndex = 0 Then
             LinePen = DefPenFocus
-            ' TgSize2 is an X coordinate: the left edge of a ring 1.4 times the marker size,
+            ' RingX, RingY: the top-left corner of a ring 1.4 times the marker size,
             ' centered on the first point.
-            Dim TgSize2 As Integer = CInt(CnvX(PickPnt(0).X) - (TgSize * 0.7))
-            Dim TgY2 As Integer = CInt(CnvY(PickPnt(0).Y) - (TgSize * 0.7))
+            Dim RingX As Integer = CInt(CnvX(PickPnt(0).X) - (TgSize * 0.7))
+            Dim RingY As Integer = CInt(CnvY(PickPnt(0).Y) - (TgSize * 0.7))
             RefGrp.DrawEllipse(LinePen, TgX, TgY, TgSize, TgSize)
-            RefGrp.DrawEllipse(LinePen, TgSize2, TgY2, CInt(TgSize * 1.4), CInt(TgSize * 1.4))
+            RefGrp.DrawEllipse(LinePen, RingX, RingY, CInt(TgSize * 1.4), CInt(TgSize * 1.4))
         Else
             RefGrp.DrawEllipse(LinePen, TgX, TgY, TgSize, TgSize)
         End If
