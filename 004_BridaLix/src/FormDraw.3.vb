@@ -208,12 +208,12 @@ Partial Public Class FormDraw
                         ' This is the same construction turned 90° counterclockwise, so the center
                         ' lies on the other side. Example: start (0,0), end (10,0) and R 13 give
                         ' center (5,12).
-                        Dim x As Double = Math.PI * 0.5 + GetAng(ArcVar(0), ArcVar(1))
+                        Dim Ang As Double = Math.PI * 0.5 + GetAng(ArcVar(0), ArcVar(1))
                         Dim MidPnt As Point2D = VarXY.PntBit(VarXY0)
                         Dim ChordLen As Double = VarXY0.Distance(MidPnt)
                         Dim Len As Double = (ArcCirR ^ 2 - ChordLen ^ 2) ^ 0.5
                         If EqCheck(ChordLen, ArcCirR) Then Len = 0
-                        RotCntXY.ArrayXY = {Len * Math.Cos(x), Len * Math.Sin(x)}
+                        RotCntXY.ArrayXY = {Len * Math.Cos(Ang), Len * Math.Sin(Ang)}
                         RotCntXY = RotCntXY.ShiftPnt(MidPnt.X, MidPnt.Y)
 
                     Else
