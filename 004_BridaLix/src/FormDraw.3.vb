@@ -634,9 +634,9 @@ Partial Public Class FormDraw
         '直線上の点かチェック
         Dim PTX1 As Double = Pnt1.Distance(PntChk)
         Dim PTX2 As Double = Pnt2.Distance(PntChk)
-        Dim PX As Double = PTX1 + PTX2
-        Dim R As Double = Pnt1.Distance(Pnt2)
-        Return Math.Abs(PX - R) <= ErrRng
+        Dim DistSum As Double = PTX1 + PTX2
+        Dim SegLen As Double = Pnt1.Distance(Pnt2)
+        Return Math.Abs(DistSum - SegLen) <= ErrRng
     End Function
 
 End Class
