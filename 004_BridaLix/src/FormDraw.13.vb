@@ -64,11 +64,11 @@ Partial Public Class FormDraw
                 '交点複数円弧の整列
                 If Ent.EntType = "ARC" And EnX.Count >= 2 Then EnX = SortArcOnPnt(Ent, EnX, SearchStP)
                 '交点線種判定
-                Dim LW As String = "0"
+                Dim PathCd As String = "0"
                 ' Line code is "1" unless L_Width is -1. Arc codes carry the radius, and "2" or
                 ' "3" depends on whether the arc's end point is the current walking point.
-                If Ent.EntType = "LINE" Then LW = CStr(IIf(Not (Ent.L_Width = -1), "1", "0"))
-                If Ent.EntType = "ARC" Then LW = CStr(IIf(ChkOnXY(Ent.PosEnd, SearchStP), "2,R" & CStr(Ent.Radius), "3,R" & CStr(Ent.Radius)))
+                If Ent.EntType = "LINE" Then PathCd = CStr(IIf(Not (Ent.L_Width = -1), "1", "0"))
+                If Ent.EntType = "ARC" Then PathCd = CStr(IIf(ChkOnXY(Ent.PosEnd, SearchStP), "2,R" & CStr(Ent.Radius), "3,R" & CStr(Ent.Radius)))
                 Dim OvsP1 As Boolean = (SearchStP.Y < Slc + ErrRng)
                 ' OvsP1 tests the start point and OvsP2 the far end of this entity against the
                 ' boundary, within ErrRng.
@@ -80,10 +80,10 @@ Partial Public Class FormDraw
                 If EnX.Count = 1 And OvsP1 And Not OvsP2 Then
                     '始点上 交点一つ
                     LpDwnPath.Add(EnX(0))
-                    LpDwnStr1.Add(LW)
+                    LpDwnStr1.Add(PathCd)
                     If LastEntFlg And FinThrough Then
                         '終端まで抜き
-                        LpDwnPath.Add(GetOtherEdge(Ent, SearchStP)) : LpDwnStr1.Add(LW)
+                        LpDwnPath.Add(GetOtherEdge(Ent, SearchStP)) : LpDwnStr1.Add(PathCd)
                         LpDwnPath.Add(CreatePosXY(Xofs, GetAftXY(LpDwnPath).Y))
                         LpDwnStr1.Add("0")
                     Else
@@ -95,7 +95,7 @@ Partial Public Class FormDraw
                     LpDwnPath.Add(EnX(0)) : LpDwnStr1.Add(CStr(IIf(Ent.L_Width >= 0, "1", "0")))
                 ElseIf EnX.Count = 2 And OvsP1 Then
                     '始点上 交点二つ
-                    LpDwnPath.Add(EnX(0)) : LpDwnStr1.Add(LW)
+                    LpDwnPath.Add(EnX(0)) : LpDwnStr1.Add(PathCd)
                     LpDwnPath.Add(EnX(0).ShiftPnt(0, Rb)) : LpDwnStr1.Add("1")
                     LpDwnPath.Add(EnX(1).ShiftPnt(0, Rb)) : LpDwnStr1.Add("0")
                     LpDwnPath.Add(EnX(1)) : LpDwnStr1.Add("1")
@@ -103,10 +103,10 @@ Partial Public Class FormDraw
                     '終点上 交点が二つ
                     LpDwnPath.Add(EnX(0).ShiftPnt(0, Rb)) : LpDwnStr1.Add("0")
                     LpDwnPath.Add(EnX(0)) : LpDwnStr1.Add("1")
-                    LpDwnPath.Add(EnX(1)) : LpDwnStr1.Add(LW)
+                    LpDwnPath.Add(EnX(1)) : LpDwnStr1.Add(PathCd)
                     If LastEntFlg And FinThrough Then
                         '終端まで抜き
-                        LpDwnPath.Add(GetOtherEdge(Ent, SearchStP)) : LpDwnStr1.Add(LW)
+                        LpDwnPath.Add(GetOtherEdge(Ent, SearchStP)) : LpDwnStr1.Add(PathCd)
                         LpDwnPath.Add(CreatePosXY(Xofs, GetAftXY(LpDwnPath).Y))
                         LpDwnStr1.Add("0")
                     Else
@@ -118,7 +118,7 @@ Partial Public Class FormDraw
                 SearchStP = GetOtherEdge(Ent, SearchStP)
                 If SearchStP.Y < Slc + ErrRng Then
                     LpDwnPath.Add(SearchStP)
-                    LpDwnStr1.Add(LW)
+                    LpDwnStr1.Add(PathCd)
                 End If
             Next
 
@@ -223,19 +223,19 @@ Partial Public Class FormDraw
                 '交点複数円弧の整列
                 If Ent.EntType = "ARC" And EnX.Count >= 2 Then EnX = SortArcOnPnt(Ent, EnX, SearchStP)
                 '交点線種判定
-                Dim LW As String = "0"
-                If Ent.EntType = "LINE" Then LW = CStr(IIf(Not (Ent.L_Width = -1), "1", "0"))
-                If Ent.EntType = "ARC" Then LW = CStr(IIf(ChkOnXY(Ent.PosEnd, SearchStP), "2,R" & CStr(Ent.Radius), "3,R" & CStr(Ent.Radius)))
+                Dim PathCd As String = "0"
+                If Ent.EntType = "LINE" Then PathCd = CStr(IIf(Not (Ent.L_Width = -1), "1", "0"))
+                If Ent.EntType = "ARC" Then PathCd = CStr(IIf(ChkOnXY(Ent.PosEnd, SearchStP), "2,R" & CStr(Ent.Radius), "3,R" & CStr(Ent.Radius)))
                 Dim OvsP1 As Boolean = (SearchStP.Y < Slc + ErrRng)
                 Dim LastEntFlg As Boolean = (DiffList.IndexOf(Ent) = DiffList.Count - 1)
                 ' One crossing with the start below: the far end is not tested here.
                 If EnX.Count = 1 And OvsP1 Then
                     'しきい値上 交点一つ
                     LpDwnPath.Add(EnX(0))
-                    LpDwnStr1.Add(LW)
+                    LpDwnStr1.Add(PathCd)
                     If LastEntFlg And FinThrough Then
                         '終端まで抜き
-                        LpDwnPath.Add(GetOtherEdge(Ent, SearchStP)) : LpDwnStr1.Add(LW)
+                        LpDwnPath.Add(GetOtherEdge(Ent, SearchStP)) : LpDwnStr1.Add(PathCd)
                         LpDwnPath.Add(CreatePosXY(Xofs, GetAftXY(LpDwnPath).Y))
                         LpDwnStr1.Add("0")
                     Else
@@ -247,7 +247,7 @@ Partial Public Class FormDraw
                     LpDwnPath.Add(EnX(0)) : LpDwnStr1.Add("1")
                 ElseIf EnX.Count = 2 And OvsP1 Then
                     'しきい値上 交点二つ
-                    LpDwnPath.Add(EnX(0)) : LpDwnStr1.Add(LW)
+                    LpDwnPath.Add(EnX(0)) : LpDwnStr1.Add(PathCd)
                     LpDwnPath.Add(EnX(0).ShiftPnt(0, Rb)) : LpDwnStr1.Add("1")
                     LpDwnPath.Add(EnX(1).ShiftPnt(0, Rb)) : LpDwnStr1.Add("0")
                     LpDwnPath.Add(EnX(1)) : LpDwnStr1.Add("1")
@@ -255,10 +255,10 @@ Partial Public Class FormDraw
                     'しきい値下 交点二つ
                     LpDwnPath.Add(EnX(0).ShiftPnt(0, Rb)) : LpDwnStr1.Add("0")
                     LpDwnPath.Add(EnX(0)) : LpDwnStr1.Add("1")
-                    LpDwnPath.Add(EnX(1)) : LpDwnStr1.Add(LW)
+                    LpDwnPath.Add(EnX(1)) : LpDwnStr1.Add(PathCd)
                     If LastEntFlg And FinThrough Then
                         '終端まで抜き
-                        LpDwnPath.Add(GetOtherEdge(Ent, SearchStP)) : LpDwnStr1.Add(LW)
+                        LpDwnPath.Add(GetOtherEdge(Ent, SearchStP)) : LpDwnStr1.Add(PathCd)
                         LpDwnPath.Add(CreatePosXY(Xofs, GetAftXY(LpDwnPath).Y))
                         LpDwnStr1.Add("0")
                     Else
@@ -268,7 +268,7 @@ Partial Public Class FormDraw
                 SearchStP = GetOtherEdge(Ent, SearchStP)
                 If SearchStP.Y < Slc + ErrRng Then
                     LpDwnPath.Add(SearchStP)
-                    LpDwnStr1.Add(LW)
+                    LpDwnStr1.Add(PathCd)
                 End If
             Next
             ' There is no code-based reset of CountZeroFlg here, so any remaining crossing keeps
