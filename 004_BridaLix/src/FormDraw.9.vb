@@ -127,7 +127,7 @@ Partial Public Class FormDraw
         Next
         PntList.TgrPath = False
 
-        Dim RightCrsXY = GetEntFromPickPnt()
+        Dim PickEnts = GetEntFromPickPnt()
         Dim strP As Point2D = PickPnt(0).Clone
         Dim endP As Point2D = PickPnt(PickPnt.Count - 1).Clone
         ' The finishing pitch is read through EvaluateFormula, and Math.Abs below turns a negative
@@ -136,8 +136,8 @@ Partial Public Class FormDraw
 
         pitchSp = Math.Abs(pitchSp)
         ' Points along the picked contour, one list starting from each end.
-        Dim xyl_1 = GetDotList(strP, RightCrsXY, pitchSp)
-        Dim xyl_2 = GetDotList(endP, RightCrsXY, pitchSp)
+        Dim xyl_1 = GetDotList(strP, PickEnts, pitchSp)
+        Dim xyl_2 = GetDotList(endP, PickEnts, pitchSp)
         Dim xyl_3 As New List(Of Point2D)
         ' Takes the i-th point from each end in turn, so the pass alternates between the two sides
         ' and stops once they are within one pitch of each other. xyl_2 must hold at least as many
@@ -267,13 +267,13 @@ Partial Public Class FormDraw
             xyl2.Add(v.ShiftPnt(-clear, 0))
         Next
         PntList.TgrPath = False
-        Dim RightCrsXY = GetEntFromPickPnt()
+        Dim PickEnts = GetEntFromPickPnt()
         Dim strP As Point2D = PickPnt(0).Clone
         Dim endP As Point2D = PickPnt(PickPnt.Count - 1).Clone
         Dim pitchSp = Val(EvaluateFormula(NumInput("仕上の隣接ピッチを設定", "1", 1)))
         pitchSp = Math.Abs(pitchSp)
-        Dim xyl_1 = GetDotList(strP, RightCrsXY, pitchSp)
-        Dim xyl_2 = GetDotList(endP, RightCrsXY, pitchSp)
+        Dim xyl_1 = GetDotList(strP, PickEnts, pitchSp)
+        Dim xyl_2 = GetDotList(endP, PickEnts, pitchSp)
         Dim xyl_3 As New List(Of Point2D)
         For i = 0 To xyl_1.Count - 1
             Dim lnP1 = xyl_1(i)
@@ -392,13 +392,13 @@ Partial Public Class FormDraw
             xyl2.Add(v.ShiftPnt(clear, 0))
         Next
         PntList.TgrPath = False
-        Dim RightCrsXY = GetEntFromPickPnt()
+        Dim PickEnts = GetEntFromPickPnt()
         Dim strP As Point2D = PickPnt(0).Clone
         Dim endP As Point2D = PickPnt(PickPnt.Count - 1).Clone
         Dim pitchSp = Val(EvaluateFormula(NumInput("仕上の隣接ピッチを設定", "1", 1)))
         pitchSp = Math.Abs(pitchSp)
-        Dim xyl_1 = GetDotList(strP, RightCrsXY, pitchSp)
-        Dim xyl_2 = GetDotList(endP, RightCrsXY, pitchSp)
+        Dim xyl_1 = GetDotList(strP, PickEnts, pitchSp)
+        Dim xyl_2 = GetDotList(endP, PickEnts, pitchSp)
         Dim xyl_3 As New List(Of Point2D)
         For i = 0 To xyl_1.Count - 1
             Dim lnP1 = xyl_1(i)
