@@ -230,10 +230,10 @@ Partial Public Class FormDraw
         Dim OperationPnt As Point2D = SnapPnt
         Dim OpPY As Double = SnapPnt.Y
         Dim WorkBasePY As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).Y
-        Dim RngYPix As Single = Geom.AxisRngArr()(1)
+        Dim RatioY As Single = Geom.AxisRngArr()(1)
         ' The suggested threshold is the snap point's offset from the chosen UCS origin, scaled by
         ' the Y range factor.
-        Dim HbC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RngYPix), 1))
+        Dim HbC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RatioY), 1))
         Dim PitchPix As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
         If PitchPix = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
@@ -287,8 +287,8 @@ Partial Public Class FormDraw
         Dim OperationPnt As Point2D = SnapPnt
         Dim OpPY As Double = SnapPnt.Y
         Dim WorkBasePY As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).Y
-        Dim RngYPix As Single = Geom.AxisRngArr()(1)
-        Dim HbC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RngYPix), 1))
+        Dim RatioY As Single = Geom.AxisRngArr()(1)
+        Dim HbC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RatioY), 1))
         Dim PitchPix As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
         If PitchPix = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
@@ -337,10 +337,10 @@ Partial Public Class FormDraw
         Dim OpPX As Double = SnapPnt.X
         Dim OperationPnt As Point2D = SnapPnt
         Dim WorkBasePX As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).X
-        Dim RngXPix As Single = Geom.AxisRngArr()(0)
+        Dim RatioX As Single = Geom.AxisRngArr()(0)
         ' Here the threshold is compared with X. The default is the snap X offset from the UCS
         ' origin, scaled by the X range factor.
-        Dim InvC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RngXPix), 1))
+        Dim InvC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
         Dim PitchPix As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
         If PitchPix = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
@@ -388,8 +388,8 @@ Partial Public Class FormDraw
         Dim OpPX As Double = SnapPnt.X
         Dim OperationPnt As Point2D = SnapPnt
         Dim WorkBasePX As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).X
-        Dim RngXPix As Single = Geom.AxisRngArr()(0)
-        Dim InvC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RngXPix), 1))
+        Dim RatioX As Single = Geom.AxisRngArr()(0)
+        Dim InvC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
         Dim PitchPix As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
         If PitchPix = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
