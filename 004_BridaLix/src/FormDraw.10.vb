@@ -234,14 +234,14 @@ Partial Public Class FormDraw
         ' The suggested threshold is the snap point's offset from the chosen UCS origin, scaled by
         ' the Y range factor.
         Dim HbC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RatioY), 1))
-        Dim PitchPix As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
-        If PitchPix = 0 Then Exit Sub
+        Dim Pitch As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
+        If Pitch = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
-        ' Layer n is the picked points shifted by n*PitchPix, up to 256 layers. A point is dropped
+        ' Layer n is the picked points shifted by n*Pitch, up to 256 layers. A point is dropped
         ' from a layer once it passes the threshold, so later layers can be empty and add nothing.
         For n As Integer = 0 To 255
             Dim ListXY As New List(Of Point2D)
-            Dim YPitchSize As Single = n * PitchPix
+            Dim YPitchSize As Single = n * Pitch
             For Each PX As Point2D In PickPnt.ToArray
                 If PX.Y - YPitchSize >= HbC Then
                     ListXY.Add(PX.ShiftPnt(0, -YPitchSize))
@@ -289,12 +289,12 @@ Partial Public Class FormDraw
         Dim WorkBasePY As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).Y
         Dim RatioY As Single = Geom.AxisRngArr()(1)
         Dim HbC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RatioY), 1))
-        Dim PitchPix As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
-        If PitchPix = 0 Then Exit Sub
+        Dim Pitch As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
+        If Pitch = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
         For n As Integer = 0 To 255
             Dim ListXY As New List(Of Point2D)
-            Dim YPitchSize As Single = n * PitchPix
+            Dim YPitchSize As Single = n * Pitch
             For Each PX As Point2D In PickPnt.ToArray
                 ' This is the mirror of the upward slide: the points move by +Y while they stay at
                 ' or below the threshold.
@@ -341,12 +341,12 @@ Partial Public Class FormDraw
         ' Here the threshold is compared with X. The default is the snap X offset from the UCS
         ' origin, scaled by the X range factor.
         Dim InvC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
-        Dim PitchPix As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
-        If PitchPix = 0 Then Exit Sub
+        Dim Pitch As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
+        If Pitch = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
         For n As Integer = 0 To 255
             Dim ListXY As New List(Of Point2D)
-            Dim XPitchSize As Single = n * PitchPix
+            Dim XPitchSize As Single = n * Pitch
             For Each PX As Point2D In PickPnt.ToArray
                 ' Points move by -X and are kept while they stay at or above the threshold.
                 If PX.X - XPitchSize >= InvC Then
@@ -390,12 +390,12 @@ Partial Public Class FormDraw
         Dim WorkBasePX As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).X
         Dim RatioX As Single = Geom.AxisRngArr()(0)
         Dim InvC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
-        Dim PitchPix As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
-        If PitchPix = 0 Then Exit Sub
+        Dim Pitch As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
+        If Pitch = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
         For n As Integer = 0 To 255
             Dim ListXY As New List(Of Point2D)
-            Dim XPitchSize As Single = n * PitchPix
+            Dim XPitchSize As Single = n * Pitch
             For Each PX As Point2D In PickPnt.ToArray
                 ' Points move by +X and are kept while they stay at or below the threshold.
                 If PX.X + XPitchSize <= InvC Then
