@@ -233,7 +233,7 @@ Partial Public Class FormDraw
         Dim RatioY As Single = Geom.AxisRngArr()(1)
         ' The suggested threshold is the snap point's offset from the chosen UCS origin, scaled by
         ' the Y range factor.
-        Dim HbC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RatioY), 1))
+        Dim Thresh As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RatioY), 1))
         Dim Pitch As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
         If Pitch = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
@@ -243,7 +243,7 @@ Partial Public Class FormDraw
             Dim ListXY As New List(Of Point2D)
             Dim YPitchSize As Single = n * Pitch
             For Each PX As Point2D In PickPnt.ToArray
-                If PX.Y - YPitchSize >= HbC Then
+                If PX.Y - YPitchSize >= Thresh Then
                     ListXY.Add(PX.ShiftPnt(0, -YPitchSize))
                 End If
             Next
@@ -288,7 +288,7 @@ Partial Public Class FormDraw
         Dim OpPY As Double = SnapPnt.Y
         Dim WorkBasePY As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).Y
         Dim RatioY As Single = Geom.AxisRngArr()(1)
-        Dim HbC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RatioY), 1))
+        Dim Thresh As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPY - WorkBasePY) * RatioY), 1))
         Dim Pitch As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
         If Pitch = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
@@ -298,7 +298,7 @@ Partial Public Class FormDraw
             For Each PX As Point2D In PickPnt.ToArray
                 ' This is the mirror of the upward slide: the points move by +Y while they stay at
                 ' or below the threshold.
-                If PX.Y + YPitchSize <= HbC Then
+                If PX.Y + YPitchSize <= Thresh Then
                     ListXY.Add(PX.ShiftPnt(0, YPitchSize))
                 End If
             Next
@@ -340,7 +340,7 @@ Partial Public Class FormDraw
         Dim RatioX As Single = Geom.AxisRngArr()(0)
         ' Here the threshold is compared with X. The default is the snap X offset from the UCS
         ' origin, scaled by the X range factor.
-        Dim InvC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
+        Dim Thresh As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
         Dim Pitch As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
         If Pitch = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
@@ -349,7 +349,7 @@ Partial Public Class FormDraw
             Dim XPitchSize As Single = n * Pitch
             For Each PX As Point2D In PickPnt.ToArray
                 ' Points move by -X and are kept while they stay at or above the threshold.
-                If PX.X - XPitchSize >= InvC Then
+                If PX.X - XPitchSize >= Thresh Then
                     ListXY.Add(PX.ShiftPnt(-XPitchSize, 0))
                 End If
             Next
@@ -389,7 +389,7 @@ Partial Public Class FormDraw
         Dim OperationPnt As Point2D = SnapPnt
         Dim WorkBasePX As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).X
         Dim RatioX As Single = Geom.AxisRngArr()(0)
-        Dim InvC As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
+        Dim Thresh As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
         Dim Pitch As Single = Val(NumInput("ピッチをセットして下さい", ".5", 1))
         If Pitch = 0 Then Exit Sub
         Dim GuideCrvXY As New List(Of List(Of Point2D))
@@ -398,7 +398,7 @@ Partial Public Class FormDraw
             Dim XPitchSize As Single = n * Pitch
             For Each PX As Point2D In PickPnt.ToArray
                 ' Points move by +X and are kept while they stay at or below the threshold.
-                If PX.X + XPitchSize <= InvC Then
+                If PX.X + XPitchSize <= Thresh Then
                     ListXY.Add(PX.ShiftPnt(XPitchSize, 0))
                 End If
             Next
