@@ -425,9 +425,9 @@ Partial Public Class FormDraw
     Private Sub 右ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 右ToolStripMenuItem.Click
         ' Only a Yes answer counts as True for either option. The two answers are passed in the
         ' order they are asked.
-        Dim CalcMdKz As Boolean = (MsgBox("深さアプローチで切削を行いますか？", MsgBoxStyle.YesNo, "谷・崖確認") = MsgBoxResult.Yes)
+        Dim ChkDpthApp As Boolean = (MsgBox("深さアプローチで切削を行いますか？", MsgBoxStyle.YesNo, "谷・崖確認") = MsgBoxResult.Yes)
         Dim BrcUndercut As Boolean = (MsgBox("切上がりを行いますか？", MsgBoxStyle.YesNo, "切上がり確認") = MsgBoxResult.Yes)
-        SlideRightThrough2nd(CalcMdKz, BrcUndercut)
+        SlideRightThrough2nd(ChkDpthApp, BrcUndercut)
     End Sub
 
 
