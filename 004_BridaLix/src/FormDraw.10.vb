@@ -253,22 +253,20 @@ Partial Public Class FormDraw
         ' come last. For example, pick Y 10, threshold 8 and pitch 0.5 give Y 8, 8.5, 9, 9.5, 10.
         GuideCrvXY.Reverse()
 
-        ' This local PntList hides the shared one, which is why the route flag below is reached
-        ' through Common.
-        Dim PntList As New List(Of Point2D)
-        Dim PathCode As New List(Of String)
+        Dim NewPnts As New List(Of Point2D)
+        Dim NewCodes As New List(Of String)
         For Each aOut As List(Of Point2D) In GuideCrvXY
             For Each MPX As Point2D In aOut
-                PntList.Add(MPX)
-                PathCode.Add("0")
+                NewPnts.Add(MPX)
+                NewCodes.Add("0")
             Next
         Next
-        If PntList.Count = 0 Then
+        If NewPnts.Count = 0 Then
             MsgBox("有効な座標が検出できませんでした('Д')", MsgBoxStyle.OkOnly, "(@_@)")
             Exit Sub
         End If
         Common.PntList.TgrPath = False
-        SetRouteData(PntList, PathCode, Nothing)
+        SetRouteData(NewPnts, NewCodes, Nothing)
     End Sub
 
 
@@ -306,20 +304,20 @@ Partial Public Class FormDraw
         Next
         GuideCrvXY.Reverse()
 
-        Dim PntList As New List(Of Point2D)
-        Dim PathCode As New List(Of String)
+        Dim NewPnts As New List(Of Point2D)
+        Dim NewCodes As New List(Of String)
         For Each aOut As List(Of Point2D) In GuideCrvXY
             For Each MPX As Point2D In aOut
-                PntList.Add(MPX)
-                PathCode.Add("0")
+                NewPnts.Add(MPX)
+                NewCodes.Add("0")
             Next
         Next
-        If PntList.Count = 0 Then
+        If NewPnts.Count = 0 Then
             MsgBox("有効な座標が検出できませんでした('Д')", MsgBoxStyle.OkOnly, "(@_@)")
             Exit Sub
         End If
         Common.PntList.TgrPath = False
-        SetRouteData(PntList, PathCode, Nothing)
+        SetRouteData(NewPnts, NewCodes, Nothing)
     End Sub
 
     Private Sub ドットスライド右ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ドットスライド右ToolStripMenuItem.Click
@@ -357,20 +355,20 @@ Partial Public Class FormDraw
         Next
         GuideCrvXY.Reverse()
 
-        Dim PntList As New List(Of Point2D)
-        Dim PathCode As New List(Of String)
+        Dim NewPnts As New List(Of Point2D)
+        Dim NewCodes As New List(Of String)
         For Each aOut As List(Of Point2D) In GuideCrvXY
             For Each MPX As Point2D In aOut
-                PntList.Add(MPX)
-                PathCode.Add("0")
+                NewPnts.Add(MPX)
+                NewCodes.Add("0")
             Next
         Next
-        If PntList.Count = 0 Then
+        If NewPnts.Count = 0 Then
             MsgBox("有効な座標が検出できませんでした('Д')", MsgBoxStyle.OkOnly, "(@_@)")
             Exit Sub
         End If
         Common.PntList.TgrPath = False
-        SetRouteData(PntList, PathCode, Nothing)
+        SetRouteData(NewPnts, NewCodes, Nothing)
     End Sub
 
     Private Sub ドットスライド左ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ドットスライド左ToolStripMenuItem.Click
@@ -406,20 +404,20 @@ Partial Public Class FormDraw
         Next
         GuideCrvXY.Reverse()
 
-        Dim PntList As New List(Of Point2D)
-        Dim PathCode As New List(Of String)
+        Dim NewPnts As New List(Of Point2D)
+        Dim NewCodes As New List(Of String)
         For Each aOut As List(Of Point2D) In GuideCrvXY
             For Each MPX As Point2D In aOut
-                PntList.Add(MPX)
-                PathCode.Add("0")
+                NewPnts.Add(MPX)
+                NewCodes.Add("0")
             Next
         Next
-        If PntList.Count = 0 Then
+        If NewPnts.Count = 0 Then
             MsgBox("有効な座標が検出できませんでした('Д')", MsgBoxStyle.OkOnly, "(@_@)")
             Exit Sub
         End If
         Common.PntList.TgrPath = False
-        SetRouteData(PntList, PathCode, Nothing)
+        SetRouteData(NewPnts, NewCodes, Nothing)
     End Sub
 
     Private Sub 右ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 右ToolStripMenuItem.Click
