@@ -13,8 +13,6 @@ Partial Public Class FormDraw
         If PickPnt.Count = 0 Then Exit Sub
         '最大最小エンティティを取得
         Dim SelectEntity As List(Of EntDraw) = GetEntFromPickPnt()
-        Dim EntMaxX As Double = GetMaxX(SelectEntity)
-        Dim EntMinX As Double = GetMinX(SelectEntity)
         Dim EntMeanY As Double = (GetMaxY(SelectEntity) + GetMinY(SelectEntity)) * 0.5
 
         ' The prompt shows the mean Y in NC units, and PicPosY maps the answer back to picture
