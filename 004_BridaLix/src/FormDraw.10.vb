@@ -225,7 +225,6 @@ Partial Public Class FormDraw
                 End If
             End If
         Next
-        Dim OperationPnt As Point2D = SnapPnt
         Dim OpPY As Double = SnapPnt.Y
         Dim WorkBasePY As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).Y
         Dim RatioY As Single = Geom.AxisRngArr()(1)
@@ -280,7 +279,6 @@ Partial Public Class FormDraw
                 End If
             End If
         Next
-        Dim OperationPnt As Point2D = SnapPnt
         Dim OpPY As Double = SnapPnt.Y
         Dim WorkBasePY As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).Y
         Dim RatioY As Single = Geom.AxisRngArr()(1)
@@ -331,7 +329,6 @@ Partial Public Class FormDraw
             End If
         Next
         Dim OpPX As Double = SnapPnt.X
-        Dim OperationPnt As Point2D = SnapPnt
         Dim WorkBasePX As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).X
         Dim RatioX As Single = Geom.AxisRngArr()(0)
         ' Here the threshold is compared with X. The default is the snap X offset from the UCS
@@ -382,7 +379,6 @@ Partial Public Class FormDraw
             End If
         Next
         Dim OpPX As Double = SnapPnt.X
-        Dim OperationPnt As Point2D = SnapPnt
         Dim WorkBasePX As Double = PictUCS(MyConsole.ComboBox1.SelectedIndex).X
         Dim RatioX As Single = Geom.AxisRngArr()(0)
         Dim Thresh As Double = Val(NumInput("タテ軸しきい値を設定してください(ワーク境界面)", NumNC((OpPX - WorkBasePX) * RatioX), 1))
