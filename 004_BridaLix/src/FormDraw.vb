@@ -81,6 +81,6 @@ Partial Public Class FormDraw
     Private TgrShowIndex As Boolean
     Private _anchorX As Integer
     Private _anchorY As Integer
-    Private OffsetX As Integer
-    Private OffsetY As Integer
+    Private LastMouseX As Integer
+    Private LastMouseY As Integer
 End Class

@@ -243,7 +243,7 @@ Partial Public Class FormDraw
     Private Sub PictureBox1_MouseMove(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseMove
         ' Repeated events at the same pixel are dropped, so a drag that has not moved does not
         ' redraw.
-        If OffsetX = e.X And OffsetY = e.Y Then Exit Sub '移動量なし＝あらゆる反映不要
+        If LastMouseX = e.X And LastMouseY = e.Y Then Exit Sub '移動量なし＝あらゆる反映不要
         Select Case e.Button
             Case MouseButtons.Middle 'Move Pict
                 _hintTip.Active = False
@@ -282,8 +282,8 @@ Partial Public Class FormDraw
                 _anchorX = e.X
                 _anchorY = e.Y
         End Select
-        OffsetX = e.X
-        OffsetY = e.Y
+        LastMouseX = e.X
+        LastMouseY = e.Y
     End Sub
 
 
