@@ -214,8 +214,7 @@ Partial Public Class FormDraw
 
 
     ''' <summary>
-    ''' Sideways roughing plus finishing. Here x holds the vertical start and y the horizontal
-    ''' boundary, so CreatePosXY takes (y, x).
+    ''' Sideways roughing plus finishing.
     ''' </summary>
     Public Sub D_GenRight()
         If PickPnt Is Nothing OrElse PickPnt.Count = 0 Then Exit Sub
@@ -224,21 +223,21 @@ Partial Public Class FormDraw
         Dim x2 = GetMaxX(s_)
         Dim x1 = GetMinX(s_)
         Dim y1 = (GetMaxY(s_) + GetMinY(s_)) * 0.5
-        Dim x = PicPosY(Val(NumInput("タテ始点を設定", NumNC(NcdPosY(y1)), 1)))
-        Dim y = PicPosX(Val(NumInput("ヨコ-加工境界を指定", NumNC(NcdPosX(GetMinX(s_))), 1)))
+        Dim y = PicPosY(Val(NumInput("タテ始点を設定", NumNC(NcdPosY(y1)), 1)))
+        Dim x = PicPosX(Val(NumInput("ヨコ-加工境界を指定", NumNC(NcdPosX(GetMinX(s_))), 1)))
         ' Moves the boundary right by the clearance. The -clear shift below moves the points back
         ' by the same amount.
-        y += clear
-        Dim xy As Point2D = CreatePosXY(y, x)
-        Dim xySftEnt = {XY_Line(y, GetMinY(s_), y, GetMaxY(s_))}.ToList
-        Dim spX As Single = Val(NumInput("隣接ピッチ(タテ方向)を設定", NumNC((GetMaxY(s_) - GetMinY(s_)) * 0.1), 1))
-        Dim spY As Single = Val(NumInput("深さピッチ(ヨコ方向)を設定", NumNC((GetMaxX(s_) - GetMinX(s_)) * 0.1), 1))
+        x += clear
+        Dim xy As Point2D = CreatePosXY(x, y)
+        Dim xySftEnt = {XY_Line(x, GetMinY(s_), x, GetMaxY(s_))}.ToList
+        Dim spY As Single = Val(NumInput("隣接ピッチ(タテ方向)を設定", NumNC((GetMaxY(s_) - GetMinY(s_)) * 0.1), 1))
+        Dim spX As Single = Val(NumInput("深さピッチ(ヨコ方向)を設定", NumNC((GetMaxX(s_) - GetMinX(s_)) * 0.1), 1))
 
-        If spY = 0 Or spX = 0 Then Exit Sub
+        If spX = 0 Or spY = 0 Then Exit Sub
 
         Dim hzList As New List(Of EntDraw)
 
-        For Each v In GetDotList(xy, xySftEnt, spX)
+        For Each v In GetDotList(xy, xySftEnt, spY)
             Dim tle = XY_Line(v.X, v.Y, GetMaxX(s_), v.Y)
             Dim enx = EntCrossByList(tle, s_, False)
             If enx IsNot Nothing Then
@@ -256,10 +255,10 @@ Partial Public Class FormDraw
         hzList.AddRange(s_)
         Dim xyList As New List(Of Point2D)
         For j = 0 To 255
-            Dim dst = j * spY
+            Dim dst = j * spX
             Dim w = ListListCross(GetDiffEntList(xySftEnt, dst, 0), hzList)
             If w.Count = 0 Then Exit For
-            RefDistSortXY(w, CreatePosXY(y + dst, x))
+            RefDistSortXY(w, CreatePosXY(x + dst, y))
             xyList.AddRange(w)
         Next
         Dim xyl2 As New List(Of Point2D)
