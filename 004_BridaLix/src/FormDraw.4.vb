@@ -91,16 +91,15 @@ Partial Public Class FormDraw
                 SetPickPnt(aXy)
             Case Keys.I 'Activeな要素を設定
                 Dim aXy As New Point2D
-                ' Same as the A key but starting from SnapPnt without rounding. Here DelY
-                ' carries the X-axis value and DelX the Y-axis value.
-                Dim DelY As Double = (SnapPnt.X - GetOffSet()(0)) * Geom.AxisRngArr(0)
-                DelY = Val(NumInput(Geom.KeyAbsArray(0) & "の値を入力", NumNC(DelY), 1))
-                aXy.X = DelY / Geom.AxisRngArr(0) + GetOffSet()(0)
+                ' Same as the A key but starting from SnapPnt without rounding.
+                Dim DelX As Double = (SnapPnt.X - GetOffSet()(0)) * Geom.AxisRngArr(0)
+                DelX = Val(NumInput(Geom.KeyAbsArray(0) & "の値を入力", NumNC(DelX), 1))
+                aXy.X = DelX / Geom.AxisRngArr(0) + GetOffSet()(0)
 
-                Dim DelX As Double = (SnapPnt.Y - GetOffSet()(1)) * Geom.AxisRngArr(1)
+                Dim DelY As Double = (SnapPnt.Y - GetOffSet()(1)) * Geom.AxisRngArr(1)
 
-                DelX = Val(NumInput(Geom.KeyAbsArray(1) & "の値を入力", NumNC(DelX), 1))
-                aXy.Y = DelX / Geom.AxisRngArr(1) + GetOffSet()(1)
+                DelY = Val(NumInput(Geom.KeyAbsArray(1) & "の値を入力", NumNC(DelY), 1))
+                aXy.Y = DelY / Geom.AxisRngArr(1) + GetOffSet()(1)
 
                 SetPickPnt(aXy)
 
