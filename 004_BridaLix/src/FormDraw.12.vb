@@ -5,7 +5,7 @@ Partial Public Class FormDraw
 
     ''' <summary>
     ''' Builds one route of passes against a vertical boundary at x1. Each pass walks the picked
-    ''' entities from a start shifted ntarget * PitchY along X, cuts on the inside and retracts
+    ''' entities from a start shifted ntarget * PitchX along X, cuts on the inside and retracts
     ''' MergeHalf past the boundary. IniCut makes the move to the start a cut. FinThrough lets the
     ''' last entity finish at its far end instead of retracting.
     ''' </summary>
@@ -25,10 +25,10 @@ Partial Public Class FormDraw
         Dim LX = XY_Line(x1 + Common.ErrRng, GetMaxY(EnhanceLineArc), x1 + Common.ErrRng, GetMinY(EnhanceLineArc))
 
         Dim RY = PickPnt(0).Y
-        Dim PitchY As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
+        Dim PitchX As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
 
         ' A zero pitch would give 301 identical passes.
-        If PitchY = 0 Then Exit Sub
+        If PitchX = 0 Then Exit Sub
 
         Dim EntSel = GetEntFromPickPnt()
 
@@ -41,11 +41,11 @@ Partial Public Class FormDraw
             Dim TgtVw As New List(Of String)
             ' The offset grows linearly. With pitch 0.5, pass 3 lies 1.5 from the pick point,
             ' along X here, as RefVal shows.
-            Dim Yc = ntarget * PitchY
-            Dim Xc = CSng(0)
-            Dim RefPnt = PickPnt(0).ShiftPnt(Yc, Xc)
-            Dim RefVal = PickPnt(0).X + Yc
-            Dim ThisEntSel = DiffEntList(EntSel, Yc, Xc)
+            Dim Xc = ntarget * PitchX
+            Dim Yc = CSng(0)
+            Dim RefPnt = PickPnt(0).ShiftPnt(Xc, Yc)
+            Dim RefVal = PickPnt(0).X + Xc
+            Dim ThisEntSel = DiffEntList(EntSel, Xc, Yc)
             Dim NoEntAtX = True
             ' Every pass opens with a rapid ("0") at the retract column x1 + MergeHalf on the pick
             ' row RY.
