@@ -6,8 +6,6 @@ Partial Public Class FormDraw
     Private Function GetOtherEdge(ByVal VarEnt As EntDraw, ByVal VarPos As Point2D) As Point2D
         Select Case VarEnt.EntType
             Case "LINE", "ARC"
-                VarPos.Distance(VarEnt.PosStart)
-                VarPos.Distance(VarEnt.PosEnd)
                 ' Returns the end farther from VarPos. When neither end is within ErrRng the
                 ' result is Nothing.
                 If VarPos.Distance(VarEnt.PosStart) <= ErrRng Then Return VarEnt.PosEnd.Clone
