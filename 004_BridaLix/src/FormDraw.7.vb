@@ -19,8 +19,7 @@ Partial Public Class FormDraw
             Dim DisSta As Double = VarPos.Distance(VarEnt.PosStart)
             Dim DisEnd As Double = VarPos.Distance(VarEnt.PosEnd)
             ' On equal distances PosEnd is chosen.
-            Dim Temp = IIf(DisSta < DisEnd, VarEnt.PosStart, VarEnt.PosEnd)
-            Return CType(Temp, Point2D)
+            Return CType(IIf(DisSta < DisEnd, VarEnt.PosStart, VarEnt.PosEnd), Point2D)
         Else
             Return Nothing
         End If
