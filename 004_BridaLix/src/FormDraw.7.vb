@@ -181,17 +181,17 @@ Partial Public Class FormDraw
                     Dim BufH As Double = 0
                     Dim BufV As Double = 0
                     For Each dataXac As String In dataSplit
-                        Dim dataLen As String() = Split(SeparateClm(dataXac), "\")
-                        Select Case dataLen(0)
+                        Dim Word As String() = Split(SeparateClm(dataXac), "\")
+                        Select Case Word(0)
                             Case "R"
                                 ' An R field met before a full H/V pair decides the arc by radius.
-                                ListBack.Add(CreateArcCW(PickPnt(index - 1), PickPnt(index), Val(dataLen(1))))
+                                ListBack.Add(CreateArcCW(PickPnt(index - 1), PickPnt(index), Val(Word(1))))
                                 Exit For
                             Case "H"
-                                BufH = Val(dataLen(1))
+                                BufH = Val(Word(1))
                                 MngEnt += 1
                             Case "V"
-                                BufV = Val(dataLen(1))
+                                BufV = Val(Word(1))
                                 MngEnt += 1
                         End Select
                         If MngEnt = 2 Then
@@ -204,16 +204,16 @@ Partial Public Class FormDraw
                     Dim BufH As Double = 0
                     Dim BufV As Double = 0
                     For Each dataXac As String In dataSplit
-                        Dim dataLen As String() = Split(SeparateClm(dataXac), "\")
-                        Select Case dataLen(0)
+                        Dim Word As String() = Split(SeparateClm(dataXac), "\")
+                        Select Case Word(0)
                             Case "R"
-                                ListBack.Add(CreateArcCCW(PickPnt(index - 1), PickPnt(index), Val(dataLen(1))))
+                                ListBack.Add(CreateArcCCW(PickPnt(index - 1), PickPnt(index), Val(Word(1))))
                                 Exit For
                             Case "H"
-                                BufH = Val(dataLen(1))
+                                BufH = Val(Word(1))
                                 MngEnt += 1
                             Case "V"
-                                BufV = Val(dataLen(1))
+                                BufV = Val(Word(1))
                                 MngEnt += 1
                         End Select
                         If MngEnt = 2 Then
