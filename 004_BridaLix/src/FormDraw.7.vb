@@ -177,7 +177,7 @@ Partial Public Class FormDraw
                     If dataSplit(0) = "0" Then TempEnt.L_Width = -1
                     ListBack.Add(TempEnt)
                 Case "2"
-                    Dim MngEnt As Integer = 0
+                    Dim HVCount As Integer = 0
                     Dim BufH As Double = 0
                     Dim BufV As Double = 0
                     For Each dataXac As String In dataSplit
@@ -189,18 +189,18 @@ Partial Public Class FormDraw
                                 Exit For
                             Case "H"
                                 BufH = Val(Word(1))
-                                MngEnt += 1
+                                HVCount += 1
                             Case "V"
                                 BufV = Val(Word(1))
-                                MngEnt += 1
+                                HVCount += 1
                         End Select
-                        If MngEnt = 2 Then
+                        If HVCount = 2 Then
                             ListBack.Add(CreateArc(PickPnt(index - 1), PickPnt(index), BufH, BufV))
                             Exit For
                         End If
                     Next
                 Case "3"
-                    Dim MngEnt As Integer = 0
+                    Dim HVCount As Integer = 0
                     Dim BufH As Double = 0
                     Dim BufV As Double = 0
                     For Each dataXac As String In dataSplit
@@ -211,12 +211,12 @@ Partial Public Class FormDraw
                                 Exit For
                             Case "H"
                                 BufH = Val(Word(1))
-                                MngEnt += 1
+                                HVCount += 1
                             Case "V"
                                 BufV = Val(Word(1))
-                                MngEnt += 1
+                                HVCount += 1
                         End Select
-                        If MngEnt = 2 Then
+                        If HVCount = 2 Then
                             ListBack.Add(IJK_ArcCCW(PickPnt(index - 1), PickPnt(index), BufH, BufV))
                             Exit For
                         End If
@@ -243,7 +243,7 @@ Partial Public Class FormDraw
                     If FlgCode(0) = "0" Then EntSub.L_Width = -1
                     ListBack.Add(EntSub)
                 Case "2", "3"
-                    Dim MngEnt As Integer = 0
+                    Dim HVCount As Integer = 0
                     Dim BufH As Double = 0
                     Dim BufV As Double = 0
                     For Each dataXac As String In FlgCode
@@ -251,21 +251,21 @@ Partial Public Class FormDraw
                         Select Case dataSplit(0)
                             Case "H"
                                 BufH = Val(dataSplit(1))
-                                MngEnt += 1
+                                HVCount += 1
                             Case "V"
                                 BufV = Val(dataSplit(1))
-                                MngEnt += 1
+                                HVCount += 1
                         End Select
                     Next
                     ' Both H and V present take precedence. Otherwise the second comma field, with
                     ' R removed, is the radius.
-                    If MngEnt = 2 And FlgCode(0) = "2" Then
+                    If HVCount = 2 And FlgCode(0) = "2" Then
                         ListBack.Add(CreateArc(PosA, PosB, BufH, BufV))
-                    ElseIf MngEnt = 2 And FlgCode(0) = "3" Then
+                    ElseIf HVCount = 2 And FlgCode(0) = "3" Then
                         ListBack.Add(IJK_ArcCCW(PosA, PosB, BufH, BufV))
-                    ElseIf MngEnt <> 2 And FlgCode(0) = "2" Then
+                    ElseIf HVCount <> 2 And FlgCode(0) = "2" Then
                         ListBack.Add(CreateArcCW(PosA, PosB, Val(Replace(FlgCode(1), "R", ""))))
-                    ElseIf MngEnt <> 2 And FlgCode(0) = "3" Then
+                    ElseIf HVCount <> 2 And FlgCode(0) = "3" Then
                         ListBack.Add(CreateArcCCW(PosA, PosB, Val(Replace(FlgCode(1), "R", ""))))
                     End If
                 Case Else
