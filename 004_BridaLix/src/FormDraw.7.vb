@@ -276,29 +276,29 @@ Partial Public Class FormDraw
     Private Sub ForcedSetXac(ByVal VarXac As String)
         Dim dataSplit As String() = Split(VarXac, vbCrLf)
         Dim UbLim As Integer = UBound(dataSplit)
-        Dim PnnList As New List(Of Point2D)
-        Dim LisIH, LisIV As New List(Of Boolean)
-        Dim LisPHA, LisPSC As New List(Of String)
-        Dim LisPSA As New List(Of Integer)
+        Dim NewPnt As New List(Of Point2D)
+        Dim NewIncH, NewIncV As New List(Of Boolean)
+        Dim NewCode, NewExt As New List(Of String)
+        Dim NewSel As New List(Of Integer)
         For Each dataSingle As String In dataSplit
             Dim data = Split(dataSingle, vbTab)
-            PnnList.Add(CreatePosXY(Val(data(0)), Val(data(1))))
+            NewPnt.Add(CreatePosXY(Val(data(0)), Val(data(1))))
             ' A trailing "i" on a coordinate flags it incremental. Val still reads the leading
             ' number, so "12.5i" gives 12.5. Each line needs non-empty X and Y fields and a third
             ' field.
-            LisIH.Add((StrReverse(data(0)).Substring(0, 1) = "i"))
-            LisIV.Add((StrReverse(data(1)).Substring(0, 1) = "i"))
-            LisPHA.Add(data(2))
-            LisPSA.Add(0)
-            LisPSC.Add("")
+            NewIncH.Add((StrReverse(data(0)).Substring(0, 1) = "i"))
+            NewIncV.Add((StrReverse(data(1)).Substring(0, 1) = "i"))
+            NewCode.Add(data(2))
+            NewSel.Add(0)
+            NewExt.Add("")
         Next
         SetOld()
-        PickPnt = PnnList
-        IncH = LisIH
-        IncV = LisIV
-        PathCode = LisPHA
-        PathCodeSelect = LisPSA
-        ExtPathCode = LisPSC
+        PickPnt = NewPnt
+        IncH = NewIncH
+        IncV = NewIncV
+        PathCode = NewCode
+        PathCodeSelect = NewSel
+        ExtPathCode = NewExt
         RefreshOutPut()
         ' The caret goes to the end of the text before IndexChange.
         UbLim = Len(PntList.RichTextBox1.Text)
@@ -308,37 +308,37 @@ Partial Public Class FormDraw
     End Sub
     Private Sub SetRouteData(ByVal Pnt As List(Of Point2D), ByVal P_Code As List(Of String), Optional ByVal Ext As List(Of String) = Nothing)
         Dim UbLim As Integer = Pnt.Count - 1
-        Dim PnnList As New List(Of Point2D)
-        Dim LisIH, LisIV As New List(Of Boolean)
-        Dim LisPHA, LisPSC As New List(Of String)
-        Dim LisPSA As New List(Of Integer)
+        Dim NewPnt As New List(Of Point2D)
+        Dim NewIncH, NewIncV As New List(Of Boolean)
+        Dim NewCode, NewExt As New List(Of String)
+        Dim NewSel As New List(Of Integer)
         If Ext Is Nothing Then
             For index = 0 To UbLim
-                PnnList.Add(Pnt(index))
-                LisPHA.Add(P_Code(index))
-                LisIH.Add(False)
-                LisIV.Add(False)
-                LisPSA.Add(0)
-                LisPSC.Add("")
+                NewPnt.Add(Pnt(index))
+                NewCode.Add(P_Code(index))
+                NewIncH.Add(False)
+                NewIncV.Add(False)
+                NewSel.Add(0)
+                NewExt.Add("")
             Next
         Else
             For index = 0 To UbLim
-                PnnList.Add(Pnt(index))
-                LisPHA.Add(P_Code(index))
-                LisIH.Add(False)
-                LisIV.Add(False)
-                LisPSA.Add(0)
+                NewPnt.Add(Pnt(index))
+                NewCode.Add(P_Code(index))
+                NewIncH.Add(False)
+                NewIncV.Add(False)
+                NewSel.Add(0)
             Next
             ' Ext is used as-is and should hold one entry per point, as P_Code must.
-            LisPSC = Ext
+            NewExt = Ext
         End If
         SetOld()
-        PickPnt = PnnList
-        IncH = LisIH
-        IncV = LisIV
-        PathCode = LisPHA
-        PathCodeSelect = LisPSA
-        ExtPathCode = LisPSC
+        PickPnt = NewPnt
+        IncH = NewIncH
+        IncV = NewIncV
+        PathCode = NewCode
+        PathCodeSelect = NewSel
+        ExtPathCode = NewExt
         RefreshOutPut()
         UbLim = Len(PntList.RichTextBox1.Text)
         PntList.RichTextBox1.SelectionStart = UbLim
