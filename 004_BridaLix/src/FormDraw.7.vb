@@ -275,7 +275,6 @@ Partial Public Class FormDraw
     End Function
     Private Sub ForcedSetXac(ByVal VarXac As String)
         Dim dataSplit As String() = Split(VarXac, vbCrLf)
-        Dim UbLim As Integer = UBound(dataSplit)
         Dim NewPnt As New List(Of Point2D)
         Dim NewIncH, NewIncV As New List(Of Boolean)
         Dim NewCode, NewExt As New List(Of String)
@@ -301,8 +300,7 @@ Partial Public Class FormDraw
         ExtPathCode = NewExt
         RefreshOutPut()
         ' The caret goes to the end of the text before IndexChange.
-        UbLim = Len(PntList.RichTextBox1.Text)
-        PntList.RichTextBox1.SelectionStart = UbLim
+        PntList.RichTextBox1.SelectionStart = Len(PntList.RichTextBox1.Text)
         PntList.RichTextBox1.SelectionLength = 0
         PntList.IndexChange()
     End Sub
@@ -340,8 +338,7 @@ Partial Public Class FormDraw
         PathCodeSelect = NewSel
         ExtPathCode = NewExt
         RefreshOutPut()
-        UbLim = Len(PntList.RichTextBox1.Text)
-        PntList.RichTextBox1.SelectionStart = UbLim
+        PntList.RichTextBox1.SelectionStart = Len(PntList.RichTextBox1.Text)
         PntList.RichTextBox1.SelectionLength = 0
         PntList.IndexChange()
     End Sub
