@@ -471,8 +471,7 @@ Partial Public Class FormDraw
         PathCodeSelect = ListSNew
         ExtPathCode = LinkNow
         RefreshOutPut()
-        count = Len(PntList.RichTextBox1.Text)
-        PntList.RichTextBox1.SelectionStart = count
+        PntList.RichTextBox1.SelectionStart = Len(PntList.RichTextBox1.Text)
         PntList.RichTextBox1.SelectionLength = 0
         PntList.IndexChange()
     End Sub
