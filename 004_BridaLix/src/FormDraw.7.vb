@@ -414,8 +414,8 @@ Partial Public Class FormDraw
                 ListSTemp.Add(PathCodeSelect(indexNow))
             End If
         Next
-        Dim DSHUp, DSVUp As Single
-        DSHUp = 0 : DSVUp = 0
+        Dim ShiftH, ShiftV As Single
+        ShiftH = 0 : ShiftV = 0
         Dim DlgSelect As New NinePanel
         DlgSelect.PanelCaptArray = New String() {"↙", "↓", "↘",
                                                  "←", "○", "→",
@@ -427,17 +427,17 @@ Partial Public Class FormDraw
         ' (+0.5, +0.5).
         Select Case DlgSelect.RetIndex
             Case 0, 3, 6
-                DSHUp = -Abs(VarOffset)
+                ShiftH = -Abs(VarOffset)
             Case 2, 5, 8
-                DSHUp = Abs(VarOffset)
+                ShiftH = Abs(VarOffset)
             Case Else
         End Select
         ' The bottom row shifts Y negative and the top row positive.
         Select Case DlgSelect.RetIndex
             Case 0, 1, 2
-                DSVUp = -Abs(VarOffset)
+                ShiftV = -Abs(VarOffset)
             Case 6, 7, 8
-                DSVUp = Abs(VarOffset)
+                ShiftV = Abs(VarOffset)
             Case Else
         End Select
         DlgSelect.Dispose()
@@ -446,7 +446,7 @@ Partial Public Class FormDraw
         Dim data As String() = Split(StrTemp, vbCrLf)
         For Each dataSingle As String In data
             Dim Coord As String() = Split(dataSingle, vbTab)
-            Dim PosXY As Point2D = CreatePosXY(Val(Coord(0)) + DSHUp, Val(Coord(1)) + DSVUp)
+            Dim PosXY As Point2D = CreatePosXY(Val(Coord(0)) + ShiftH, Val(Coord(1)) + ShiftV)
             If PntNew.Count > 0 Then
                 Dim PosHit As Point2D = PntNew(PntNew.Count - 1).Clone
                 ' An offset point landing on the last kept point is skipped so the join holds no
