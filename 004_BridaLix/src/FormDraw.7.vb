@@ -394,7 +394,7 @@ Partial Public Class FormDraw
         ' With the last point selected there is no following segment to offset.
         If count = PickPnt.Count - 1 Then Exit Sub
         Dim PntNew As New List(Of Point2D)
-        Dim CodeNew, LinkNow As New List(Of String)
+        Dim CodeNew, ExtNew As New List(Of String)
         Dim ListSNew As New List(Of Integer)
         Dim IncHNew, IncVNew As New List(Of Boolean)
         Dim PntTemp As New List(Of Point2D)
@@ -407,7 +407,7 @@ Partial Public Class FormDraw
                 ListSNew.Add(PathCodeSelect(indexNow))
                 IncHNew.Add(IncH(indexNow))
                 IncVNew.Add(IncV(indexNow))
-                LinkNow.Add(ExtPathCode(indexNow))
+                ExtNew.Add(ExtPathCode(indexNow))
             Else
                 PntTemp.Add(PickPnt(indexNow))
                 CodeTemp.Add(PathCode(indexNow))
@@ -461,7 +461,7 @@ Partial Public Class FormDraw
             ListSNew.Add(0)
             IncHNew.Add(False)
             IncVNew.Add(False)
-            LinkNow.Add("")
+            ExtNew.Add("")
         Next
         SetOld()
         PickPnt = PntNew
@@ -469,7 +469,7 @@ Partial Public Class FormDraw
         IncV = IncVNew
         PathCode = CodeNew
         PathCodeSelect = ListSNew
-        ExtPathCode = LinkNow
+        ExtPathCode = ExtNew
         RefreshOutPut()
         PntList.RichTextBox1.SelectionStart = Len(PntList.RichTextBox1.Text)
         PntList.RichTextBox1.SelectionLength = 0
