@@ -76,7 +76,7 @@ Partial Public Class FormDraw
         NowPnt.Y = InvY(Y)
         Dim BasePnt As Point2D = Nothing
         Dim TgtDist As Double = NowPnt.Distance(BasePnt)
-        Dim TggTag As New List(Of String)
+        Dim SnapTags As New List(Of String)
         For Each tgte As EntDraw In PictEnt
             If EnhLayer.IndexOf(tgte.Layer).Equals(-1) Then Continue For
             For Each cp As Point2D In tgte.Pos
@@ -84,13 +84,13 @@ Partial Public Class FormDraw
                 ' Points within ErrRng of the best distance share the hint and add their tags once
                 ' each, while a clearly nearer point replaces the list.
                 If Math.Abs(Dist - TgtDist) <= ErrRng Then
-                    If Not TggTag.IndexOf(cp.Tag).Equals(-1) Then Continue For
-                    TggTag.Add(cp.Tag)
+                    If Not SnapTags.IndexOf(cp.Tag).Equals(-1) Then Continue For
+                    SnapTags.Add(cp.Tag)
                 ElseIf Dist < TgtDist Then
                     BasePnt = cp
                     TgtDist = Dist
-                    TggTag = New List(Of String)
-                    TggTag.Add(cp.Tag)
+                    SnapTags = New List(Of String)
+                    SnapTags.Add(cp.Tag)
                 End If
             Next
         Next
@@ -108,19 +108,19 @@ Partial Public Class FormDraw
             Dim Dist As Double = NowPnt.Distance(cp)
             If Math.Abs(Dist - TgtDist) <= ErrRng Then
                 Dim AddTag As String = cp.Tag
-                If Not TggTag.IndexOf(AddTag).Equals(-1) Then Continue For
-                TggTag.Add(AddTag)
+                If Not SnapTags.IndexOf(AddTag).Equals(-1) Then Continue For
+                SnapTags.Add(AddTag)
             ElseIf Dist < TgtDist Then
                 BasePnt.X = cp.X
                 BasePnt.Y = cp.Y
                 TgtDist = Dist
-                TggTag = New List(Of String)
+                SnapTags = New List(Of String)
                 Dim AddTag As String = cp.Tag
-                TggTag.Add(AddTag)
+                SnapTags.Add(AddTag)
             End If
         Next
         SnapPnt = BasePnt
-        _hintTip.SetToolTip(Pict, Join(TggTag.ToArray, vbNewLine))
+        _hintTip.SetToolTip(Pict, Join(SnapTags.ToArray, vbNewLine))
         ' The marker goes on a copy so that Img stays unmarked, and each call starts again from
         ' the plain drawing.
         Dim ReImg As Bitmap = Img.Clone()
