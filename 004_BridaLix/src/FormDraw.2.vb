@@ -97,14 +97,14 @@ Partial Public Class FormDraw
         For Each cp As Point2D In PictCross
             ' A crossing point's Layer holds tab-separated layer names, and the point counts only
             ' when every one of them is visible.
-            Dim tgtln() As String = Split(cp.Layer, vbTab)
-            Dim tgtbl As Boolean = True
-            For Each chk In tgtln
+            Dim CrossLayers() As String = Split(cp.Layer, vbTab)
+            Dim AllShown As Boolean = True
+            For Each chk In CrossLayers
                 If Not EnhLayer.IndexOf(chk).Equals(-1) Then Continue For
-                tgtbl = False
+                AllShown = False
                 Exit For
             Next
-            If Not tgtbl Then Continue For
+            If Not AllShown Then Continue For
             Dim Dist As Double = NowPnt.Distance(cp)
             If Math.Abs(Dist - TgtDist) <= ErrRng Then
                 Dim AddTag As String = cp.Tag
