@@ -126,12 +126,11 @@ Partial Public Class FormDraw
         Dim ReImg As Bitmap = Img.Clone()
         Dim g As Graphics = Graphics.FromImage(ReImg)
         Dim l As Pen = CreatePenACI(SnapColor)
-        Dim WSize As Integer = SnapSize
         ' The marker is centred on the snap point: SnapSize 10 at pixel 100 gives a left edge of
         ' 95. An odd size rounds half to even, so 7 gives 96.5, which becomes 96.
-        Dim zX As Integer = CnvX(BasePnt.X) - WSize * 0.5
-        Dim zY As Integer = CnvY(BasePnt.Y) - WSize * 0.5
-        g.DrawEllipse(l, zX, zY, WSize, WSize)
+        Dim zX As Integer = CnvX(BasePnt.X) - SnapSize * 0.5
+        Dim zY As Integer = CnvY(BasePnt.Y) - SnapSize * 0.5
+        g.DrawEllipse(l, zX, zY, SnapSize, SnapSize)
         l.Dispose()
         g.Dispose()
         Dim OldImg As Image = Pict.Image
