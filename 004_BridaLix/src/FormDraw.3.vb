@@ -70,7 +70,7 @@ Partial Public Class FormDraw
                 ' picks one of them. The chosen entry's first comma field is the draw mode. Both
                 ' lists need an entry for every index of PickPnt, or this line throws outside any
                 ' Try.
-                Dim SRCDT() As String = Split((Split(PathCode(Index), vbTab))(PathCodeSelect(Index)), ",")
+                Dim CodeFld() As String = Split((Split(PathCode(Index), vbTab))(PathCodeSelect(Index)), ",")
 
                 ' LinePen is one of two shared pens, so a dash pattern left by mode 0 would
                 ' otherwise carry over to the next segment.
@@ -86,7 +86,7 @@ Partial Public Class FormDraw
 
                 ' Val returns 0 for a field that does not start with a number, so such a segment
                 ' is drawn dashed.
-                Dim DrawMode As Double = Val(SRCDT(0))
+                Dim DrawMode As Double = Val(CodeFld(0))
 
                 If DrawMode = 0 Then
                     LinePen.DashStyle = DashStyle.Custom  '点線
@@ -106,8 +106,8 @@ Partial Public Class FormDraw
                     ' If field 1 starts with R, it gives a radius. Otherwise fields 1 and 2, with
                     ' their first character stripped, are center offsets from the start point. An
                     ' empty field 1 throws here, before the Try.
-                    If SRCDT(1).Substring(0, 1) = "R" Then
-                        ArcCirR = Val(SRCDT(1).Substring(1))
+                    If CodeFld(1).Substring(0, 1) = "R" Then
+                        ArcCirR = Val(CodeFld(1).Substring(1))
                         ' Arcs with a radius under 2 px are skipped and not drawn at all.
                         If Double.IsNaN(ArcCirR) OrElse ScaleCnv(ArcCirR) < 2 Then Continue For
 
@@ -128,8 +128,8 @@ Partial Public Class FormDraw
                         RotCntXY = RotCntXY.ShiftPnt(MidPnt.X, MidPnt.Y)
 
                     Else
-                        Dim VarX As Double = Val(SRCDT(1).Substring(1))
-                        Dim VarY As Double = Val(SRCDT(2).Substring(1))
+                        Dim VarX As Double = Val(CodeFld(1).Substring(1))
+                        Dim VarY As Double = Val(CodeFld(2).Substring(1))
                         RotCntXY = VarXY0.ShiftPnt(VarX, VarY)
                         ArcCirR = VarXY0.Distance(RotCntXY)
                         If Double.IsNaN(ArcCirR) OrElse ScaleCnv(ArcCirR) < 2 Then Continue For
@@ -201,8 +201,8 @@ Partial Public Class FormDraw
                 ElseIf DrawMode = 3 Then
                     Dim RotCntXY As New Point2D
                     Dim ArcCirR As Double = 0
-                    If SRCDT(1).Substring(0, 1) = "R" Then
-                        ArcCirR = Val(SRCDT(1).Substring(1))
+                    If CodeFld(1).Substring(0, 1) = "R" Then
+                        ArcCirR = Val(CodeFld(1).Substring(1))
                         If Double.IsNaN(ArcCirR) OrElse ScaleCnv(ArcCirR) < 2 Then Continue For
                         Dim ArcVar As Double() = {VarXY.X - VarXY0.X, VarXY.Y - VarXY0.Y}
                         ' This is the same construction turned 90° counterclockwise, so the center
@@ -217,8 +217,8 @@ Partial Public Class FormDraw
                         RotCntXY = RotCntXY.ShiftPnt(MidPnt.X, MidPnt.Y)
 
                     Else
-                        Dim VarX As Double = Val(SRCDT(1).Substring(1))
-                        Dim VarY As Double = Val(SRCDT(2).Substring(1))
+                        Dim VarX As Double = Val(CodeFld(1).Substring(1))
+                        Dim VarY As Double = Val(CodeFld(2).Substring(1))
                         RotCntXY = VarXY0.ShiftPnt(VarX, VarY)
                         ArcCirR = VarXY0.Distance(RotCntXY)
                         If Double.IsNaN(ArcCirR) OrElse ScaleCnv(ArcCirR) < 2 Then Continue For
@@ -267,7 +267,7 @@ Partial Public Class FormDraw
 
                 Else
                     ' Modes above 3 are drawn only while they index into Geom.CrtPathCodeArray.
-                    If UBound(Geom.CrtPathCodeArray) < Val(SRCDT(0)) Then Continue For  'Pathの設定変更のときのエラー対策
+                    If UBound(Geom.CrtPathCodeArray) < Val(CodeFld(0)) Then Continue For  'Pathの設定変更のときのエラー対策
 
                     If Index <> cIndex Then LinePen = CreatePenACI(Val(GetCnf("ExtColor", "211")))
 
