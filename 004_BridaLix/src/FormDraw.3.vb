@@ -395,8 +395,8 @@ Partial Public Class FormDraw
             If RngDrawC <= 0 Or CirR < Screen.PrimaryScreen.WorkingArea.Height() Then
                 Dim CX As Integer = CnvX(CenterXY.X - R)
                 Dim CY As Integer = CnvY(CenterXY.Y + R)
-                Dim BCR As Integer = ScaleCnv(R * 2)
-                Grp.DrawEllipse(ArcPen, CX, CY, BCR, BCR)
+                Dim DiaPx As Integer = ScaleCnv(R * 2)
+                Grp.DrawEllipse(ArcPen, CX, CY, DiaPx, DiaPx)
             Else
                 Dim EntPnt As Integer = CirR * 1
                 If RngDrawC Then EntPnt = CInt(EntPnt * RngDrawC)
