@@ -269,7 +269,7 @@ Partial Public Class FormDraw
         If NewVal = 0 Or NewVal = Now Then
             Exit Sub
         Else
-            Dim Btnn As String = Key & NewVal
+            Dim NewTok As String = Key & NewVal
 
             SetOld()
 
@@ -282,7 +282,7 @@ Partial Public Class FormDraw
                 If str <> "" Then
                     Dim W() As String = Split(str, "\")
                     If W(0) = Key Then
-                        Lst.Add(Btnn)
+                        Lst.Add(NewTok)
                         tgr = True
                     Else
                         Lst.Add(Join(W, ""))
@@ -290,7 +290,7 @@ Partial Public Class FormDraw
                 End If
             Next
             If tgr = False Then
-                Lst.Add(Btnn)
+                Lst.Add(NewTok)
             End If
             ExtPathCode(Crt) = Join(Lst.ToArray, " ")
             RefreshOutPut()
