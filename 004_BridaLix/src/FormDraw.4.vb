@@ -384,15 +384,15 @@ Partial Public Class FormDraw
     Private Sub ActToolUse()
         If PicTool.Count = 0 Then Exit Sub
 
-        Dim PicToole As New Dictionary(Of String, String)
+        Dim ToolDict As New Dictionary(Of String, String)
 
         For Each str As String In PicTool
             Dim Ext As String = LCase(IO.Path.GetExtension(str))
             If Ext = ".exe" Or Ext = ".xad" Then
                 Dim Name As String = IO.Path.GetFileName(str)
                 RefFileNameClean(Name)
-                If PicToole.ContainsKey(Name) Then Name = str
-                If Not PicToole.ContainsKey(Name) Then PicToole.Add(Name, str)
+                If ToolDict.ContainsKey(Name) Then Name = str
+                If Not ToolDict.ContainsKey(Name) Then ToolDict.Add(Name, str)
             End If
         Next
 
@@ -401,10 +401,10 @@ Partial Public Class FormDraw
 
         ' The index maps onto Values because a Dictionary enumerates Keys and Values in the
         ' same order.
-        Dim Idx As Integer = Slct.ReturnIndex(PicToole.Keys.ToArray, -1)
+        Dim Idx As Integer = Slct.ReturnIndex(ToolDict.Keys.ToArray, -1)
         If Idx = -1 Then Exit Sub
 
-        Dim PCTool As String = PicToole.Values.ToArray(Idx)
+        Dim PCTool As String = ToolDict.Values.ToArray(Idx)
         Dim Ext2 As String = IO.Path.GetExtension(PCTool)
 
         If LCase(Ext2) = ".exe" Then
