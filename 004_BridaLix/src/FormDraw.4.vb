@@ -503,9 +503,9 @@ Partial Public Class FormDraw
 
         Dim AryCrt() As EntDraw = Lst.ToArray : Lst = Nothing
 
-        Dim [Short] As Double = Double.MaxValue
+        Dim MinDist As Double = Double.MaxValue
         Dim NearLst As New List(Of Integer)
-        Dim ShortX As New Point2D
+        Dim NearPnt As New Point2D
         Dim RLst As New List(Of Double)
         Dim ColorLst As New List(Of String)
 
@@ -516,18 +516,18 @@ Partial Public Class FormDraw
             ' On a tie, a circle is added only if it shares the nearest centre. Concentric
             ' circles there form the radius/colour signature, and equidistant circles at other
             ' centres are ignored.
-            If EqCheck([Short], Dist) Then '距離が同じなら
-                If ShortX.OnCheck(Pos) Then
+            If EqCheck(MinDist, Dist) Then '距離が同じなら
+                If NearPnt.OnCheck(Pos) Then
                     NearLst.Add(i)
                     RLst.Add(O.Radius)
                     ColorLst.Add(Join({CStr(O.RGB(0)), CStr(O.RGB(1)), CStr(O.RGB(2))}, " "))
                 End If
 
-            ElseIf Dist < [Short] Then
-                [Short] = Dist
+            ElseIf Dist < MinDist Then
+                MinDist = Dist
                 NearLst = New List(Of Integer)
                 NearLst.Add(i)
-                ShortX = Pos
+                NearPnt = Pos
                 RLst = New List(Of Double)
                 RLst.Add(O.Radius)
                 ColorLst = New List(Of String)
@@ -536,7 +536,7 @@ Partial Public Class FormDraw
         Next
 
         Dim ListX As New List(Of Point2D)
-        ListX.Add(ShortX)
+        ListX.Add(NearPnt)
         For i As Integer = 0 To UBound(AryCrt)
             If NearLst.IndexOf(i) = -1 Then
                 Dim Pos As Point2D = XyLst(i)
