@@ -590,11 +590,11 @@ Partial Public Class FormDraw
             If ListX.Count = 0 Then
                 Exit Do
             End If
-            Dim ShortAca As Point2D = ListX2(ListX2.Count - 1)
+            Dim LastPnt As Point2D = ListX2(ListX2.Count - 1)
             Dim ListHit As New List(Of Point2D) 'このシェイプに繋がるPos
 
             For Each O As EntDraw In PictEnt
-                If O.CheckOnPnt(ShortAca) Then
+                If O.CheckOnPnt(LastPnt) Then
                     For Each P As Point2D In ListX
                         If O.CheckOnPnt(P) Then
                             If ListHit.IndexOf(P) = -1 Then
@@ -609,7 +609,7 @@ Partial Public Class FormDraw
                 Dim Short2 As Double = 999999999
                 Dim ShortPnt2 As New Point2D
                 For Each P As Point2D In ListX
-                    Dim Dist As Double = ShortAca.Distance(P)
+                    Dim Dist As Double = LastPnt.Distance(P)
                     If Dist < Short2 Then
                         ShortPnt2 = P
                         Short2 = Dist
@@ -621,7 +621,7 @@ Partial Public Class FormDraw
                 Dim Short2 As Double = 999999999
                 Dim ShortPnt2 As New Point2D
                 For Each P As Point2D In ListHit
-                    Dim Dist As Double = ShortAca.Distance(P)
+                    Dim Dist As Double = LastPnt.Distance(P)
                     If Dist < Short2 Then
                         ShortPnt2 = P
                         Short2 = Dist
