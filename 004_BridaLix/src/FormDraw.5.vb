@@ -112,10 +112,8 @@ Partial Public Class FormDraw
     Private Sub ActSetOrigin()
         Dim TmpXY As New Point2D
         Dim RngArr As Single() = Geom.AxisRngArr
-        Dim TmpDbl As Double = SnapPnt.X - Val(EvaluateFormula("0")) / RngArr(0)
-        TmpXY.X = TmpDbl
-        TmpDbl = SnapPnt.Y - Val(EvaluateFormula("0")) / RngArr(1)
-        TmpXY.Y = TmpDbl
+        TmpXY.X = SnapPnt.X - Val(EvaluateFormula("0")) / RngArr(0)
+        TmpXY.Y = SnapPnt.Y - Val(EvaluateFormula("0")) / RngArr(1)
         '
         For Each SrcXY As Point2D In PictUCS                '2017
             If SrcXY.Distance(TmpXY) <= ErrRng Then
