@@ -144,8 +144,7 @@ Partial Public Class FormDraw
         MyConsole.ComboBox1.Items.Add(TmpStr)
         '
         PictUCS.Add(TmpXY)
-        Dim Idx1 As Integer = PictUCS.Count - 1
-        MyConsole.ComboBox1.SelectedIndex = Idx1
+        MyConsole.ComboBox1.SelectedIndex = PictUCS.Count - 1
         '
         RefreshOutPut()
     End Sub
