@@ -95,10 +95,10 @@ Partial Public Class FormDraw
 #Region "線線交差計算"
     '線線交差
     Private Function LineLineCross(ByVal CrtLine As EntDraw, ByVal TgtLine As EntDraw) As List(Of Point2D)
-        Dim Cann1 As Double = GetAng(CrtLine.DeltaX, CrtLine.DeltaY) Mod Math.PI
-        Dim Cann2 As Double = GetAng(TgtLine.DeltaX, TgtLine.DeltaY) Mod Math.PI
+        Dim CrtAng As Double = GetAng(CrtLine.DeltaX, CrtLine.DeltaY) Mod Math.PI
+        Dim TgtAng As Double = GetAng(TgtLine.DeltaX, TgtLine.DeltaY) Mod Math.PI
         '傾き一緒なら並行
-        If HoboEq(Cann1 * 1000000, Cann2 * 1000000) Then Return Nothing '誤差１ミクロン以下
+        If HoboEq(CrtAng * 1000000, TgtAng * 1000000) Then Return Nothing '誤差１ミクロン以下
         Dim RtnXY As New Point2D
         Dim AB1 As Double() = {CrtLine.DeltaX, CrtLine.DeltaY, TgtLine.DeltaX, TgtLine.DeltaY}
         ' AB1 holds Crt DX, Crt DY, Tgt DX, Tgt DY. A zero DX is a vertical line, which has no
