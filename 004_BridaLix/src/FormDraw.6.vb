@@ -100,31 +100,31 @@ Partial Public Class FormDraw
         '傾き一緒なら並行
         If HoboEq(CrtAng * 1000000, TgtAng * 1000000) Then Return Nothing '誤差１ミクロン以下
         Dim RtnXY As New Point2D
-        Dim AB1 As Double() = {CrtLine.DeltaX, CrtLine.DeltaY, TgtLine.DeltaX, TgtLine.DeltaY}
-        ' AB1 holds Crt DX, Crt DY, Tgt DX, Tgt DY. A zero DX is a vertical line, which has no
+        Dim D As Double() = {CrtLine.DeltaX, CrtLine.DeltaY, TgtLine.DeltaX, TgtLine.DeltaY}
+        ' D holds Crt DX, Crt DY, Tgt DX, Tgt DY. A zero DX is a vertical line, which has no
         ' slope form, so those cases take the shared X directly.
-        If ChkZero(AB1(0)) And ChkZero(AB1(3)) Then
+        If ChkZero(D(0)) And ChkZero(D(3)) Then
             'Aが垂直、Bが水平
             RtnXY.X = CrtLine.Pos(0).X : RtnXY.Y = TgtLine.Pos(0).Y
-        ElseIf ChkZero(AB1(0)) And Not ChkZero(AB1(3)) Then
+        ElseIf ChkZero(D(0)) And Not ChkZero(D(3)) Then
             'Aが垂直、Bがどっか
             RtnXY.X = CrtLine.Pos(0).X
             Dim ABTgt As Double() = GetAB(TgtLine.PosStart, TgtLine.PosEnd)
             RtnXY.Y = ABTgt(0) * RtnXY.X + ABTgt(1)
-        ElseIf ChkZero(AB1(1)) And ChkZero(AB1(2)) Then
+        ElseIf ChkZero(D(1)) And ChkZero(D(2)) Then
             'Aが水平、Bが垂直
             RtnXY.X = TgtLine.Pos(0).X : RtnXY.Y = CrtLine.Pos(0).Y
-        ElseIf ChkZero(AB1(1)) And Not ChkZero(AB1(2)) Then
+        ElseIf ChkZero(D(1)) And Not ChkZero(D(2)) Then
             'Aが水平、Bはどっか
             RtnXY.Y = CrtLine.Pos(0).Y
             Dim ABTgt As Double() = GetAB(TgtLine.PosStart, TgtLine.PosEnd)
             RtnXY.X = (RtnXY.Y - ABTgt(1)) / ABTgt(0)
-        ElseIf ChkZero(AB1(2)) Then
+        ElseIf ChkZero(D(2)) Then
             'Aがどこか、Bが垂直
             RtnXY.X = TgtLine.Pos(0).X
             Dim ABCur As Double() = GetAB(CrtLine.PosStart, CrtLine.PosEnd)
             RtnXY.Y = ABCur(0) * RtnXY.X + ABCur(1)
-        ElseIf ChkZero(AB1(3)) Then
+        ElseIf ChkZero(D(3)) Then
             'Aがどこか、Bが水平
             RtnXY.Y = TgtLine.Pos(0).Y
             Dim ABCur As Double() = GetAB(CrtLine.PosStart, CrtLine.PosEnd)
