@@ -193,21 +193,21 @@ Partial Public Class FormDraw
             Return New List(Of Point2D) From {RtnXY}
         End If
         ' The line passes through the center, so the crossings are the center plus and minus the
-        ' direction scaled to the radius. DX 3, DY 4 and radius 10 give Sino 2 and offsets of plus
+        ' direction scaled to the radius. DX 3, DY 4 and radius 10 give Rate 2 and offsets of plus
         ' and minus (6,8).
         If DstMid <= ErrRng Then
             '中心点
-            Dim Asn As Double = (DX ^ 2 + DY ^ 2) ^ 0.5 '三平方の定理原点が円の中心⇒Aが直角頂点（相似から)
+            Dim LineLen As Double = (DX ^ 2 + DY ^ 2) ^ 0.5 '三平方の定理原点が円の中心⇒Aが直角頂点（相似から)
             '相似0.5=x:ARC.R/Aの相似形
-            Dim Sino As Double = TgtArc.Radius / Asn
+            Dim Rate As Double = TgtArc.Radius / LineLen
             Dim RtnList As New List(Of Point2D)
             Dim RSX1 As New Point2D
-            RSX1.X = TgtArc.Pos(0).X + DX * Sino : RSX1.Y = TgtArc.Pos(0).Y + DY * Sino
+            RSX1.X = TgtArc.Pos(0).X + DX * Rate : RSX1.Y = TgtArc.Pos(0).Y + DY * Rate
             RSX1.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then RSX1.Tag = "交点 線/環"
             RSX1.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
             RtnList.Add(RSX1)
             Dim RSX2 As New Point2D
-            RSX2.X = TgtArc.Pos(0).X - DX * Sino : RSX2.Y = TgtArc.Pos(0).Y - DY * Sino
+            RSX2.X = TgtArc.Pos(0).X - DX * Rate : RSX2.Y = TgtArc.Pos(0).Y - DY * Rate
             RSX2.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then RSX2.Tag = "交点 線/環"
             RSX2.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
             RtnList.Add(RSX2)
