@@ -201,16 +201,16 @@ Partial Public Class FormDraw
             '相似0.5=x:ARC.R/Aの相似形
             Dim Rate As Double = TgtArc.Radius / LineLen
             Dim RtnList As New List(Of Point2D)
-            Dim RSX1 As New Point2D
-            RSX1.X = TgtArc.Pos(0).X + DX * Rate : RSX1.Y = TgtArc.Pos(0).Y + DY * Rate
-            RSX1.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then RSX1.Tag = "交点 線/環"
-            RSX1.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
-            RtnList.Add(RSX1)
-            Dim RSX2 As New Point2D
-            RSX2.X = TgtArc.Pos(0).X - DX * Rate : RSX2.Y = TgtArc.Pos(0).Y - DY * Rate
-            RSX2.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then RSX2.Tag = "交点 線/環"
-            RSX2.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
-            RtnList.Add(RSX2)
+            Dim CrossXY1 As New Point2D
+            CrossXY1.X = TgtArc.Pos(0).X + DX * Rate : CrossXY1.Y = TgtArc.Pos(0).Y + DY * Rate
+            CrossXY1.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then CrossXY1.Tag = "交点 線/環"
+            CrossXY1.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
+            RtnList.Add(CrossXY1)
+            Dim CrossXY2 As New Point2D
+            CrossXY2.X = TgtArc.Pos(0).X - DX * Rate : CrossXY2.Y = TgtArc.Pos(0).Y - DY * Rate
+            CrossXY2.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then CrossXY2.Tag = "交点 線/環"
+            CrossXY2.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
+            RtnList.Add(CrossXY2)
             '円線上を検討
             Dim RtnPos As New List(Of Point2D)
             For Each TgtXY As Point2D In RtnList
@@ -232,24 +232,24 @@ Partial Public Class FormDraw
             'XYのCnsAng回転
             'X座標は直角頂点と一緒:DstMid
             'Y座標はsqrt(円半径^2-MidReturn^2)(円中心から)
-            Dim RSX1 As New Point2D
+            Dim CrossXY1 As New Point2D
             ' Each point is built in a frame whose X axis runs from the center toward the foot of
             ' the perpendicular, then turned by CnsAng and moved onto the center. The two points
             ' differ only in the sign of Y.
-            RSX1.X = DstMid : RSX1.Y = AB2
-            RSX1 = SpinXY(RSX1, CnsAng)
-            RSX1 = RSX1.ShiftPnt(ArcMid.X, ArcMid.Y)
-            RSX1.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then RSX1.Tag = "交点 線/環"
-            RSX1.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
-            RtnList.Add(RSX1)
+            CrossXY1.X = DstMid : CrossXY1.Y = AB2
+            CrossXY1 = SpinXY(CrossXY1, CnsAng)
+            CrossXY1 = CrossXY1.ShiftPnt(ArcMid.X, ArcMid.Y)
+            CrossXY1.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then CrossXY1.Tag = "交点 線/環"
+            CrossXY1.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
+            RtnList.Add(CrossXY1)
             '円中心からみたCNSXY(1)は第一から二象限点対照のマイナス(順時計回りになる）
-            Dim RSX2 As New Point2D
-            RSX2.X = DstMid : RSX2.Y = -1 * AB2
-            RSX2 = SpinXY(RSX2, CnsAng)
-            RSX2 = RSX2.ShiftPnt(ArcMid.X, ArcMid.Y)
-            RSX2.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then RSX2.Tag = "交点 線/環"
-            RSX2.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
-            RtnList.Add(RSX2)
+            Dim CrossXY2 As New Point2D
+            CrossXY2.X = DstMid : CrossXY2.Y = -1 * AB2
+            CrossXY2 = SpinXY(CrossXY2, CnsAng)
+            CrossXY2 = CrossXY2.ShiftPnt(ArcMid.X, ArcMid.Y)
+            CrossXY2.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then CrossXY2.Tag = "交点 線/環"
+            CrossXY2.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
+            RtnList.Add(CrossXY2)
             '円線上を検討→線上があるかチェック
             Dim RtnPos As New List(Of Point2D)
             For Each TgtXY As Point2D In RtnList
@@ -360,21 +360,21 @@ Partial Public Class FormDraw
         Dim CnsAng As Double = GetAng(PntTgt.X - PntCur.X, PntTgt.Y - PntCur.Y)
         'RtnXY1
         Dim RtnList2 As New List(Of Point2D)
-        Dim RSX1 As New Point2D
-        RSX1.X = CnsLng : RSX1.Y = PrdL
-        RSX1 = SpinXY(RSX1, CnsAng)
-        RSX1 = RSX1.ShiftPnt(PntCur.X, PntCur.Y)
-        RSX1.Tag = "交点 " & ArcTagM
-        RSX1.Layer = Join({VarArc.Layer, TgtArc.Layer}, vbTab)
-        RtnList2.Add(RSX1)
+        Dim CrossXY1 As New Point2D
+        CrossXY1.X = CnsLng : CrossXY1.Y = PrdL
+        CrossXY1 = SpinXY(CrossXY1, CnsAng)
+        CrossXY1 = CrossXY1.ShiftPnt(PntCur.X, PntCur.Y)
+        CrossXY1.Tag = "交点 " & ArcTagM
+        CrossXY1.Layer = Join({VarArc.Layer, TgtArc.Layer}, vbTab)
+        RtnList2.Add(CrossXY1)
         '円中心からみたCNSXY(1)は第一から二象限点対照のマイナス(順時計回りになる）
-        Dim RSX2 As New Point2D
-        RSX2.X = CnsLng : RSX2.Y = -PrdL
-        RSX2 = SpinXY(RSX2, CnsAng)
-        RSX2 = RSX2.ShiftPnt(PntCur.X, PntCur.Y)
-        RSX2.Tag = "交点 " & ArcTagM
-        RSX2.Layer = Join({VarArc.Layer, TgtArc.Layer}, vbTab)
-        RtnList2.Add(RSX2)
+        Dim CrossXY2 As New Point2D
+        CrossXY2.X = CnsLng : CrossXY2.Y = -PrdL
+        CrossXY2 = SpinXY(CrossXY2, CnsAng)
+        CrossXY2 = CrossXY2.ShiftPnt(PntCur.X, PntCur.Y)
+        CrossXY2.Tag = "交点 " & ArcTagM
+        CrossXY2.Layer = Join({VarArc.Layer, TgtArc.Layer}, vbTab)
+        RtnList2.Add(CrossXY2)
         '円の各線上に交点があるか否か
         For Each TgtXY As Point2D In RtnList2
             If CheckEntOn(VarArc, TgtXY) Then
