@@ -225,7 +225,7 @@ Partial Public Class FormDraw
         ' center-to-foot distance; R 5 and d 3 give 4.
         If DstMid < TgtArc.Radius Then
             Dim RtnList As New List(Of Point2D) '戻り値XYリスト
-            Dim AB2 As Double = (TgtArc.Radius ^ 2 - DstMid ^ 2) ^ 0.5
+            Dim HalfChord As Double = (TgtArc.Radius ^ 2 - DstMid ^ 2) ^ 0.5
             Dim ArcMid As Point2D = TgtArc.Pos(0) '弧中心
             '原点の角度を求める→MidXYの角度が原点の角度+直角原点と中心角同じ
             Dim CnsAng As Double = GetAng(RtnXY.X - ArcMid.X, RtnXY.Y - ArcMid.Y) '原点→中心角
@@ -236,7 +236,7 @@ Partial Public Class FormDraw
             ' Each point is built in a frame whose X axis runs from the center toward the foot of
             ' the perpendicular, then turned by CnsAng and moved onto the center. The two points
             ' differ only in the sign of Y.
-            CrossXY1.X = DstMid : CrossXY1.Y = AB2
+            CrossXY1.X = DstMid : CrossXY1.Y = HalfChord
             CrossXY1 = SpinXY(CrossXY1, CnsAng)
             CrossXY1 = CrossXY1.ShiftPnt(ArcMid.X, ArcMid.Y)
             CrossXY1.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then CrossXY1.Tag = "交点 線/環"
@@ -244,7 +244,7 @@ Partial Public Class FormDraw
             RtnList.Add(CrossXY1)
             '円中心からみたCNSXY(1)は第一から二象限点対照のマイナス(順時計回りになる）
             Dim CrossXY2 As New Point2D
-            CrossXY2.X = DstMid : CrossXY2.Y = -1 * AB2
+            CrossXY2.X = DstMid : CrossXY2.Y = -1 * HalfChord
             CrossXY2 = SpinXY(CrossXY2, CnsAng)
             CrossXY2 = CrossXY2.ShiftPnt(ArcMid.X, ArcMid.Y)
             CrossXY2.Tag = "交点 線/弧" : If TgtArc.EntType = "CIRCLE" Then CrossXY2.Tag = "交点 線/環"
@@ -355,13 +355,13 @@ Partial Public Class FormDraw
         '原点から中心点までの距離
         Dim CnsLng As Double = RCur * Csnθ
         '円中心から交点への垂線の長さ
-        Dim PrdL As Double = (RCur ^ 2 - CnsLng ^ 2) ^ 0.5
+        Dim HalfChord As Double = (RCur ^ 2 - CnsLng ^ 2) ^ 0.5
         '中心間を結ぶ直線の角度
         Dim CnsAng As Double = GetAng(PntTgt.X - PntCur.X, PntTgt.Y - PntCur.Y)
         'RtnXY1
         Dim RtnList2 As New List(Of Point2D)
         Dim CrossXY1 As New Point2D
-        CrossXY1.X = CnsLng : CrossXY1.Y = PrdL
+        CrossXY1.X = CnsLng : CrossXY1.Y = HalfChord
         CrossXY1 = SpinXY(CrossXY1, CnsAng)
         CrossXY1 = CrossXY1.ShiftPnt(PntCur.X, PntCur.Y)
         CrossXY1.Tag = "交点 " & ArcTagM
@@ -369,7 +369,7 @@ Partial Public Class FormDraw
         RtnList2.Add(CrossXY1)
         '円中心からみたCNSXY(1)は第一から二象限点対照のマイナス(順時計回りになる）
         Dim CrossXY2 As New Point2D
-        CrossXY2.X = CnsLng : CrossXY2.Y = -PrdL
+        CrossXY2.X = CnsLng : CrossXY2.Y = -HalfChord
         CrossXY2 = SpinXY(CrossXY2, CnsAng)
         CrossXY2 = CrossXY2.ShiftPnt(PntCur.X, PntCur.Y)
         CrossXY2.Tag = "交点 " & ArcTagM
