@@ -296,9 +296,9 @@ Partial Public Class FormDraw
         '交点が1点のパターン
         If HoboEq(DstArc, RCur + RTgt) Then
             If NotSrcTan Then Return Nothing
-            Dim ShaV As Double = RCur / DstArc
-            Dim DiffH As Double = (PntTgt.X - PntCur.X) * ShaV
-            Dim DiffV As Double = (PntTgt.Y - PntCur.Y) * ShaV
+            Dim Rate As Double = RCur / DstArc
+            Dim DiffH As Double = (PntTgt.X - PntCur.X) * Rate
+            Dim DiffV As Double = (PntTgt.Y - PntCur.Y) * Rate
             Dim TgtXY As Point2D = PntCur.ShiftPnt(DiffH, DiffV)
             If UCase(VarArc.EntType) = "ARC" Then
                 Dim EA As Double = GetAng(TgtXY.X - PntCur.X, TgtXY.Y - PntCur.Y)
@@ -325,9 +325,9 @@ Partial Public Class FormDraw
         ' center (4,0) with R 6 give (10,0).
         If HoboEq(DstArc, RCur - RTgt) Then
             If NotSrcTan Then Return Nothing
-            Dim ShaV As Double = RCur / DstArc
-            Dim DiffH As Double = (PntTgt.X - PntCur.X) * ShaV
-            Dim DiffV As Double = (PntTgt.Y - PntCur.Y) * ShaV
+            Dim Rate As Double = RCur / DstArc
+            Dim DiffH As Double = (PntTgt.X - PntCur.X) * Rate
+            Dim DiffV As Double = (PntTgt.Y - PntCur.Y) * Rate
             Dim TgtXY As Point2D = PntCur.ShiftPnt(DiffH, DiffV)
             If Not CheckEntOn(VarArc, TgtXY) Then Return Nothing
             If Not CheckEntOn(TgtArc, TgtXY) Then Return Nothing
@@ -339,9 +339,9 @@ Partial Public Class FormDraw
         ' Same as above with TgtArc as the larger circle, measured from PntTgt.
         If HoboEq(DstArc, RTgt - RCur) Then
             If NotSrcTan Then Return Nothing
-            Dim ShaV As Double = RTgt / DstArc
-            Dim DiffH As Double = (PntCur.X - PntTgt.X) * ShaV
-            Dim DiffV As Double = (PntCur.Y - PntTgt.Y) * ShaV
+            Dim Rate As Double = RTgt / DstArc
+            Dim DiffH As Double = (PntCur.X - PntTgt.X) * Rate
+            Dim DiffV As Double = (PntCur.Y - PntTgt.Y) * Rate
             Dim TgtXY As Point2D = PntTgt.ShiftPnt(DiffH, DiffV)
             If Not CheckEntOn(VarArc, TgtXY) Then Return Nothing
             If Not CheckEntOn(TgtArc, TgtXY) Then Return Nothing
