@@ -470,11 +470,8 @@ Partial Public Class FormDraw
     End Function
     '座標リストの最後の座標をクローンで返す
     Private Function GetAftXY(ByVal VarListXY As List(Of Point2D)) As Point2D
-        ' An empty list throws here. A Clone that gives Nothing yields a new Point2D.
-        Dim EndXY As Point2D = VarListXY(VarListXY.Count - 1)
-        Dim RtnXY As Object = EndXY.Clone
-        If RtnXY Is Nothing Then Return New Point2D
-        Return CType(RtnXY, Point2D)
+        ' An empty list throws here.
+        Return VarListXY(VarListXY.Count - 1)
     End Function
 #End Region
 #Region "強調する図形を抽出する"
