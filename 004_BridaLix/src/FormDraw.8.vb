@@ -60,21 +60,21 @@ Partial Public Class FormDraw
                 Case Else
                     Dim EntN As EntDraw = EnL(i)
                     Dim EntNC As EntDraw = EntN.Clone
-                    Dim NextS As Integer = 0 '次の開始点
+                    Dim NextCode As Integer = 0 '次の開始点
                     Dim EntN1 As EntDraw
                     Dim EntN1C As EntDraw
-                    Dim PreE As Integer = 0
+                    Dim PrevCode As Integer = 0
                     Select Case EntN.EntType
                         Case "ARC"
                             ' Code 2 applies when the arc ends at this vertex, and code 3 when it
                             ' starts here. The radius grows by the offset in the first case and
                             ' shrinks in the second, so a negative offset reverses that.
                             Dim ChkS As Boolean = ChkOnXY(EntN.PosEnd, P)
-                            NextS = IIf(ChkS, 2, 3)
+                            NextCode = IIf(ChkS, 2, 3)
                             Dim R As Double = EntN.Radius + IIf(ChkS, VarOffSet, -VarOffSet)
                             EntNC.Radius = R
                         Case "LINE" '実体入力データ（OFFSET前の要素）
-                            If EntN.L_Width >= 0 Then NextS = 1
+                            If EntN.L_Width >= 0 Then NextCode = 1
                             Dim AngS As Double = EntN.LineAng + Math.PI * 0.5
                             Dim X1 As Double = Math.Cos(AngS) * VarOffSet
                             Dim Y1 As Double = Math.Sin(AngS) * VarOffSet
@@ -85,7 +85,7 @@ Partial Public Class FormDraw
                     Select Case EntN1.EntType
                         Case "ARC"
                             Dim ChkE As Boolean = ChkOnXY(EntN1.PosStart, P)
-                            PreE = IIf(ChkE, 2, 3)
+                            PrevCode = IIf(ChkE, 2, 3)
                             Dim R As Double = EntN1.Radius + IIf(ChkE, VarOffSet, -VarOffSet)
                             Dim cP As Point2D = CreatePosXY(Math.Cos(EntN1.StartAngle) * R + EntN1.Pos(0).X,
                                                        Math.Sin(EntN1.StartAngle) * R + EntN1.Pos(0).Y)
@@ -105,7 +105,7 @@ Partial Public Class FormDraw
                             End If
 
                         Case "LINE" '前の要素
-                            If EntN1.L_Width >= 0 Then PreE = 1
+                            If EntN1.L_Width >= 0 Then PrevCode = 1
                             Dim AngE As Double = EntN1.LineAng + Math.PI * 0.5
                             Dim X1 As Double = Math.Cos(AngE) * VarOffSet
                             Dim Y1 As Double = Math.Sin(AngE) * VarOffSet
@@ -113,7 +113,7 @@ Partial Public Class FormDraw
                             ' This is the same shortcut for a previous line: its shifted end is
                             ' compared with the offset current element.
                             If ChkOnXY(EntN1C.PosEnd, EntNC.PosStart) Or ChkOnXY(EntN1C.PosEnd, EntNC.PosEnd) Then
-                                O.Add(EntN1C.PosEnd.X & "a" & vbTab & EntN1C.PosEnd.Y & "a" & vbTab & PreE.ToString("0"))
+                                O.Add(EntN1C.PosEnd.X & "a" & vbTab & EntN1C.PosEnd.Y & "a" & vbTab & PrevCode.ToString("0"))
                                 Continue For
                             End If
                     End Select
@@ -127,19 +127,19 @@ Partial Public Class FormDraw
                     ' by an arc of radius |VarOffSet| from the previous element's end to the
                     ' current element's start, with code 2 for a positive offset and 3 otherwise.
                     If CrL.Count = 0 Then
-                        Dim XaChu As String = EntN1C.PosEnd.X & "a" & vbTab & EntN1C.PosEnd.Y & "a" & vbTab & PreE.ToString("0")
+                        Dim XaChu As String = EntN1C.PosEnd.X & "a" & vbTab & EntN1C.PosEnd.Y & "a" & vbTab & PrevCode.ToString("0")
                         ' Code 2 means the previous arc starts at this vertex, so its offset start
                         ' point is the point reached last.
-                        If PreE = 2 Then XaChu = EntN1C.PosStart.X & "a" & vbTab & EntN1C.PosStart.Y & "a" & vbTab & PreE.ToString("0")
-                        If PreE = 2 Or PreE = 3 Then XaChu &= ",R" & EntN1C.Radius
+                        If PrevCode = 2 Then XaChu = EntN1C.PosStart.X & "a" & vbTab & EntN1C.PosStart.Y & "a" & vbTab & PrevCode.ToString("0")
+                        If PrevCode = 2 Or PrevCode = 3 Then XaChu &= ",R" & EntN1C.Radius
                         O.Add(XaChu)
                         Dim XaChu2 As String = EntNC.PosStart.X & "a" & vbTab & EntNC.PosStart.Y & "a" & vbTab
-                        If NextS = 2 Then XaChu2 = EntNC.PosEnd.X & "a" & vbTab & EntNC.PosEnd.Y & "a" & vbTab
+                        If NextCode = 2 Then XaChu2 = EntNC.PosEnd.X & "a" & vbTab & EntNC.PosEnd.Y & "a" & vbTab
                         XaChu2 &= IIf(VarOffSet > 0, "2,R", "3,R") & Math.Abs(VarOffSet)
                         O.Add(XaChu2)
                     Else
-                        Dim XaChu As String = CrL(0).X & "a" & vbTab & CrL(0).Y & "a" & vbTab & PreE.ToString("0")
-                        If PreE = 2 Or PreE = 3 Then XaChu &= ",R" & EntN1C.Radius
+                        Dim XaChu As String = CrL(0).X & "a" & vbTab & CrL(0).Y & "a" & vbTab & PrevCode.ToString("0")
+                        If PrevCode = 2 Or PrevCode = 3 Then XaChu &= ",R" & EntN1C.Radius
                         O.Add(XaChu)
                     End If
 
