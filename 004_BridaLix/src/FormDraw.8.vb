@@ -284,8 +284,6 @@ Partial Public Class FormDraw
         Dim EnL As List(Of EntDraw) = GetEntFromPickPnt()
         'エリア取得
         Dim cX As Double = (GetMaxX(EnL) + GetMinX(EnL)) * 0.5
-        Dim cY1 As Double = GetMaxY(EnL)
-        Dim cY2 As Double = GetMinY(EnL)
         '粗開始位置を指定
         Dim OthX As Double = PicPosX(Val(NumInput("粗 : ヨコ始点を設定", Common.NumNC(NcdPosX(cX)), 1)))
         Dim OthY As Double = PicPosY(Val(NumInput("粗 : タテ-加工境界を指定", Common.NumNC(NcdPosY(GetMinY(EnL))), 1)))
