@@ -14,21 +14,21 @@ Partial Public Class FormDraw
         If PickPnt Is Nothing Then Exit Sub
         If PickPnt.Count = 0 Then Exit Sub
 
-        Dim ArrWrkLenX As Double = Val(NumInput(
+        Dim ThreshX As Double = Val(NumInput(
                                     Geom.KeyAbsArray()(0) + "軸しきい値を設定してください(ワーク境界面)",
                                     NcdPosX(SnapPnt.X), 1
                                     )
                                 )
         ' The entered value is in axis units; dividing by the axis range converts it to drawing
         ' units. An entry of 50 with a range of 2 gives 25.
-        ArrWrkLenX *= (1.0F / Geom.AxisRngArr()(0))
+        ThreshX *= (1.0F / Geom.AxisRngArr()(0))
 
         ' Val of a blank or non-numeric entry is 0, which puts every retract point on the boundary
         ' itself.
         Dim Margin As Single = Val(NumInput("退避マージンをセットしてください(半値)", "0", 1))
         ' The boundary is a vertical line spanning the full Y extent of the drawing, so any
         ' shifted entity that reaches the boundary X intersects it.
-        Dim RangeLine As EntDraw = XY_Line(ArrWrkLenX, GetMaxY(EnhanceLineArc()), ArrWrkLenX, GetMinY(EnhanceLineArc()))
+        Dim RangeLine As EntDraw = XY_Line(ThreshX, GetMaxY(EnhanceLineArc()), ThreshX, GetMinY(EnhanceLineArc()))
         Dim LngY_At As Double = PickPnt.Item(0).Y
 
         ' Abs keeps the step direction fixed by the method, not by the sign of the entry. A zero
@@ -59,13 +59,13 @@ Partial Public Class FormDraw
             Dim FIT As Boolean = True
 
             '換算開始点
-            BaseEnts_DifList.Add(CreatePosXY(ArrWrkLenX - Margin, LngY_At))
+            BaseEnts_DifList.Add(CreatePosXY(ThreshX - Margin, LngY_At))
             ' Every section opens at the retract X on LngY_At. Flag "0" is the same flag given to
             ' entities with L_Width -1.
             SlideFlgArray.Add("0")
             ' The shifted start point is kept only if it lies on the kept side. IniCut decides
             ' whether the move down to it is flagged as cutting.
-            If BasePnt.X > ArrWrkLenX - ErrRng Then
+            If BasePnt.X > ThreshX - ErrRng Then
                 BaseEnts_DifList.Add(BasePnt)
                 SlideFlgArray.Add(IIf(IniCut = True, "1", "0"))
             End If
@@ -86,8 +86,8 @@ Partial Public Class FormDraw
                     WrkFlg = IIf(ChkOnXY(Ent.PosEnd, BasePnt), "2,R" & Ent.Radius, "3,R" & Ent.Radius)
                 End If
 
-                Dim CurIn_Fin As Boolean = BasePnt.X > ArrWrkLenX - ErrRng
-                Dim NxtIn_Fin As Boolean = GetOtherEdge(Ent, BasePnt).X > ArrWrkLenX - ErrRng
+                Dim CurIn_Fin As Boolean = BasePnt.X > ThreshX - ErrRng
+                Dim NxtIn_Fin As Boolean = GetOtherEdge(Ent, BasePnt).X > ThreshX - ErrRng
                 ' This is true only for the final entity of the shifted list, where FinThrough may
                 ' replace the retract.
                 Dim IsLastEnt As Boolean = BaseEnts_Dif.IndexOf(Ent) = BaseEnts_Dif.Count - 1
@@ -172,7 +172,7 @@ Partial Public Class FormDraw
                 BasePnt = GetOtherEdge(Ent, BasePnt)
                 ' The entity end becomes the next BasePnt whether or not it is kept, so the inside
                 ' tests for the following entity start from it.
-                If BasePnt.X > ArrWrkLenX - ErrRng Then
+                If BasePnt.X > ThreshX - ErrRng Then
                     BaseEnts_DifList.Add(BasePnt)
                     SlideFlgArray.Add(WrkFlg)
                 End If
@@ -185,7 +185,7 @@ Partial Public Class FormDraw
 
             ' Stop once a section touches nothing and its start already lies past the boundary,
             ' because the contour has fully left the work. That section is not added.
-            If FIT = True And BaseStartPntX < ArrWrkLenX - ErrRng Then
+            If FIT = True And BaseStartPntX < ThreshX - ErrRng Then
                 '抜けた場合
                 '終了
                 Exit Do
@@ -194,14 +194,14 @@ Partial Public Class FormDraw
             ' A section ending off LngY_At returns to the retract X at its final Y. If it ends
             ' right of the boundary beyond ErrRng, it first steps left by Margin with flag "1".
             If GetAftXY(BaseEnts_DifList).Y <> LngY_At Then
-                If GetAftXY(BaseEnts_DifList).X > ArrWrkLenX + ErrRng Then
+                If GetAftXY(BaseEnts_DifList).X > ThreshX + ErrRng Then
                     '補正オフセットの一つ前
                     BaseEnts_DifList.Add(GetAftXY(BaseEnts_DifList).ShiftPnt(-Margin, 0))
                     SlideFlgArray.Add("1")
                 End If
 
                 '補正オフセット戻し加工
-                BaseEnts_DifList.Add(CreatePosXY(ArrWrkLenX - Margin, GetAftXY(BaseEnts_DifList).Y))
+                BaseEnts_DifList.Add(CreatePosXY(ThreshX - Margin, GetAftXY(BaseEnts_DifList).Y))
                 SlideFlgArray.Add("0")
             End If
 
@@ -263,15 +263,15 @@ Partial Public Class FormDraw
 
         ' The entry is divided by the axis range and then offset. With 40, a range of 2 and an
         ' offset of 3, the boundary is 23.
-        Dim ArrWrkLenX As Double = Val(
+        Dim ThreshX As Double = Val(
                         NumInput("ヨコ軸しきい値を設定してください(ワーク境界面)", ArraySnapValue()(0), 1)
                         ) / Geom.AxisRngArr()(0) _
                         +
                         GetOffSet()(0)
         Dim Margin As Single = Val(NumInput("退避マージンをセットしてください(半値)", "0", 1))
-        ' The line sits at ArrWrkLenX - ErrRng, the same X the inside tests use, so crossings
+        ' The line sits at ThreshX - ErrRng, the same X the inside tests use, so crossings
         ' agree with those tests.
-        Dim RangeLine As EntDraw = XY_Line(ArrWrkLenX - ErrRng, GetMaxY(EnhanceLineArc()), ArrWrkLenX - ErrRng, GetMinY(EnhanceLineArc()))
+        Dim RangeLine As EntDraw = XY_Line(ThreshX - ErrRng, GetMaxY(EnhanceLineArc()), ThreshX - ErrRng, GetMinY(EnhanceLineArc()))
         Dim LngY_At As Double = PickPnt.Item(0).Y
 
         Dim StepPitch As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
@@ -298,9 +298,9 @@ Partial Public Class FormDraw
             Dim FIT As Boolean = True
 
             '換算開始点
-            BaseEnts_DifList.Add(CreatePosXY(ArrWrkLenX - Margin, LngY_At))
+            BaseEnts_DifList.Add(CreatePosXY(ThreshX - Margin, LngY_At))
             SlideFlgArray.Add("0")
-            If BasePnt.X > ArrWrkLenX - ErrRng Then
+            If BasePnt.X > ThreshX - ErrRng Then
                 BaseEnts_DifList.Add(BasePnt)
                 SlideFlgArray.Add(IIf(IniCut = True, "1", "0"))
             End If
@@ -323,7 +323,7 @@ Partial Public Class FormDraw
                     WrkFlg = IIf(ChkOnXY(Ent.PosEnd, BasePnt), "2,R" & Ent.Radius, "3,R" & Ent.Radius)
                 End If
 
-                Dim CurIn_Fin As Boolean = BasePnt.X > ArrWrkLenX - ErrRng
+                Dim CurIn_Fin As Boolean = BasePnt.X > ThreshX - ErrRng
                 Dim IsLastEnt As Boolean = BaseEnts_Dif.IndexOf(Ent) = BaseEnts_Dif.Count - 1
 
                 '干渉一点
@@ -392,7 +392,7 @@ Partial Public Class FormDraw
 
                 '終点を取得
                 BasePnt = GetOtherEdge(Ent, BasePnt)
-                If BasePnt.X > ArrWrkLenX - ErrRng Then
+                If BasePnt.X > ThreshX - ErrRng Then
                     BaseEnts_DifList.Add(BasePnt)
                     SlideFlgArray.Add(WrkFlg)
                 End If
@@ -402,21 +402,21 @@ Partial Public Class FormDraw
 
             ' Without the flag check of the other methods, any remaining crossing keeps the loop
             ' running.
-            If FIT = True And BaseStartPntX < ArrWrkLenX - ErrRng Then
+            If FIT = True And BaseStartPntX < ThreshX - ErrRng Then
                 '抜けた場合
                 '終了
                 Exit Do
             End If
 
             If GetAftXY(BaseEnts_DifList).Y <> LngY_At Then
-                If GetAftXY(BaseEnts_DifList).X > ArrWrkLenX + ErrRng Then
+                If GetAftXY(BaseEnts_DifList).X > ThreshX + ErrRng Then
                     '補正オフセットの一つ前
                     BaseEnts_DifList.Add(GetAftXY(BaseEnts_DifList).ShiftPnt(-Margin, 0))
                     SlideFlgArray.Add("1")
                 End If
 
                 '補正オフセット戻し加工
-                BaseEnts_DifList.Add(CreatePosXY(ArrWrkLenX - Margin, GetAftXY(BaseEnts_DifList).Y))
+                BaseEnts_DifList.Add(CreatePosXY(ThreshX - Margin, GetAftXY(BaseEnts_DifList).Y))
                 SlideFlgArray.Add("0")
             End If
 
@@ -485,15 +485,15 @@ Partial Public Class FormDraw
         If PickPnt Is Nothing Then Exit Sub
         If PickPnt.Count = 0 Then Exit Sub
 
-        Dim ArrWrkLenX As Double = Val(NumInput(
+        Dim ThreshX As Double = Val(NumInput(
                                     Geom.KeyAbsArray()(0) + "軸しきい値を設定してください(ワーク境界面)",
                                     NcdPosX(SnapPnt.X), 1
                                     )
                                 )
-        ArrWrkLenX *= (1.0F / Geom.AxisRngArr()(0))
+        ThreshX *= (1.0F / Geom.AxisRngArr()(0))
 
         Dim Margin As Single = Val(NumInput("退避マージンをセットしてください(半値)", "0", 1))
-        Dim RangeLine As EntDraw = XY_Line(ArrWrkLenX, GetMaxY(EnhanceLineArc()), ArrWrkLenX, GetMinY(EnhanceLineArc()))
+        Dim RangeLine As EntDraw = XY_Line(ThreshX, GetMaxY(EnhanceLineArc()), ThreshX, GetMinY(EnhanceLineArc()))
         Dim LngY_At As Double = PickPnt.Item(0).Y
 
         Dim StepPitch As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
@@ -520,10 +520,10 @@ Partial Public Class FormDraw
             Dim FIT As Boolean = True
 
             '換算開始点
-            BaseEnts_DifList.Add(CreatePosXY(ArrWrkLenX + Margin, LngY_At))
+            BaseEnts_DifList.Add(CreatePosXY(ThreshX + Margin, LngY_At))
             SlideFlgArray.Add("0")
             ' The kept side here is left of the boundary, so the test is reversed.
-            If BasePnt.X < ArrWrkLenX + ErrRng Then
+            If BasePnt.X < ThreshX + ErrRng Then
                 BaseEnts_DifList.Add(BasePnt)
                 SlideFlgArray.Add(IIf(IniCut = True, "1", "0"))
             End If
@@ -538,8 +538,8 @@ Partial Public Class FormDraw
                     WrkFlg = IIf(ChkOnXY(Ent.PosEnd, BasePnt), "2,R" & Ent.Radius, "3,R" & Ent.Radius)
                 End If
 
-                Dim CurIn_Fin As Boolean = BasePnt.X < ArrWrkLenX + ErrRng
-                Dim NxtIn_Fin As Boolean = GetOtherEdge(Ent, BasePnt).X < ArrWrkLenX + ErrRng
+                Dim CurIn_Fin As Boolean = BasePnt.X < ThreshX + ErrRng
+                Dim NxtIn_Fin As Boolean = GetOtherEdge(Ent, BasePnt).X < ThreshX + ErrRng
                 Dim IsLastEnt As Boolean = BaseEnts_Dif.IndexOf(Ent) = BaseEnts_Dif.Count - 1
 
                 '干渉一点
@@ -610,7 +610,7 @@ Partial Public Class FormDraw
 
                 '終点を取得
                 BasePnt = GetOtherEdge(Ent, BasePnt)
-                If BasePnt.X < ArrWrkLenX + ErrRng Then
+                If BasePnt.X < ThreshX + ErrRng Then
                     BaseEnts_DifList.Add(BasePnt)
                     SlideFlgArray.Add(WrkFlg)
                 End If
@@ -620,7 +620,7 @@ Partial Public Class FormDraw
             If SlideFlgArray.IndexOf(1) = -1 And SlideFlgArray.FindIndex(Function(c) c.StartsWith("2") OrElse c.StartsWith("3")) = -1 Then FIT = True
 
             ' Stop once a section touches nothing and its start lies right of the boundary.
-            If FIT = True And BaseStartPntX > ArrWrkLenX + ErrRng Then
+            If FIT = True And BaseStartPntX > ThreshX + ErrRng Then
                 '原点回帰までにIFを大きく超え最後まで処理されることを回避
                 Exit Do
             End If
@@ -628,14 +628,14 @@ Partial Public Class FormDraw
             If GetAftXY(BaseEnts_DifList).Y <> LngY_At Then
                 ' A section ending left of the boundary beyond ErrRng steps right by Margin before
                 ' returning to the retract X.
-                If GetAftXY(BaseEnts_DifList).X < ArrWrkLenX - ErrRng Then
+                If GetAftXY(BaseEnts_DifList).X < ThreshX - ErrRng Then
                     '補正オフセットの一つ前
                     BaseEnts_DifList.Add(GetAftXY(BaseEnts_DifList).ShiftPnt(Margin, 0))
                     SlideFlgArray.Add("1")
                 End If
 
                 '補正オフセット戻し加工
-                BaseEnts_DifList.Add(CreatePosXY(ArrWrkLenX + Margin, GetAftXY(BaseEnts_DifList).Y))
+                BaseEnts_DifList.Add(CreatePosXY(ThreshX + Margin, GetAftXY(BaseEnts_DifList).Y))
                 SlideFlgArray.Add("0")
             End If
 
