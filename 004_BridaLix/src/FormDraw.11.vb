@@ -29,7 +29,7 @@ Partial Public Class FormDraw
         ' The boundary is a vertical line spanning the full Y extent of the drawing, so any
         ' shifted entity that reaches the boundary X intersects it.
         Dim RangeLine As EntDraw = XY_Line(ThreshX, GetMaxY(EnhanceLineArc()), ThreshX, GetMinY(EnhanceLineArc()))
-        Dim LngY_At As Double = PickPnt.Item(0).Y
+        Dim RetractY As Double = PickPnt.Item(0).Y
 
         ' Abs keeps the step direction fixed by the method, not by the sign of the entry. A zero
         ' pitch would repeat the same section until the 300 cap, so it ends here with no route.
@@ -59,8 +59,8 @@ Partial Public Class FormDraw
             Dim FIT As Boolean = True
 
             '換算開始点
-            BaseEnts_DifList.Add(CreatePosXY(ThreshX - Margin, LngY_At))
-            ' Every section opens at the retract X on LngY_At. Flag "0" is the same flag given to
+            BaseEnts_DifList.Add(CreatePosXY(ThreshX - Margin, RetractY))
+            ' Every section opens at the retract X on RetractY. Flag "0" is the same flag given to
             ' entities with L_Width -1.
             SlideFlgArray.Add("0")
             ' The shifted start point is kept only if it lies on the kept side. IniCut decides
@@ -99,12 +99,12 @@ Partial Public Class FormDraw
                     SlideFlgArray.Add(WrkFlg)
 
                     ' If the last entity leaves the kept side and FinThrough is set, the route
-                    ' follows it to its end and rises straight to LngY_At at that X, instead of
+                    ' follows it to its end and rises straight to RetractY at that X, instead of
                     ' retracting at the boundary.
                     If IsLastEnt = True And FinThrough = True Then
                         BaseEnts_DifList.Add(GetOtherEdge(Ent, BasePnt))
                         SlideFlgArray.Add(WrkFlg)
-                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, LngY_At))
+                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, RetractY))
                         SlideFlgArray.Add("0")
                     Else
                         ' In every other case the tool backs off along X by Margin from the
@@ -159,7 +159,7 @@ Partial Public Class FormDraw
                     If IsLastEnt = True And FinThrough = True Then
                         BaseEnts_DifList.Add(GetOtherEdge(Ent, BasePnt))
                         SlideFlgArray.Add(WrkFlg)
-                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, LngY_At))
+                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, RetractY))
                         SlideFlgArray.Add("0")
                     Else
                         BaseEnts_DifList.Add(Crosses.Item(1).ShiftPnt(-Margin, 0))
@@ -191,9 +191,9 @@ Partial Public Class FormDraw
                 Exit Do
             End If
 
-            ' A section ending off LngY_At returns to the retract X at its final Y. If it ends
+            ' A section ending off RetractY returns to the retract X at its final Y. If it ends
             ' right of the boundary beyond ErrRng, it first steps left by Margin with flag "1".
-            If GetAftXY(BaseEnts_DifList).Y <> LngY_At Then
+            If GetAftXY(BaseEnts_DifList).Y <> RetractY Then
                 If GetAftXY(BaseEnts_DifList).X > ThreshX + ErrRng Then
                     '補正オフセットの一つ前
                     BaseEnts_DifList.Add(GetAftXY(BaseEnts_DifList).ShiftPnt(-Margin, 0))
@@ -272,7 +272,7 @@ Partial Public Class FormDraw
         ' The line sits at ThreshX - ErrRng, the same X the inside tests use, so crossings
         ' agree with those tests.
         Dim RangeLine As EntDraw = XY_Line(ThreshX - ErrRng, GetMaxY(EnhanceLineArc()), ThreshX - ErrRng, GetMinY(EnhanceLineArc()))
-        Dim LngY_At As Double = PickPnt.Item(0).Y
+        Dim RetractY As Double = PickPnt.Item(0).Y
 
         Dim StepPitch As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
         If StepPitch = 0 Then Exit Sub
@@ -298,7 +298,7 @@ Partial Public Class FormDraw
             Dim FIT As Boolean = True
 
             '換算開始点
-            BaseEnts_DifList.Add(CreatePosXY(ThreshX - Margin, LngY_At))
+            BaseEnts_DifList.Add(CreatePosXY(ThreshX - Margin, RetractY))
             SlideFlgArray.Add("0")
             If BasePnt.X > ThreshX - ErrRng Then
                 BaseEnts_DifList.Add(BasePnt)
@@ -335,7 +335,7 @@ Partial Public Class FormDraw
                     If IsLastEnt = True And FinThrough = True Then
                         BaseEnts_DifList.Add(GetOtherEdge(Ent, BasePnt))
                         SlideFlgArray.Add(WrkFlg)
-                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, LngY_At))
+                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, RetractY))
                         SlideFlgArray.Add("0")
                     Else
                         BaseEnts_DifList.Add(Crosses.Item(0).ShiftPnt(-Margin, 0))
@@ -381,7 +381,7 @@ Partial Public Class FormDraw
                     If IsLastEnt = True And FinThrough = True Then
                         BaseEnts_DifList.Add(GetOtherEdge(Ent, BasePnt))
                         SlideFlgArray.Add(WrkFlg)
-                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, LngY_At))
+                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, RetractY))
                         SlideFlgArray.Add("0")
                     Else
                         BaseEnts_DifList.Add(Crosses.Item(1).ShiftPnt(-Margin, 0))
@@ -408,7 +408,7 @@ Partial Public Class FormDraw
                 Exit Do
             End If
 
-            If GetAftXY(BaseEnts_DifList).Y <> LngY_At Then
+            If GetAftXY(BaseEnts_DifList).Y <> RetractY Then
                 If GetAftXY(BaseEnts_DifList).X > ThreshX + ErrRng Then
                     '補正オフセットの一つ前
                     BaseEnts_DifList.Add(GetAftXY(BaseEnts_DifList).ShiftPnt(-Margin, 0))
@@ -494,7 +494,7 @@ Partial Public Class FormDraw
 
         Dim Margin As Single = Val(NumInput("退避マージンをセットしてください(半値)", "0", 1))
         Dim RangeLine As EntDraw = XY_Line(ThreshX, GetMaxY(EnhanceLineArc()), ThreshX, GetMinY(EnhanceLineArc()))
-        Dim LngY_At As Double = PickPnt.Item(0).Y
+        Dim RetractY As Double = PickPnt.Item(0).Y
 
         Dim StepPitch As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
         If StepPitch = 0 Then Exit Sub
@@ -520,7 +520,7 @@ Partial Public Class FormDraw
             Dim FIT As Boolean = True
 
             '換算開始点
-            BaseEnts_DifList.Add(CreatePosXY(ThreshX + Margin, LngY_At))
+            BaseEnts_DifList.Add(CreatePosXY(ThreshX + Margin, RetractY))
             SlideFlgArray.Add("0")
             ' The kept side here is left of the boundary, so the test is reversed.
             If BasePnt.X < ThreshX + ErrRng Then
@@ -551,7 +551,7 @@ Partial Public Class FormDraw
                     If IsLastEnt = True And FinThrough = True Then
                         BaseEnts_DifList.Add(GetOtherEdge(Ent, BasePnt))
                         SlideFlgArray.Add(WrkFlg)
-                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, LngY_At))
+                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, RetractY))
                         SlideFlgArray.Add("0")
                     Else
                         BaseEnts_DifList.Add(Crosses.Item(0).ShiftPnt(Margin, 0))
@@ -599,7 +599,7 @@ Partial Public Class FormDraw
                     If IsLastEnt = True And FinThrough = True Then
                         BaseEnts_DifList.Add(GetOtherEdge(Ent, BasePnt))
                         SlideFlgArray.Add(WrkFlg)
-                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, LngY_At))
+                        BaseEnts_DifList.Add(CreatePosXY(GetAftXY(BaseEnts_DifList).X, RetractY))
                         SlideFlgArray.Add("0")
                     Else
                         BaseEnts_DifList.Add(Crosses.Item(1).ShiftPnt(Margin, 0))
@@ -625,7 +625,7 @@ Partial Public Class FormDraw
                 Exit Do
             End If
 
-            If GetAftXY(BaseEnts_DifList).Y <> LngY_At Then
+            If GetAftXY(BaseEnts_DifList).Y <> RetractY Then
                 ' A section ending left of the boundary beyond ErrRng steps right by Margin before
                 ' returning to the retract X.
                 If GetAftXY(BaseEnts_DifList).X < ThreshX - ErrRng Then
