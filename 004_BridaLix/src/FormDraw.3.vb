@@ -117,7 +117,7 @@ Partial Public Class FormDraw
                         ' (0,0), end (10,0) and R 13 give ChordLen 5, Len 12 and center (5,−12).
                         Dim Ang As Double = GetAng(VarXY.X - VarXY0.X, VarXY.Y - VarXY0.Y)
                         Ang -= Math.PI * 0.5
-                        Dim MidPnt As Point2D = VarXY0.PntBit(VarXY)
+                        Dim MidPnt As Point2D = VarXY0.MidPnt(VarXY)
                         Dim ChordLen As Double = VarXY0.Distance(MidPnt)
                         Dim Len As Double = Math.Sqrt(ArcCirR ^ 2 - ChordLen ^ 2)
                         ' When the radius equals the half chord, rounding can make the radicand
@@ -209,7 +209,7 @@ Partial Public Class FormDraw
                         ' lies on the other side. Example: start (0,0), end (10,0) and R 13 give
                         ' center (5,12).
                         Dim Ang As Double = Math.PI * 0.5 + GetAng(ArcVar(0), ArcVar(1))
-                        Dim MidPnt As Point2D = VarXY.PntBit(VarXY0)
+                        Dim MidPnt As Point2D = VarXY.MidPnt(VarXY0)
                         Dim ChordLen As Double = VarXY0.Distance(MidPnt)
                         Dim Len As Double = (ArcCirR ^ 2 - ChordLen ^ 2) ^ 0.5
                         If EqCheck(ChordLen, ArcCirR) Then Len = 0

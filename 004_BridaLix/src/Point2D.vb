@@ -27,7 +27,7 @@ Public Structure Point2D
     ''' <summary>
     ''' Returns the midpoint, with Tag and Layer left empty.
     ''' </summary>
-    Function PntBit(ByVal Var As Point2D) As Point2D
+    Function MidPnt(ByVal Var As Point2D) As Point2D
         Dim Ret As New Point2D
         Ret.X = (X + Var.X) * 0.5
         Ret.Y = (Y + Var.Y) * 0.5
