@@ -165,29 +165,29 @@ Public Class Form1
 
     Private ReadOnly Property L_Axis As Double
         Get
-            Dim amon As Double = K3TB(TextBox1)
-            Dim ido As Double = K3TB(TextBox2)
+            Dim Dia1 As Double = K3TB(TextBox1)
+            Dim Dia2 As Double = K3TB(TextBox2)
 
             ' A zero or equal diameter yields 0, so rA equals rB and the callers draw or output
             ' nothing. Entry order does not matter, because the larger value becomes the long
             ' axis.
-            If amon = 0 Or ido = 0 Or amon = ido Then
+            If Dia1 = 0 Or Dia2 = 0 Or Dia1 = Dia2 Then
                 Return 0
             End If
-            Return IIf(amon > ido, amon, ido)
+            Return IIf(Dia1 > Dia2, Dia1, Dia2)
         End Get
     End Property
 
 
     Private ReadOnly Property S_Axis As Double
         Get
-            Dim amon As Double = K3TB(TextBox1)
-            Dim ido As Double = K3TB(TextBox2)
+            Dim Dia1 As Double = K3TB(TextBox1)
+            Dim Dia2 As Double = K3TB(TextBox2)
 
-            If amon = 0 Or ido = 0 Or amon = ido Then
+            If Dia1 = 0 Or Dia2 = 0 Or Dia1 = Dia2 Then
                 Return 0
             End If
-            Return IIf(amon < ido, amon, ido)
+            Return IIf(Dia1 < Dia2, Dia1, Dia2)
         End Get
     End Property
 
