@@ -67,9 +67,9 @@ Public Class XY
         Return (XY.DistCalc(XY.GetP3RadiasCenter(Pnt1, Pnt2, Pnt3), Pnt2))
     End Function
     ''' <summary>
-    ''' Intersects the perpendicular bisectors of P1-P2 and P2-P3. (xx1, xx2) is the midpoint of
-    ''' P1-P2 and (yy1, yy2) is the midpoint of P2-P3. Example: (1,0), (0,1), (-1,0) give the centre
-    ''' (0,0).
+    ''' Intersects the perpendicular bisectors of P1-P2 and P2-P3. (MidX12, MidY12) is the midpoint
+    ''' of P1-P2 and (MidX23, MidY23) is the midpoint of P2-P3. Example: (1,0), (0,1), (-1,0) give
+    ''' the centre (0,0).
     ''' </summary>
     Public Shared Function GetP3RadiasCenter(ByVal Pnt1 As XY, ByVal Pnt2 As XY, ByVal Pnt3 As XY) As XY
         Dim x1 As Double = Pnt1.X
@@ -78,37 +78,37 @@ Public Class XY
         Dim y2 As Double = Pnt2.Y
         Dim x3 As Double = Pnt3.X
         Dim y3 As Double = Pnt3.Y
-        Dim xx1 As Double = (x1 + x2) / 2
-        Dim xx2 As Double = (y1 + y2) / 2
-        Dim yy1 As Double = (x2 + x3) / 2
-        Dim yy2 As Double = (y2 + y3) / 2
+        Dim MidX12 As Double = (x1 + x2) / 2
+        Dim MidY12 As Double = (y1 + y2) / 2
+        Dim MidX23 As Double = (x2 + x3) / 2
+        Dim MidY23 As Double = (y2 + y3) / 2
         Dim RetCrd As XY = Nothing
         If ChkEQ(x1, x2) And ChkEQ(y2, y3) Then
-            RetCrd = CreateXY(yy1, xx2)
+            RetCrd = CreateXY(MidX23, MidY12)
         ElseIf ChkEQ(y1, y2) And ChkEQ(x2, x3) Then
-            RetCrd = CreateXY(xx1, yy2)
+            RetCrd = CreateXY(MidX12, MidY23)
         ElseIf ChkEQ(x1, x2) Then
             ' Tan of the chord angle plus PI/2 is the slope of the perpendicular.
             Dim a1 As Double = Math.Tan(XY.GetAng(x3 - x2, y3 - y2) + Math.PI / 2)
-            Dim b1 As Double = (yy2) - a1 * (yy1)
-            RetCrd = CreateXY((xx2 - b1) / a1, xx2)
+            Dim b1 As Double = (MidY23) - a1 * (MidX23)
+            RetCrd = CreateXY((MidY12 - b1) / a1, MidY12)
         ElseIf ChkEQ(y1, y2) Then
             Dim a1 As Double = Math.Tan(XY.GetAng(x3 - x2, y3 - y2) + Math.PI / 2)
-            Dim b1 As Double = (yy2) - a1 * (yy1)
-            RetCrd = CreateXY(xx1, a1 * xx1 + b1)
+            Dim b1 As Double = (MidY23) - a1 * (MidX23)
+            RetCrd = CreateXY(MidX12, a1 * MidX12 + b1)
         ElseIf ChkEQ(x2, x3) Then
             Dim a2 As Double = Math.Tan(XY.GetAng(x2 - x1, y2 - y1) + Math.PI / 2)
-            Dim b2 As Double = (xx2) - a2 * (xx1)
-            RetCrd = CreateXY((yy2 - b2) / a2, yy2)
+            Dim b2 As Double = (MidY12) - a2 * (MidX12)
+            RetCrd = CreateXY((MidY23 - b2) / a2, MidY23)
         ElseIf ChkEQ(y2, y3) Then
             Dim a2 As Double = Math.Tan(XY.GetAng(x2 - x1, y2 - y1) + Math.PI / 2)
-            Dim b2 As Double = (xx2) - a2 * (xx1)
-            RetCrd = CreateXY(yy1, a2 * yy1 + b2)
+            Dim b2 As Double = (MidY12) - a2 * (MidX12)
+            RetCrd = CreateXY(MidX23, a2 * MidX23 + b2)
         Else
             Dim A2 As Double = Math.Tan(XY.GetAng(x2 - x1, y2 - y1) + Math.PI / 2)
-            Dim B2 As Double = (xx2) - A2 * (xx1)
+            Dim B2 As Double = (MidY12) - A2 * (MidX12)
             Dim A1 As Double = Math.Tan(XY.GetAng(x3 - x2, y3 - y2) + Math.PI / 2)
-            Dim B1 As Double = (yy2) - A1 * (yy1)
+            Dim B1 As Double = (MidY23) - A1 * (MidX23)
             ' Collinear points make the bisectors parallel (A2 = A1), so this Double division
             ' gives Infinity or NaN rather than an exception.
             Dim xx As Double = (B1 - B2) / (A2 - A1)
