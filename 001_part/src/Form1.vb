@@ -306,7 +306,6 @@ Public Class Form1
             Dim pX As Double = rB * Math.Cos(ToRadian(mAngR))
             Dim pY As Double = rA * Math.Sin(ToRadian(mAngR))
             Dim mXY As XY = XY.CreateXY(pX, pY)
-            Dim mXY_B As XY = mXY.Clone
             mXY.Spin(ToRadian(SpinAngle))
 
             Dim mAns As String = mXY.X.ToString("0.0000000") & "a" & vbTab
