@@ -383,13 +383,6 @@ Public Class Form1
 
     Private Sub Form1_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim sPath As String = Environment.GetCommandLineArgs(0)  '実行バイナリパス
-        Dim sDirectory As String = System.IO.Path.GetDirectoryName(sPath)  '実行バイナリのフォルダ
-        Dim sFileName As String = System.IO.Path.GetFileName(sPath)  '実行バイナリのファイル名
-
-        Dim BreakPos As Integer = sFileName.IndexOf(".")
-        If BreakPos <> -1 Then
-            sFileName = sFileName.Substring(0, BreakPos)
-        End If
 
         ' Runs on every close, including Cancel, which writes the empty string set in Load. The
         ' file is the executable's path with its extension changed to ".xac", as BridaLix reads it.
