@@ -391,8 +391,6 @@ Public Class Form1
 
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim WkUBound As Integer = UBound(Environment.GetCommandLineArgs)
-
         OutPut = ""
         TgrCCW = False
         ' ClockBtn must be filled before TgrClock is set, because its setter walks the array. The
