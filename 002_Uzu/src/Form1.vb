@@ -190,7 +190,7 @@ Public Class Form1
     ''' There is only one wrap, so results stay within 0–360 only for offsets within ±360.
     ''' </summary>
     Private Function GetFixedAng(ByVal Var As Double) As Double
-        Dim OutPut As Double, tTgrClock As Single = 0
+        Dim Ang As Double, tTgrClock As Single = 0
         Select Case TgrClock
             Case 0
                 tTgrClock = 90
@@ -201,11 +201,11 @@ Public Class Form1
             Case 3
                 tTgrClock = 180
         End Select
-        OutPut = tTgrClock - Var
-        If TgrCCW = True Then OutPut = tTgrClock + Var
-        If OutPut > 360 Then OutPut -= 360
-        If OutPut < 0 Then OutPut += 360
-        Return OutPut
+        Ang = tTgrClock - Var
+        If TgrCCW = True Then Ang = tTgrClock + Var
+        If Ang > 360 Then Ang -= 360
+        If Ang < 0 Then Ang += 360
+        Return Ang
     End Function
 
 
