@@ -66,7 +66,7 @@ Public Class Form1
     Private Sub ActCalc()
         Dim FixedGen As Double, VolGen As Double, VolRadius As Double,
             VarPath As List(Of Double),
-               v1 As List(Of List(Of Double)), v2 As List(Of String),
+               PrevPts As List(Of List(Of Double)), OutLines As List(Of String),
             VarStep As Double, AngleResidual As Single
         Dim VarAngTotal As Single, CakeDiv_Normal As Integer
         Dim CakeRad_Nomal As Double, CakeRad_Residual As Double
@@ -85,8 +85,8 @@ Public Class Form1
         CakeDiv_Normal = Int(VarAngTotal / AngStep)  '整数部分
         AngleResidual = VarAngTotal Mod AngStep 'あまり部分
         FixedGen = GetFixedAng(DefaultAngle) 'Default入力の基準角を時計用に整理
-        v2 = New List(Of String)()
-        v1 = New List(Of List(Of Double))()
+        OutLines = New List(Of String)()
+        PrevPts = New List(Of List(Of Double))()
         ' The loop runs inclusive, so it yields CakeDiv_Normal + 1 points; point 0 is the start,
         ' and every later point ends one arc.
         For i = 0 To CakeDiv_Normal
@@ -102,21 +102,21 @@ Public Class Form1
             VarPath = New List(Of Double)
             VarPath.Add(Math.Cos(ToRadian(VolGen)) * VolRadius) 'x
             VarPath.Add(Math.Sin(ToRadian(VolGen)) * VolRadius) 'y
-            v1.Add(VarPath)
+            PrevPts.Add(VarPath)
             ' The first row only positions at the start point and carries "0" instead of an arc
             ' command.
             If i = 0 Then
                 '0は通常動作とは異なる
-                v2.Add(Join(New String() {VarPath(0) & "a", VarPath(1) & "a", "0"}, vbTab))
+                OutLines.Add(Join(New String() {VarPath(0) & "a", VarPath(1) & "a", "0"}, vbTab))
             ElseIf i <= 3 And StartRadius = 0 Then
-                v2.Add(Join(New Object() {VarPath(0) & "a", VarPath(1) & "a", IIf(TgrCCW, "3,R", "2,R") _
+                OutLines.Add(Join(New Object() {VarPath(0) & "a", VarPath(1) & "a", IIf(TgrCCW, "3,R", "2,R") _
                             & VolRadius}, vbTab))
             Else
                 ' Each arc takes the radius at the midpoint between this point and the previous
                 ' one, so the segment bows slightly instead of running straight. Example: start 0,
                 ' end 5, 48 steps gives a step of about 0.104, so i=5 uses 4.5 × 0.104 ≈ 0.469.
                 VolGen2 = ((i - 0.5) * VarStep) + StartRadius 'knkn内部精度誤差対策、ちょっと弧にする
-                v2.Add(Join(New Object() {VarPath(0) & "a", VarPath(1) & "a", IIf(TgrCCW, "3,R", "2,R") _
+                OutLines.Add(Join(New Object() {VarPath(0) & "a", VarPath(1) & "a", IIf(TgrCCW, "3,R", "2,R") _
                             & VolGen2}, vbTab))
             End If
         Next
@@ -134,14 +134,14 @@ Public Class Form1
             VarPath = New List(Of Double)
             VarPath.Add(Math.Cos(ToRadian(VolGen2)) * EndRadius)
             VarPath.Add(Math.Sin(ToRadian(VolGen2)) * EndRadius)
-            v1.Add(VarPath)
-            v2.Add(Join(New Object() {VarPath(0) & "a", VarPath(1) & "a" _
+            PrevPts.Add(VarPath)
+            OutLines.Add(Join(New Object() {VarPath(0) & "a", VarPath(1) & "a" _
                         , IIf(TgrCCW, "3,R", "2,R") _
                                 & VolGen}, vbTab))
 
         End If
-        OutPut = Join(v2.ToArray, vbCrLf)  ' "物のリスト" vbCrLfは改行
-        MyPict.SetPath(v1) '表示
+        OutPut = Join(OutLines.ToArray, vbCrLf)  ' "物のリスト" vbCrLfは改行
+        MyPict.SetPath(PrevPts) '表示
 
     End Sub
 
