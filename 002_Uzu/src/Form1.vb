@@ -251,9 +251,7 @@ Public Class Form1
 
 
     Private Function Maki() As Single
-        Dim i As Single
-        i = Val(K3(TextBox6.Text))
-        Return i
+        Return Val(K3(TextBox6.Text))
     End Function
 
     ''' <summary>
