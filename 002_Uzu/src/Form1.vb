@@ -258,9 +258,8 @@ Public Class Form1
     ''' 演算用角度間隔
     ''' </summary>
     Private Function AngStep() As Single
-        Dim InStr As String, OptVal As Single
-        InStr = TextBox7.Text
-        OptVal = Val(InStr)
+        Dim OptVal As Single
+        OptVal = Val(TextBox7.Text)
         ' A zero, negative or unreadable step is reset to 1 in the box as well. "15°" reads as 15.
         If OptVal <= 0 Then
             TextBox7.Text = "1"
