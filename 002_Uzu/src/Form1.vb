@@ -276,15 +276,15 @@ Public Class Form1
     ''' <param name="VarStd">基本値</param>
     ''' <returns>入力後の文字列</returns>
     Private Function SuGetStr(ByVal VarMsg As String, ByVal VarStd As String, Optional ByVal VarStep As Double = 1) As String
-        ' VDo and VoB are the same dialog; its result is read after the modal call returns.
-        Dim VDo As New VolConsole, VoB As VolConsole = VDo
+        ' The dialog's result is read after the modal call returns.
+        Dim VoB As New VolConsole
         If VarMsg = "" Then VarMsg = "数値を入力してください"
         VoB.Title = VarMsg
         VoB.TextBox1.Text = VarStd
         VoB.VolStep = Val(VarStep)
         VoB.ShowDialog(Me)
-        Dim D_Result As String = VDo.ResultCstr
-        VDo.Dispose()
+        Dim D_Result As String = VoB.ResultCstr
+        VoB.Dispose()
         Return D_Result
     End Function
 
