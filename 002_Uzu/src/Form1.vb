@@ -500,9 +500,9 @@ Public Class Form1
         ' the same way as SetData.
         VarVal = Val(SuGetStr("渦の最大ピッチを指定してください", Val(K3(TextBox5.Text))))
         VarVal = Math.Abs(EndRadius - StartRadius) / VarVal
-        Dim Int As Single = Fix(VarVal)
-        If Int <> VarVal Then Int += 1
-        TextBox6.Text = Int
+        Dim Turns As Single = Fix(VarVal)
+        If Turns <> VarVal Then Turns += 1
+        TextBox6.Text = Turns
         ActCalc()
     End Sub
 
