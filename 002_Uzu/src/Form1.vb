@@ -13,17 +13,10 @@ Public Class Form1
 
     '▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽　▽
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim WriteName As String, _
-            tFile As String, tPath As String, DotPos As Integer
+        Dim tFile As String
 
         '初期パラメータ設定
         tFile = Environment.GetCommandLineArgs(0)  'パス
-        tPath = Path.GetDirectoryName(tFile)  'フォルダパス
-        WriteName = Path.GetFileName(tFile)
-        DotPos = WriteName.IndexOf(".")
-        If DotPos <> -1 Then
-            WriteName = WriteName.Substring(0, DotPos)
-        End If
         tFile = Path.ChangeExtension(tFile, "xac") 'Xacファイル（けんくん元動作指令）
         ' Removing the file first means one exists afterwards only if Form1_Closing writes it.
         If File.Exists(tFile) Then File.Delete(tFile) 'あれば削除しておく
