@@ -331,15 +331,9 @@ Public Class Form1
     End Function
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim tFile As String, tPath As String, WriteName As String
-        Dim VarStr As String, DotPos As Integer
+        Dim tFile As String
+        Dim VarStr As String
         tFile = Environment.GetCommandLineArgs(0)  'パス
-        tPath = Path.GetDirectoryName(tFile)  'フォルダパス
-        WriteName = Path.GetFileName(tFile)
-        DotPos = WriteName.IndexOf(".")
-        If DotPos <> -1 Then
-            WriteName = WriteName.Substring(0, DotPos)
-        End If
         tFile = Path.ChangeExtension(tFile, "xac")
         '数値関連先頭への記述はこことする
         VarStr = "UZU " & TextBox1.Text & "～" & TextBox2.Text & vbCrLf
