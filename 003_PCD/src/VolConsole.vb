@@ -264,7 +264,6 @@ Public Class VolConsole
         End If
         ' Math.Sign of a zero delta is 0, which falls through to the subtraction branch.
         Dim s As Integer = Math.Sign(e.Delta)
-        Dim Step1 = Val(TextBox2.Text)
         If s = 1 Then
             TextBox1.Text = Val(TextBox1.Text) + Val(TextBox2.Text)
         Else
