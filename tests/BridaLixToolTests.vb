@@ -17,10 +17,27 @@ Public Class BridaLixToolTests
         SnapPnt = New Point2D With {.X = 40, .Y = 20}
         NcdIndex = 0
         PicTool = New List(Of String) From {xad}
-        Dim a As New EditAnswers("=0")
+        Dim a = ClickFirstRow()
         Call_(MyPict, "ActToolUse")
         a.Stop()
         Return String.Join(" ", PickPnt.Select(Function(p) $"{Math.Round(p.X, 3)},{Math.Round(p.Y, 3)}"))
+    End Function
+
+    ''' <summary>Picks the first row of the list that opens as a user does: the pointer onto the row, then a click.</summary>
+    Private Shared Function ClickFirstRow() As Timer
+        Dim t As New Timer With {.Interval = 100}, Moved As Boolean
+        AddHandler t.Tick,
+            Sub()
+                Dim s = Application.OpenForms.OfType(Of FormSelect).FirstOrDefault(Function(x) x.Visible)
+                If s Is Nothing Then Exit Sub
+                Dim r As Drawing.Rectangle = s.ListBox1.GetItemRectangle(0)
+                Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0)
+                If Not Moved Then Cursor.Position = s.ListBox1.PointToScreen(e.Location) : Moved = True : Exit Sub
+                t.Stop()
+                For Each m In {"OnMouseDown", "OnMouseUp", "OnMouseClick"} : Call_(s.ListBox1, m, e) : Next
+            End Sub
+        t.Start()
+        Return t
     End Function
 
     <Test>
