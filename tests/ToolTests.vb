@@ -26,7 +26,10 @@ Public Class ToolTests
 
     <Test>
     Public Sub EllipseCancelWritesEmptyXac()
-        Dim f = Ellipse("100", "60", "4")
+        ' No segments: the preview clears, and OK writes nothing and keeps the form open.
+        Dim f = Ellipse("100", "60", "0")
+        f.Button3.PerformClick()
+        Assert.That(f.Visible)
         f.Button4.PerformClick()
         Assert.That(Prompts.XacLines(), [Is].EqualTo({""}))
     End Sub
