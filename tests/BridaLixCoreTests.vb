@@ -161,6 +161,10 @@ Public Class BridaLixCoreTests
         Assert.That(pnt, Does.Contain("G81 G99 Z-5.0 R2.0 F100"))
         Assert.That(pnt, Does.Contain(vbCrLf & "X50.0 Y30.0" & vbCrLf))
         Assert.That(pnt, Does.EndWith("G80" & vbCrLf & "M30" & vbCrLf & "%" & vbCrLf))
+        ' The modal omission (ModalOmit ON) keeps a GOTO word and a G code past its table.
+        Dim nc As String = Join({"G01 X1.", "GOTO1", "G01 X2.", "G00 G112"}, vbCrLf)
+        RefModalOmit2nd(nc)
+        Assert.That(Split(nc, vbCrLf), [Is].EqualTo({"G01 X1.", "GOTO1", "X2.", "G00 G112"}))
     End Sub
 
     <Test>
