@@ -26,6 +26,18 @@ Public Class BridaLixCoreTests
         Assert.That(IO.File.Exists(GetFullPath("Contour.dat", "\Files\Path\")))
         Assert.That(IO.File.Exists(GetFullPath("Drill.dat", "\Files\Point\")))
         Assert.That(Geom.GetDimNameArray.Length, [Is].GreaterThan(0))
+        ' A geometry line whose seventh field (turning) is empty is read as not turning.
+        Dim GeomFile As String = GetFullPath("Geometry.dat", "\Files\")
+        Dim GeomText As String = IO.File.ReadAllText(GeomFile)
+        IO.File.AppendAllText(GeomFile, "YZ(G19)/Y,Y,J,1,#5042/Z,Z,K,1,#5043/G00,G01,G02,G03/G19/true/" & vbCrLf)
+        Try
+            Call_(f, "Standard_FormLoad")
+            Assert.That(Geom.Dimension.Last.Name, [Is].EqualTo("YZ(G19)"))
+            Assert.That(Geom.Dimension.Last.Turn, [Is].False)
+        Finally
+            IO.File.WriteAllText(GeomFile, GeomText)
+            Geom.FilePath = GeomFile
+        End Try
     End Sub
 
     <Test>
