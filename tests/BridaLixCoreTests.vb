@@ -153,6 +153,18 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
+    Public Sub NumberPromptWheelStepsTheNumberAtTheCaret()
+        ' One wheel turn up with the caret after 10 steps that number and keeps the rest of the formula.
+        Dim v As New VolConsole
+        v.Show()
+        v.TextBox1.Text = "10-3"
+        v.TextBox1.SelectionStart = 2
+        Call_(v, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
+        v.Close()
+        Assert.That(v.TextBox1.Text, [Is].EqualTo("11-3"))
+    End Sub
+
+    <Test>
     Public Sub B8_PathAndPointOutputThroughTheTemplates()
         OpenPlate()
         Press(Keys.L, 0, 0)
