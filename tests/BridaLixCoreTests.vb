@@ -77,6 +77,17 @@ Public Class BridaLixCoreTests
         ' The arc: centre (50,50), start (100,50), end (0,50).
         Assert.That(PictEnt(2).Pos.Select(Function(p) $"{Math.Round(p.X, 3)},{Math.Round(p.Y, 3)}"), [Is].EqualTo({"50,50", "100,50", "0,50"}))
         Assert.That(PictLayer, Does.Contain("CUT"))
+        ' With a drawing open and the reader missing, the load is skipped after its message.
+        Dim Reader As String = IO.Path.Combine(BridaLixStart.FilesDir, "JwwAnalyze", "jww_data.exe")
+        IO.File.Move(Reader, Reader & ".off")
+        Try
+            Using New EditAnswers
+                f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "sample.jww")))
+            End Using
+            Assert.That(PictEnt, [Is].Null)
+        Finally
+            IO.File.Move(Reader & ".off", Reader)
+        End Try
     End Sub
 
     <Test>
