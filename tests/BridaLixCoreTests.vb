@@ -131,6 +131,10 @@ Public Class BridaLixCoreTests
         Assert.That(PickPnt.Count, [Is].EqualTo(0))
         Press(Keys.M, 20, 20)
         Assert.That(PickPnt.Count, [Is].GreaterThan(0))
+        ' From a snap point far from every circle the search still starts at the nearest one: its centre alone.
+        OpenPlate()
+        Press(Keys.M, 200000, 0)
+        Assert.That(PickPnt.Select(Function(p) $"{p.X},{p.Y}"), [Is].EqualTo({"20,20"}))
     End Sub
 
     <Test>
@@ -149,6 +153,12 @@ Public Class BridaLixCoreTests
         Press(Keys.O, 50, 0)
         Assert.That(GetOffSet()(0), [Is].EqualTo(50).Within(0.001))
         Assert.That(ZahyouX(0), [Is].EqualTo(NumNC(-50)))
+        ' The index search (Shift) takes the point nearest by distance (from HangPnt, the origin): 20000 before 100000.
+        OpenPlate()
+        Press(Keys.Space, 20000, 0)
+        Press(Keys.Space, 100000, 0)
+        Press(Keys.ShiftKey)
+        Assert.That(PickPnt(NcdIndex).X, [Is].EqualTo(20000))
     End Sub
 
     <Test>
