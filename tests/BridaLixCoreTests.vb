@@ -19,7 +19,7 @@ Public Class BridaLixCoreTests
     End Function
 
     <Test>
-    Public Sub B1_StartReadsSettingsAndShipsTemplates()
+    Public Sub StartReadsSettingsAndShipsTemplates()
         Dim f = BridaLixStart.MainForm()
         Assert.That(f.Visible)
         Assert.That(GetCnf("Title", ""), [Is].EqualTo("BridaLix"))
@@ -41,7 +41,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B1_DesktopShortcutIsOfferedUntilOneTargetsTheExe()
+    Public Sub DesktopShortcutIsOfferedUntilOneTargetsTheExe()
         Dim f = BridaLixStart.MainForm()
         Dim desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
         IO.Directory.CreateDirectory(desktop)
@@ -57,7 +57,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B2_DxfOpensWithLayersArcAndConsoles()
+    Public Sub DxfOpensWithLayersArcAndConsoles()
         OpenPlate()
         Assert.That(PictLayer, [Is].EqualTo({"Contour", "Holes"}))
         Assert.That(PictEnt.Select(Function(e) e.EntType), [Is].EqualTo({"LINE", "LINE", "ARC", "LINE", "CIRCLE"}))
@@ -70,7 +70,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B2_JwwOpensThroughTheReader()
+    Public Sub JwwOpensThroughTheReader()
         Dim f = BridaLixStart.MainForm()
         f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "sample.jww")))
         Assert.That(PictEnt.Select(Function(e) e.EntType), [Is].EqualTo({"LINE", "LINE", "ARC", "LINE", "LINE"}))
@@ -91,7 +91,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B2_DwgOpensThroughTheConverter()
+    Public Sub DwgOpensThroughTheConverter()
         Dim dwg As String = IO.Path.Combine(IO.Path.GetTempPath, "Plate.dwg")
         IO.File.Copy(IO.Path.Combine(Data, "Plate.dxf"), dwg, True)
         BridaLixStart.MainForm().SetFile(dwg)
@@ -99,7 +99,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B2_NcDataOpensInTheChosenGeometry()
+    Public Sub NcDataOpensInTheChosenGeometry()
         Dim f = BridaLixStart.MainForm()
         Using New EditAnswers("=0")
             f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Square.nc")))
@@ -111,7 +111,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B2_XacOpensItsPoints()
+    Public Sub XacOpensItsPoints()
         Dim f = BridaLixStart.MainForm()
         f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Tri.xac")))
         Assert.That(PickPnt.Count, [Is].EqualTo(3))
@@ -119,7 +119,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B3_LayersLimitTheEntitySearch()
+    Public Sub LayersLimitTheEntitySearch()
         OpenPlate()
         ' The command box hides its caret on focus (user32 HideCaret, absent under Mono).
         Call_(MyPict, "TextBox1_GotFocus", MyPict.TextBox1, EventArgs.Empty)
@@ -138,7 +138,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B4_ConnectedPathOriginUndoAndClose()
+    Public Sub ConnectedPathOriginUndoAndClose()
         OpenPlate()
         Press(Keys.L, 0, 0)
         ' (0,0) → (50,0) → (50,30) → arc → (30,50) → (0,50)
@@ -162,7 +162,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B5_PointListShowsOneLinePerBlock()
+    Public Sub PointListShowsOneLinePerBlock()
         OpenPlate()
         Press(Keys.L, 0, 0)
         Dim lines = PntList.RichTextBox1.Lines.Where(Function(l) l <> "").ToArray
@@ -186,7 +186,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B8_PathAndPointOutputThroughTheTemplates()
+    Public Sub PathAndPointOutputThroughTheTemplates()
         OpenPlate()
         Press(Keys.L, 0, 0)
         Dim path As String
@@ -213,7 +213,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B8_ClipboardModePutsThePathOnTheClipboard()
+    Public Sub ClipboardModePutsThePathOnTheClipboard()
         OpenPlate()
         Press(Keys.L, 0, 0)
         Dim mode = GetType(FormMenu).GetProperty("TgrOutPut", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -230,7 +230,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B8_SaveNcWritesTheFileAndOpensItInTheEditor()
+    Public Sub SaveNcWritesTheFileAndOpensItInTheEditor()
         OpenPlate()
         Press(Keys.L, 0, 0)
         Dim dir As String = GetCnf("Directory", "")
@@ -255,7 +255,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B8_IncrementalFlagWritesTheIncKey()
+    Public Sub IncrementalFlagWritesTheIncKey()
         OpenPlate()
         Press(Keys.L, 0, 0)
         IncH(2) = True
@@ -265,7 +265,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B9_LastStateIsSavedAtCloseAndRestored()
+    Public Sub LastStateIsSavedAtCloseAndRestored()
         Dim f = OpenPlate()
         Press(Keys.L, 0, 0)
         Call_(MenuConsole, "FormMenu_Closing", MenuConsole, New ComponentModel.CancelEventArgs)
@@ -278,7 +278,7 @@ Public Class BridaLixCoreTests
     End Sub
 
     <Test>
-    Public Sub B12_CadEditReloadsTheDrawingAndKeepsThePick()
+    Public Sub CadEditReloadsTheDrawingAndKeepsThePick()
         OpenPlate()
         Press(Keys.L, 0, 0)
         Dim cad As String = IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.exe")

@@ -39,7 +39,7 @@ Public Class BridaLixOutputTests
     End Class
 
     <Test>
-    Public Sub B10_TemplateEditorOutputsSavesAndSwitchesGeometry()
+    Public Sub TemplateEditorOutputsSavesAndSwitchesGeometry()
         Dim f = BridaLixStart.MainForm()
         f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Plate.dxf")))
         Press(Keys.L, 0, 0)
@@ -101,7 +101,7 @@ Public Class BridaLixOutputTests
     End Sub
 
     <Test>
-    Public Sub B15_MaintenanceMenuEditsGeometryAndSettings()
+    Public Sub MaintenanceMenuEditsGeometryAndSettings()
         Dim f = BridaLixStart.MainForm()
         Dim GeomFile As String = GetFullPath("Geometry.dat", "\Files\")
         Dim GeomText As String = IO.File.ReadAllText(GeomFile)
@@ -151,7 +151,7 @@ Public Class BridaLixOutputTests
     End Sub
 
     <Test>
-    Public Sub B14_VendorTemplateSavedAndClipped()
+    Public Sub VendorTemplateSavedAndClipped()
         Dim f = BridaLixStart.MainForm()
         Dim Asm As String = IO.File.ReadAllText(IO.Path.Combine(BridaLixStart.FilesDir, "Library", "01_Drill.Asm"))
         Dim Nc As String = GetFullPath("Drill.nc", "\Files\")
@@ -185,7 +185,7 @@ Public Class BridaLixOutputTests
     End Sub
 
     <Test>
-    Public Sub B14_ExportPickerAndItsMenu()
+    Public Sub ExportPickerAndItsMenu()
         Dim f = BridaLixStart.MainForm()
         Dim Exclude As String = GetCnf("ExcludeProcess", "")
         Dim LastSend As String = GetCnf("LastSend", "")
