@@ -66,9 +66,9 @@ Partial Public Class EditForm
 
                     '選択されてるブロックのパスコードを取得
                     Dim Selector As String = Split(PathCode(i), vbTab)(PathCodeSelect(i))
-                    Dim checkNext As Point2D = PickPnt(i - 1)
+                    Dim prevPnt As Point2D = PickPnt(i - 1)
                     Dim currentPnt As Point2D = PickPnt(i)
-                    Dim chk_preEscape As Boolean = CheckEntOn(BorderLine, checkNext)
+                    Dim chk_preEscape As Boolean = CheckEntOn(BorderLine, prevPnt)
                     Dim chk_postEscape As Boolean = CheckEntOn(BorderLine, currentPnt)
                     Dim flg_entryBorder As Boolean = False
                     Dim flg_escape As Boolean = False
@@ -79,7 +79,7 @@ Partial Public Class EditForm
                     End If
                     ' The move is copied straight through only when it starts at the point last
                     ' emitted.
-                    If newPickPnt.Count Then flg_escape = IsOnPoint(checkNext, newPickPnt.Last)
+                    If newPickPnt.Count Then flg_escape = IsOnPoint(prevPnt, newPickPnt.Last)
 
                     'ボーダーをまたがらないとき
                     If flg_entryBorder And flg_escape And CrossPnt.Count = 0 Then
