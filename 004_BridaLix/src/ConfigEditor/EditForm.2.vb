@@ -82,14 +82,14 @@ Partial Public Class EditForm
 
                 Dim Chk2Rng As Boolean = (CopyPt.X > thMax - ErrRng) '前点がしきい値と同じかそれ以内
                 Dim ChkO2Rng As Boolean = (GetOtherEdge(Eo, CopyPt).X > thMax - ErrRng) 'もう一方の点がしきい値と同じかそれ以内
-                Dim ChangeLay As Boolean = CopyEnt.IndexOf(Eo) = CopyEnt.Count - 1 '最後のエンティティ
+                Dim IsLastEnt As Boolean = CopyEnt.IndexOf(Eo) = CopyEnt.Count - 1 '最後のエンティティ
                 ' Leaving the cutting side: cut to the crossing, then retract by the margin. On
                 ' the last entity, when climbing out is chosen, follow the entity to its end and
                 ' rapid back to the start Y instead.
                 If EoCL.Count = 1 And Chk2Rng = True And ChkO2Rng = False Then '1個でその前の点がしきい値内
                     XY.Add(EoCL(0)) '交点
                     CMD.Add(EntCmd)
-                    If ChangeLay And ChkMost Then
+                    If IsLastEnt And ChkMost Then
                         XY.Add(GetOtherEdge(Eo, CopyPt)) '終点
                         CMD.Add(EntCmd)
                         XY.Add(CreatePosXY(GetAftXY(XY).X, Y))
@@ -119,7 +119,7 @@ Partial Public Class EditForm
                     CMD.Add("1")
                     XY.Add(EoCL(1)) '交点2
                     CMD.Add(EntCmd)
-                    If ChangeLay And ChkMost Then
+                    If IsLastEnt And ChkMost Then
                         XY.Add(GetOtherEdge(Eo, CopyPt)) '終点
                         CMD.Add(EntCmd)
                         XY.Add(CreatePosXY(GetAftXY(XY).X, Y))
@@ -251,11 +251,11 @@ Partial Public Class EditForm
 
                 Dim Chk2Rng As Boolean = (CopyPt.X < thMax + ErrRng) '前点がしきい値と同じかそれ以内
                 Dim ChkO2Rng As Boolean = (GetOtherEdge(Eo, CopyPt).X < thMax + ErrRng) 'もう一方の点がしきい値と同じかそれ以内
-                Dim ChangeLay As Boolean = CopyEnt.IndexOf(Eo) = CopyEnt.Count - 1 '最後のエンティティ
+                Dim IsLastEnt As Boolean = CopyEnt.IndexOf(Eo) = CopyEnt.Count - 1 '最後のエンティティ
                 If EoCL.Count = 1 And Chk2Rng = True And ChkO2Rng = False Then '1個でその前の点がしきい値内
                     XY.Add(EoCL(0)) '交点
                     CMD.Add(EntCmd)
-                    If ChangeLay And ChkMost Then
+                    If IsLastEnt And ChkMost Then
                         XY.Add(GetOtherEdge(Eo, CopyPt)) '終点
                         CMD.Add(EntCmd)
                         XY.Add(CreatePosXY(GetAftXY(XY).X, Y))
@@ -285,7 +285,7 @@ Partial Public Class EditForm
                     CMD.Add("1")
                     XY.Add(EoCL(1)) '交点2
                     CMD.Add(EntCmd)
-                    If ChangeLay And ChkMost Then
+                    If IsLastEnt And ChkMost Then
                         XY.Add(GetOtherEdge(Eo, CopyPt)) '終点
                         CMD.Add(EntCmd)
                         XY.Add(CreatePosXY(GetAftXY(XY).X, Y))
