@@ -8,7 +8,7 @@ Partial Public Class EditForm
         If PickPnt.Count = 0 Then Exit Sub
 
         Dim ChkDpthApp As Boolean = MsgBox("深さアプローチで切削を行いますか？", vbYesNo, "谷・崖確認") = vbYes
-        Dim ChkMost As Boolean = MsgBox("切上がりを行いますか？", vbYesNo, "切上がり確認") = vbYes
+        Dim FinThrough As Boolean = MsgBox("切上がりを行いますか？", vbYesNo, "切上がり確認") = vbYes
         Dim AllEnt As List(Of EntDraw) = GetEntFromPickPnt()
 
         Dim thMax As Double = Val(NumInput(Geom.KeyAbsArray()(0) & "軸しきい値を設定してください(ワーク境界面)", NcdPosX(GetMinX(AllEnt)), 1))
@@ -89,7 +89,7 @@ Partial Public Class EditForm
                 If EoCL.Count = 1 And Chk2Rng = True And ChkO2Rng = False Then '1個でその前の点がしきい値内
                     XY.Add(EoCL(0)) '交点
                     CMD.Add(EntCmd)
-                    If IsLastEnt And ChkMost Then
+                    If IsLastEnt And FinThrough Then
                         XY.Add(GetOtherEdge(Eo, CopyPt)) '終点
                         CMD.Add(EntCmd)
                         XY.Add(CreatePosXY(GetAftXY(XY).X, Y))
@@ -119,7 +119,7 @@ Partial Public Class EditForm
                     CMD.Add("1")
                     XY.Add(EoCL(1)) '交点2
                     CMD.Add(EntCmd)
-                    If IsLastEnt And ChkMost Then
+                    If IsLastEnt And FinThrough Then
                         XY.Add(GetOtherEdge(Eo, CopyPt)) '終点
                         CMD.Add(EntCmd)
                         XY.Add(CreatePosXY(GetAftXY(XY).X, Y))
@@ -195,7 +195,7 @@ Partial Public Class EditForm
         If PickPnt.Count = 0 Then Exit Sub
 
         Dim ChkDpthApp As Boolean = MsgBox("深さアプローチで切削を行いますか？", vbYesNo, "谷・崖確認") = vbYes
-        Dim ChkMost As Boolean = MsgBox("切上がりを行いますか？", vbYesNo, "切上がり確認") = vbYes
+        Dim FinThrough As Boolean = MsgBox("切上がりを行いますか？", vbYesNo, "切上がり確認") = vbYes
         Dim AllEnt As List(Of EntDraw) = GetEntFromPickPnt()
 
         Dim thMax As Double = Val(NumInput(Geom.KeyAbsArray()(0) & "軸しきい値を設定してください(ワーク境界面)", NcdPosX(GetMaxX(AllEnt)), 1))
@@ -255,7 +255,7 @@ Partial Public Class EditForm
                 If EoCL.Count = 1 And Chk2Rng = True And ChkO2Rng = False Then '1個でその前の点がしきい値内
                     XY.Add(EoCL(0)) '交点
                     CMD.Add(EntCmd)
-                    If IsLastEnt And ChkMost Then
+                    If IsLastEnt And FinThrough Then
                         XY.Add(GetOtherEdge(Eo, CopyPt)) '終点
                         CMD.Add(EntCmd)
                         XY.Add(CreatePosXY(GetAftXY(XY).X, Y))
@@ -285,7 +285,7 @@ Partial Public Class EditForm
                     CMD.Add("1")
                     XY.Add(EoCL(1)) '交点2
                     CMD.Add(EntCmd)
-                    If IsLastEnt And ChkMost Then
+                    If IsLastEnt And FinThrough Then
                         XY.Add(GetOtherEdge(Eo, CopyPt)) '終点
                         CMD.Add(EntCmd)
                         XY.Add(CreatePosXY(GetAftXY(XY).X, Y))
