@@ -34,10 +34,10 @@ Partial Public Class EditForm
 
         Dim Y As Double = PickPnt(0).Y
 
-        Dim PitchY As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
+        Dim PitchX As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
         ' With a zero pitch the layers would never move. Abs makes a negative pitch step the same
         ' way as a positive one.
-        If PitchY = 0 Then Exit Sub
+        If PitchX = 0 Then Exit Sub
         Dim AllXY As New List(Of List(Of Point2D))
         Dim AllCMD As New List(Of List(Of String))
 
@@ -48,7 +48,7 @@ Partial Public Class EditForm
 
             ' Each layer is the picked path moved left by ly pitches. For example, pitch 0.5 gives
             ' layer 3 at X-1.5.
-            Dim shiftX As Single = -(ly * PitchY)
+            Dim shiftX As Single = -(ly * PitchX)
             Dim shiftY As Single = 0
 
             Dim CopyPt As Point2D = PickPnt(0).ShiftPnt(shiftX, shiftY)
@@ -214,8 +214,8 @@ Partial Public Class EditForm
 
         Dim Y As Double = PickPnt(0).Y
 
-        Dim PitchY As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
-        If PitchY = 0 Then Exit Sub
+        Dim PitchX As Single = Math.Abs(Val(NumInput("Input Pitch", "1", 1)))
+        If PitchX = 0 Then Exit Sub
         Dim AllXY As New List(Of List(Of Point2D))
         Dim AllCMD As New List(Of List(Of String))
 
@@ -224,7 +224,7 @@ Partial Public Class EditForm
             Dim XY As New List(Of Point2D)
             Dim CMD As New List(Of String)
 
-            Dim shiftX As Single = (ly * PitchY)
+            Dim shiftX As Single = (ly * PitchX)
             Dim shiftY As Single = 0
 
             Dim CopyPt As Point2D = PickPnt(0).ShiftPnt(shiftX, shiftY)
