@@ -172,7 +172,7 @@ Partial Public Class EditForm
                 If b.EntType = "ARC" Then pcstr = IIf(IsOnPoint(b.PosEnd, s_xy), "2,R" & b.Radius, "3,R" & b.Radius)
                 Dim Chk_S As Boolean = s_xy.Y > d_LmtY - ErrRng
                 Dim Chk_E As Boolean = GetOtherEdge(b, s_xy).Y > d_LmtY - ErrRng
-                Dim Lst As Boolean = b_Diff.IndexOf(b) = b_Diff.Count - 1
+                Dim IsLastEnt As Boolean = b_Diff.IndexOf(b) = b_Diff.Count - 1
 
                 ' One crossing, going from the kept side to the far side: cut to the crossing,
                 ' then step d_R_Taihi past it. With climb-out on the last entity, the cut instead
@@ -183,7 +183,7 @@ Partial Public Class EditForm
                     ''       /      /
                     m_Slice.Add(cp(0))
                     m_PntCode.Add(pcstr)
-                    If Lst And B_Agari Then
+                    If IsLastEnt And B_Agari Then
                         'End Cut
                         m_Slice.Add(GetOtherEdge(b, s_xy))
                         m_PntCode.Add(pcstr)
@@ -228,7 +228,7 @@ Partial Public Class EditForm
                     m_PntCode.Add("1")
                     m_Slice.Add(cp(1))
                     m_PntCode.Add(pcstr)
-                    If Lst And B_Agari Then
+                    If IsLastEnt And B_Agari Then
                         'End Cut
                         m_Slice.Add(GetOtherEdge(b, s_xy))
                         m_PntCode.Add(pcstr)
@@ -355,11 +355,11 @@ Partial Public Class EditForm
                 If b.EntType = "ARC" Then pcstr = IIf(IsOnPoint(b.PosEnd, s_xy), "2,R" & b.Radius, "3,R" & b.Radius)
                 Dim Chk_S As Boolean = s_xy.Y < d_LmtY + ErrRng
                 Dim Chk_E As Boolean = GetOtherEdge(b, s_xy).Y < d_LmtY + ErrRng
-                Dim Lst As Boolean = b_Diff.IndexOf(b) = b_Diff.Count - 1
+                Dim IsLastEnt As Boolean = b_Diff.IndexOf(b) = b_Diff.Count - 1
                 If cp.Count = 1 And Chk_S And Not Chk_E Then
                     m_Slice.Add(cp(0))
                     m_PntCode.Add(pcstr)
-                    If Lst And B_Agari Then
+                    If IsLastEnt And B_Agari Then
                         'End Cut
                         m_Slice.Add(GetOtherEdge(b, s_xy))
                         m_PntCode.Add(pcstr)
@@ -390,7 +390,7 @@ Partial Public Class EditForm
                     m_PntCode.Add("1")
                     m_Slice.Add(cp(1))
                     m_PntCode.Add(pcstr)
-                    If Lst And B_Agari Then
+                    If IsLastEnt And B_Agari Then
                         'End Cut
                         m_Slice.Add(GetOtherEdge(b, s_xy))
                         m_PntCode.Add(pcstr)
