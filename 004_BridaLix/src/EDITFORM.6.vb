@@ -31,15 +31,15 @@ Partial Public Class EditForm
             R_Move = Val(NumInput(Geom.KeyAbsArray(1) & "軸の変位量(全体)", "0", 1))
             D_Move = Val(NumInput(Geom.KeyAbsArray(0) & "軸の変位量(全体)", "0", 1))
         End If
-        ' The entered amounts are divided into internal units before use; sArea is not divided.
+        ' The entered amounts are divided into internal units before use; SlideStep is not divided.
         D_Move /= Geom.AxisRngArr(0)
         R_Move /= Geom.AxisRngArr(1)
         If D_Move = 0 And R_Move = 0 Then Exit Sub
-        Dim sArea As Double = Val(NumInput("スライド量(一回の)", "0", 1))
+        Dim SlideStep As Double = Val(NumInput("スライド量(一回の)", "0", 1))
         ' A zero step would never shrink the offset, and the loop below would not end. Abs keeps a
         ' negative entry from growing it instead.
-        If (sArea = 0) Then Exit Sub
-        sArea = Math.Abs(sArea)
+        If (SlideStep = 0) Then Exit Sub
+        SlideStep = Math.Abs(SlideStep)
 
         Dim B_Kugiri As Boolean = MsgBox("区切りを挿入しますか？", vbYesNo + vbDefaultButton2, "確認") = vbYes
 
@@ -62,18 +62,18 @@ Partial Public Class EditForm
             n_ExtPathCode.AddRange(t_ExtPathCode.ToList)
 
             ' The loop exits only after the zero-offset copy is added, so the last copy always
-            ' sits at the picked position. The offset shrinks by sArea along its own direction
+            ' sits at the picked position. The offset shrinks by SlideStep along its own direction
             ' each pass. Example: offset 10,0 and step 3 give copies shifted by 10, 7, 4, 1 and 0.
             If D_Move = 0 And R_Move = 0 Then Exit Do
             Dim d_dst As Double = (D_Move ^ 2 + R_Move ^ 2) ^ 0.5
 
             ' Once what is left is no longer than one step (within ErrRng), it snaps to zero
             ' instead of overshooting past the original.
-            If d_dst - sArea <= ErrRng Then
+            If d_dst - SlideStep <= ErrRng Then
                 D_Move = 0 : R_Move = 0
             Else
-                D_Move = D_Move - (D_Move / d_dst) * sArea
-                R_Move = R_Move - (R_Move / d_dst) * sArea
+                D_Move = D_Move - (D_Move / d_dst) * SlideStep
+                R_Move = R_Move - (R_Move / d_dst) * SlideStep
             End If
 
             ' A break is appended to the last entry of the copy just added. The zero-offset copy
