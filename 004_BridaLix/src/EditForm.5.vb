@@ -86,12 +86,12 @@ SKIP:
             Case 2 'CW
                 If StrArr(1).Substring(0, 1) = "R" Then
                     'R形状
-                    Dim NxtPnt As Point2D = GetCenterCW(PickPnt(ID - 1), PickPnt(ID), Val(StrArr(1).Substring(1)))
+                    Dim CenPnt As Point2D = GetCenterCW(PickPnt(ID - 1), PickPnt(ID), Val(StrArr(1).Substring(1)))
                     Dim PstAx As Double = PickPnt(ID).X
                     Dim PstAy As Double = PickPnt(ID).Y
                     ' For a clockwise arc, the travel direction is the radius direction minus a
                     ' quarter turn. The CCW branch adds a quarter turn instead.
-                    GetExAng = AngMod(GetAng(PstAx - NxtPnt.X, PstAy - NxtPnt.Y) - (Math.PI / 2))
+                    GetExAng = AngMod(GetAng(PstAx - CenPnt.X, PstAy - CenPnt.Y) - (Math.PI / 2))
                 Else
                     '計算
                     'C
@@ -104,10 +104,10 @@ SKIP:
             Case 3 'CCW
                 If StrArr(1).Substring(0, 1) = "R" Then
                     'R形状
-                    Dim NxtPnt As Point2D = GetCenterCCW(PickPnt(ID - 1), PickPnt(ID), Val(StrArr(1).Substring(1)))
+                    Dim CenPnt As Point2D = GetCenterCCW(PickPnt(ID - 1), PickPnt(ID), Val(StrArr(1).Substring(1)))
                     Dim PstAx As Double = PickPnt(ID).X
                     Dim PstAy As Double = PickPnt(ID).Y
-                    GetExAng = AngMod(GetAng(PstAx - NxtPnt.X, PstAy - NxtPnt.Y) + (Math.PI / 2))
+                    GetExAng = AngMod(GetAng(PstAx - CenPnt.X, PstAy - CenPnt.Y) + (Math.PI / 2))
                 Else
                     '計算
                     'C
@@ -129,10 +129,10 @@ SKIP:
             Case 2 'CW
                 If StrArr(1).Substring(0, 1) = "R" Then
                     'R形状
-                    Dim NxtPnt As Point2D = GetCenterCW(PickPnt(ID), PickPnt(ID + 1), Val(StrArr(1).Substring(1)))
+                    Dim CenPnt As Point2D = GetCenterCW(PickPnt(ID), PickPnt(ID + 1), Val(StrArr(1).Substring(1)))
                     Dim PstAx As Double = PickPnt(ID).X
                     Dim PstAy As Double = PickPnt(ID).Y
-                    GetInAng = AngMod(GetAng(PstAx - NxtPnt.X, PstAy - NxtPnt.Y) - (Math.PI / 2))
+                    GetInAng = AngMod(GetAng(PstAx - CenPnt.X, PstAy - CenPnt.Y) - (Math.PI / 2))
                 Else
                     '計算
                     'C
@@ -145,10 +145,10 @@ SKIP:
             Case 3 'CCW
                 If StrArr(1).Substring(0, 1) = "R" Then
                     'R形状
-                    Dim NxtPnt As Point2D = GetCenterCCW(PickPnt(ID), PickPnt(ID + 1), Val(StrArr(1).Substring(1)))
+                    Dim CenPnt As Point2D = GetCenterCCW(PickPnt(ID), PickPnt(ID + 1), Val(StrArr(1).Substring(1)))
                     Dim PstAx As Double = PickPnt(ID).X
                     Dim PstAy As Double = PickPnt(ID).Y
-                    GetInAng = AngMod(GetAng(PstAx - NxtPnt.X, PstAy - NxtPnt.Y) + (Math.PI / 2))
+                    GetInAng = AngMod(GetAng(PstAx - CenPnt.X, PstAy - CenPnt.Y) + (Math.PI / 2))
                 Else
                     '計算
                     'C
