@@ -261,26 +261,26 @@ SKIP:
     Private Sub ストックしてクリアToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ストックしてクリアToolStripMenuItem.Click
         If PickPnt Is Nothing OrElse PickPnt.Count = 0 Then GoTo SKIP
         '表題追加
-        Dim Proc As String = MenuConsole.Capt
-        If Proc = "" Then
-            Proc = CStr(IIf(PntList.TgrPath, "Path", "Point"))
+        Dim Capt As String = MenuConsole.Capt
+        If Capt = "" Then
+            Capt = CStr(IIf(PntList.TgrPath, "Path", "Point"))
         End If
         If MenuConsole.StockTitle Is Nothing Then MenuConsole.StockTitle = New List(Of String)
         If MenuConsole.StockData Is Nothing Then MenuConsole.StockData = New List(Of String)
         '現在のデータをストック
-        Dim StrTitle As String = Proc
+        Dim StrTitle As String = Capt
         Dim Ct As Integer = 1
         ' The title is asked for only when the split template contains [DataCaption] and
         ' SetStockTitle is on.
         If Not CStr(GetCnf("StockDataSplit", "\n\n\n[DataCaption]\n")).IndexOf("[DataCaption]") = -1 And LCase(GetCnf("SetStockTitle", "OFF")) = "on" Then
             StrTitle = InputStr("表題を入力してください" & vbCrLf & "(ストックリスト表示のみ)", StrTitle, ImeMode.NoControl)
         End If
-        ' Keeps the title non-empty and not already in StockTitle. A clash tries Proc01, Proc02
+        ' Keeps the title non-empty and not already in StockTitle. A clash tries Capt01, Capt02
         ' and so on, so an existing "Path" becomes "Path01".
         Do
             If MenuConsole.StockTitle.IndexOf(StrTitle) = -1 And StrTitle <> "" Then
             Else
-                StrTitle = Proc & Ct.ToString("00")
+                StrTitle = Capt & Ct.ToString("00")
                 Ct += 1
             End If
         Loop Until MenuConsole.StockTitle.IndexOf(StrTitle) = -1 And StrTitle <> ""
