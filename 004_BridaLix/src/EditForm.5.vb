@@ -205,12 +205,12 @@ SKIP:
     End Function
 
     Private Function GrfAng(VarClkAng As Double) As Double
-        Dim RevO As Boolean = (LCase(GetCnf("TurningDirection", "")) = "cw")
+        Dim IsCW As Boolean = (LCase(GetCnf("TurningDirection", "")) = "cw")
         ' Each clock hour is 30 degrees. DefaultClock 3 gives a base of 0, so a clock angle of 45
         ' maps to 45, or to 315 when TurningDirection is cw.
         Dim VarClkBse As Double = (-30 * Val(GetCnf("DefaultClock", "0")) + 90)
         Dim VarAng As Double = VarClkAng
-        If RevO Then VarAng = -VarClkAng
+        If IsCW Then VarAng = -VarClkAng
         VarAng += VarClkBse
         Return DegMod(VarAng)
     End Function
