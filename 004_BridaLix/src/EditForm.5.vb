@@ -496,10 +496,10 @@ SKIP:
         Do
             Dim dblMoveArr As New List(Of Point2D)
             For I = 0 To UBound(PstPath)
-                Dim VarBbb As New Point2D
-                VarBbb.X = PstPath(I).X + VarSx
-                VarBbb.Y = PstPath(I).Y + VarSy
-                dblMoveArr.Add(VarBbb)
+                Dim MovedPnt As New Point2D
+                MovedPnt.X = PstPath(I).X + VarSx
+                MovedPnt.Y = PstPath(I).Y + VarSy
+                dblMoveArr.Add(MovedPnt)
             Next
             PickPntNw.AddRange(dblMoveArr.ToArray.ToList)
             IncHNw.AddRange(PstIH.ToList)
