@@ -248,16 +248,16 @@ Partial Public Class EditForm
             Dim WkData = GetAB(CrtLine.PosStart, CrtLine.PosEnd)
             PosXY.X = (PosXY.Y - WkData(1)) / WkData(0)
         Else
-            Dim IchiData = GetAB(CrtLine.PosStart, CrtLine.PosEnd)
-            Dim PosA As Double = IchiData(0)
-            Dim PosB As Double = IchiData(1)
-            Dim PosIchiData = GetAB(TgtLine.PosStart, TgtLine.PosEnd)
-            Dim TgtA As Double = PosIchiData(0)
-            Dim TgtB As Double = PosIchiData(1)
+            Dim ABCrt = GetAB(CrtLine.PosStart, CrtLine.PosEnd)
+            Dim ACrt As Double = ABCrt(0)
+            Dim BCrt As Double = ABCrt(1)
+            Dim ABTgt = GetAB(TgtLine.PosStart, TgtLine.PosEnd)
+            Dim TgtA As Double = ABTgt(0)
+            Dim TgtB As Double = ABTgt(1)
             ' Solves a1*x + b1 = a2*x + b2. Example: y = x and y = -x + 2 give x = (0 - 2) / (-1 -
             ' 1) = 1 and y = 1.
-            PosXY.X = (PosB - TgtB) / (TgtA - PosA)
-            PosXY.Y = (PosA * PosXY.X) + PosB
+            PosXY.X = (BCrt - TgtB) / (TgtA - ACrt)
+            PosXY.Y = (ACrt * PosXY.X) + BCrt
         End If
         If CheckEntOn(CrtLine, PosXY) = False Then Return (New List(Of Point2D))
         If CheckEntOn(TgtLine, PosXY) = False Then Return (New List(Of Point2D))
