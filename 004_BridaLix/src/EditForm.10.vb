@@ -45,22 +45,22 @@ Partial Public Class EditForm
             Case -1, 0, PickPnt.Count
                 Dim Hoshin_idx As Integer
                 Hoshin_idx = 0
-                Dim Step2 As Double = DegClk(ToDegree(GetInAng(Hoshin_idx)))
-                Dim Step3 As Double = ToRadian(GrfAng(Val(NumInput("仰角", NumNC(Step2), 1))))
+                Dim Phi As Double = DegClk(ToDegree(GetInAng(Hoshin_idx)))
+                Dim DegAng As Double = ToRadian(GrfAng(Val(NumInput("仰角", NumNC(Phi), 1))))
                 ' Offset (-Rx, Ry) turned by the chosen angle places the start behind the picked
                 ' point; the retreats use +Rx, with the sign of Ry set by turn direction.
-                Dim X As Double = SpinX(-Rx, Ry, Step3)
-                Dim Y As Double = SpinY(-Rx, Ry, Step3)
+                Dim X As Double = SpinX(-Rx, Ry, DegAng)
+                Dim Y As Double = SpinY(-Rx, Ry, DegAng)
                 SetPickPntAndPathCode(PickPnt(Hoshin_idx).ShiftPnt(X, Y), "0", Hoshin_idx, 0)
 
                 ' The arc code goes on entry 1, the entry after the new start point.
                 PathCode(Hoshin_idx + 1) = Ofs
                 PathCodeSelect(Hoshin_idx + 1) = 0
             Case Else
-                Dim Step2 As Double = DegClk(ToDegree(GetInAng(ORD)))
-                Dim Step3 As Double = ToRadian(GrfAng(Val(NumInput("仰角", NumNC(Step2), 1))))
-                Dim X As Double = SpinX(-Rx, Ry, Step3)
-                Dim Y As Double = SpinY(-Rx, Ry, Step3)
+                Dim Phi As Double = DegClk(ToDegree(GetInAng(ORD)))
+                Dim DegAng As Double = ToRadian(GrfAng(Val(NumInput("仰角", NumNC(Phi), 1))))
+                Dim X As Double = SpinX(-Rx, Ry, DegAng)
+                Dim Y As Double = SpinY(-Rx, Ry, DegAng)
                 Dim NewPnt As Point2D = PickPnt(ORD).ShiftPnt(X, Y)
                 SetOld()
                 ' PickPnt, PathCode, PathCodeSelect, IncH, IncV and ExtPathCode are parallel
