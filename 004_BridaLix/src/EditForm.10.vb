@@ -11,7 +11,7 @@ Partial Public Class EditForm
 
     Private Sub CCW助走ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CCW助走ToolStripMenuItem.Click
         Dim ORD As Integer
-        Dim Ofs As String
+        Dim ArcCode As String
         Dim Flt As Double
         Dim R As Double
 
@@ -33,9 +33,9 @@ Partial Public Class EditForm
 
         ' Code 3 is used here and code 2 in the clockwise retreat; a zero rise falls back to a
         ' plain "1".
-        Ofs = "3,R" & R
+        ArcCode = "3,R" & R
         If ChkZero(Ry) Then
-            Ofs = "1"
+            ArcCode = "1"
         End If
 
         ORD = NcdIndex
@@ -54,7 +54,7 @@ Partial Public Class EditForm
                 SetPickPntAndPathCode(PickPnt(Hoshin_idx).ShiftPnt(X, Y), "0", Hoshin_idx, 0)
 
                 ' The arc code goes on entry 1, the entry after the new start point.
-                PathCode(Hoshin_idx + 1) = Ofs
+                PathCode(Hoshin_idx + 1) = ArcCode
                 PathCodeSelect(Hoshin_idx + 1) = 0
             Case Else
                 Dim Phi As Double = DegClk(ToDegree(GetInAng(ORD)))
@@ -68,7 +68,7 @@ Partial Public Class EditForm
                 PickPnt.Insert(ORD, NewPnt)
                 ' The new point takes index ORD and keeps the old code at ORD, while the picked
                 ' point, now at ORD+1, gets the arc code, so the arc ends on the picked point.
-                PathCode.Insert(ORD + 1, Ofs) '挿入位置では無い
+                PathCode.Insert(ORD + 1, ArcCode) '挿入位置では無い
                 PathCodeSelect.Insert(ORD + 1, 0)
                 IncH.Insert(ORD + 1, False)
                 IncV.Insert(ORD + 1, False)
@@ -139,7 +139,7 @@ Partial Public Class EditForm
 
     Private Sub CW延長ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CW延長ToolStripMenuItem.Click
         Dim ORD As Integer
-        Dim Ofs As String
+        Dim ArcCode As String
         Dim Flt As Double
         Dim R As Double
 
@@ -155,9 +155,9 @@ Partial Public Class EditForm
         Dim Rx As Double = Math.Sin(Sita) * R
         Dim Ry As Double = R - Math.Cos(Sita) * R
 
-        Ofs = "2,R" & R
+        ArcCode = "2,R" & R
         If ChkZero(Ry) Then
-            Ofs = "1"
+            ArcCode = "1"
         End If
         ORD = NcdIndex
         ' Same past-end clamp as the vector extension.
@@ -168,7 +168,7 @@ Partial Public Class EditForm
         PntRad = ToRadian(Val(NumInput("仰角確認", NumNC(ToDegree(PntRad)), 1)))
         Dim X As Double = SpinX(Rx, -Ry, PntRad)
         Dim Y As Double = SpinY(Rx, -Ry, PntRad)
-        SetPickPntAndPathCode(PickPnt(ORD).ShiftPnt(X, Y), Ofs, ORD + 1, 0)
+        SetPickPntAndPathCode(PickPnt(ORD).ShiftPnt(X, Y), ArcCode, ORD + 1, 0)
     End Sub
 
     Private Sub CW延長ToolStripMenuItem_MouseHover(sender As Object, e As EventArgs) Handles CW延長ToolStripMenuItem.MouseHover
@@ -186,7 +186,7 @@ Partial Public Class EditForm
 
     Private Sub CCW延長ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CCW延長ToolStripMenuItem.Click
         Dim ORD As Integer
-        Dim Ofs As String
+        Dim ArcCode As String
         Dim Flt As Double
         Dim R As Double
 
@@ -202,9 +202,9 @@ Partial Public Class EditForm
         Dim Rx As Double = Math.Sin(Sita) * R
         Dim Ry As Double = R - Math.Cos(Sita) * R
 
-        Ofs = "3,R" & R
+        ArcCode = "3,R" & R
         If ChkZero(Ry) Then
-            Ofs = "1"
+            ArcCode = "1"
         End If
         ORD = NcdIndex
         If NcdIndex = PickPnt.Count Then ORD -= 1
@@ -214,7 +214,7 @@ Partial Public Class EditForm
         PntRad = ToRadian(Val(NumInput("仰角確認", NumNC(ToDegree(PntRad)), 1)))
         Dim X As Double = SpinX(Rx, Ry, PntRad)
         Dim Y As Double = SpinY(Rx, Ry, PntRad)
-        SetPickPntAndPathCode(PickPnt(ORD).ShiftPnt(X, Y), Ofs, ORD + 1, 0)
+        SetPickPntAndPathCode(PickPnt(ORD).ShiftPnt(X, Y), ArcCode, ORD + 1, 0)
     End Sub
 
     Private Sub CCW延長ToolStripMenuItem_MouseHover(sender As Object, e As EventArgs) Handles CCW延長ToolStripMenuItem.MouseHover
