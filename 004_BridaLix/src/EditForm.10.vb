@@ -12,20 +12,20 @@ Partial Public Class EditForm
     Private Sub CCW助走ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CCW助走ToolStripMenuItem.Click
         Dim ORD As Integer
         Dim ArcCode As String
-        Dim Flt As Double
+        Dim Clearance As Double
         Dim R As Double
 
         If PickPnt Is Nothing OrElse PickPnt.Count <= 1 Then Exit Sub
         R = Val(NumInput("半径", "0", 1))
         If ChkZero(R) Then Exit Sub
-        Flt = Val(NumInput("クリアランス", NumNC(R * 2), 1))
-        If ChkZero(Flt) Then Exit Sub
+        Clearance = Val(NumInput("クリアランス", NumNC(R * 2), 1))
+        If ChkZero(Clearance) Then Exit Sub
         Dim Sita As Double = Math.PI
         ' Below twice the radius, Sita makes the rise Ry equal the clearance; otherwise Sita is
         ' pi, the rise caps at 2R and the sideways run is zero. Example: R=10, clearance 4 gives
         ' cos Sita 0.6, Rx 8, Ry 4.
-        If Flt < R * 2 Then
-            Sita = Math.Acos((R - Flt) / R)
+        If Clearance < R * 2 Then
+            Sita = Math.Acos((R - Clearance) / R)
         End If
         Dim Rx As Double = Math.Sin(Sita) * R
         Dim Ry As Double = R - Math.Cos(Sita) * R
@@ -140,17 +140,17 @@ Partial Public Class EditForm
     Private Sub CW延長ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CW延長ToolStripMenuItem.Click
         Dim ORD As Integer
         Dim ArcCode As String
-        Dim Flt As Double
+        Dim Clearance As Double
         Dim R As Double
 
         If PickPnt Is Nothing OrElse PickPnt.Count <= 1 Then Exit Sub
         R = Val(NumInput("半径", "0", 1))
         If ChkZero(R) Then Exit Sub
-        Flt = Val(NumInput("クリアランス", NumNC(R * 2), 1))
-        If ChkZero(Flt) Then Exit Sub
+        Clearance = Val(NumInput("クリアランス", NumNC(R * 2), 1))
+        If ChkZero(Clearance) Then Exit Sub
         Dim Sita As Double = Math.PI
-        If Flt < R * 2 Then
-            Sita = Math.Acos((R - Flt) / R)
+        If Clearance < R * 2 Then
+            Sita = Math.Acos((R - Clearance) / R)
         End If
         Dim Rx As Double = Math.Sin(Sita) * R
         Dim Ry As Double = R - Math.Cos(Sita) * R
@@ -187,17 +187,17 @@ Partial Public Class EditForm
     Private Sub CCW延長ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CCW延長ToolStripMenuItem.Click
         Dim ORD As Integer
         Dim ArcCode As String
-        Dim Flt As Double
+        Dim Clearance As Double
         Dim R As Double
 
         If PickPnt Is Nothing OrElse PickPnt.Count <= 1 Then Exit Sub
         R = Val(NumInput("半径", "0", 1))
         If ChkZero(R) Then Exit Sub
-        Flt = Val(NumInput("クリアランス", NumNC(R * 2), 1))
-        If ChkZero(Flt) Then Exit Sub
+        Clearance = Val(NumInput("クリアランス", NumNC(R * 2), 1))
+        If ChkZero(Clearance) Then Exit Sub
         Dim Sita As Double = Math.PI
-        If Flt < R * 2 Then
-            Sita = Math.Acos((R - Flt) / R)
+        If Clearance < R * 2 Then
+            Sita = Math.Acos((R - Clearance) / R)
         End If
         Dim Rx As Double = Math.Sin(Sita) * R
         Dim Ry As Double = R - Math.Cos(Sita) * R
