@@ -10,7 +10,7 @@ Partial Public Class EditForm
     End Sub
 
     Private Sub CCW助走ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CCW助走ToolStripMenuItem.Click
-        Dim ORD As Integer
+        Dim Idx As Integer
         Dim ArcCode As String
         Dim Clearance As Double
         Dim R As Double
@@ -38,9 +38,9 @@ Partial Public Class EditForm
             ArcCode = "1"
         End If
 
-        ORD = NcdIndex
+        Idx = NcdIndex
 
-        Select Case ORD
+        Select Case Idx
             ' -1, 0 and the past-end index all add the approach before the first point.
             Case -1, 0, PickPnt.Count
                 Dim Hoshin_idx As Integer
@@ -57,22 +57,22 @@ Partial Public Class EditForm
                 PathCode(Hoshin_idx + 1) = ArcCode
                 PathCodeSelect(Hoshin_idx + 1) = 0
             Case Else
-                Dim Phi As Double = DegClk(ToDegree(GetInAng(ORD)))
+                Dim Phi As Double = DegClk(ToDegree(GetInAng(Idx)))
                 Dim DegAng As Double = ToRadian(GrfAng(Val(NumInput("仰角", NumNC(Phi), 1))))
                 Dim X As Double = SpinX(-Rx, Ry, DegAng)
                 Dim Y As Double = SpinY(-Rx, Ry, DegAng)
-                Dim NewPnt As Point2D = PickPnt(ORD).ShiftPnt(X, Y)
+                Dim NewPnt As Point2D = PickPnt(Idx).ShiftPnt(X, Y)
                 SetOld()
                 ' PickPnt, PathCode, PathCodeSelect, IncH, IncV and ExtPathCode are parallel
                 ' lists; every insert is done on all six so indexes stay aligned.
-                PickPnt.Insert(ORD, NewPnt)
-                ' The new point takes index ORD and keeps the old code at ORD, while the picked
-                ' point, now at ORD+1, gets the arc code, so the arc ends on the picked point.
-                PathCode.Insert(ORD + 1, ArcCode) '挿入位置では無い
-                PathCodeSelect.Insert(ORD + 1, 0)
-                IncH.Insert(ORD + 1, False)
-                IncV.Insert(ORD + 1, False)
-                ExtPathCode.Insert(ORD + 1, "")
+                PickPnt.Insert(Idx, NewPnt)
+                ' The new point takes index Idx and keeps the old code at Idx, while the picked
+                ' point, now at Idx+1, gets the arc code, so the arc ends on the picked point.
+                PathCode.Insert(Idx + 1, ArcCode) '挿入位置では無い
+                PathCodeSelect.Insert(Idx + 1, 0)
+                IncH.Insert(Idx + 1, False)
+                IncV.Insert(Idx + 1, False)
+                ExtPathCode.Insert(Idx + 1, "")
         End Select
         RefreshOutPut()
         PntList.IndexChange()
@@ -138,7 +138,7 @@ Partial Public Class EditForm
     End Sub
 
     Private Sub CW延長ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CW延長ToolStripMenuItem.Click
-        Dim ORD As Integer
+        Dim Idx As Integer
         Dim ArcCode As String
         Dim Clearance As Double
         Dim R As Double
@@ -159,16 +159,16 @@ Partial Public Class EditForm
         If ChkZero(Ry) Then
             ArcCode = "1"
         End If
-        ORD = NcdIndex
+        Idx = NcdIndex
         ' Same past-end clamp as the vector extension.
-        If NcdIndex = PickPnt.Count Then ORD -= 1
-        If ORD < 1 Then Exit Sub
+        If NcdIndex = PickPnt.Count Then Idx -= 1
+        If Idx < 1 Then Exit Sub
         Dim PntRad As Double
-        PntRad = GetExAng(ORD)
+        PntRad = GetExAng(Idx)
         PntRad = ToRadian(Val(NumInput("仰角確認", NumNC(ToDegree(PntRad)), 1)))
         Dim X As Double = SpinX(Rx, -Ry, PntRad)
         Dim Y As Double = SpinY(Rx, -Ry, PntRad)
-        SetPickPntAndPathCode(PickPnt(ORD).ShiftPnt(X, Y), ArcCode, ORD + 1, 0)
+        SetPickPntAndPathCode(PickPnt(Idx).ShiftPnt(X, Y), ArcCode, Idx + 1, 0)
     End Sub
 
     Private Sub CW延長ToolStripMenuItem_MouseHover(sender As Object, e As EventArgs) Handles CW延長ToolStripMenuItem.MouseHover
@@ -185,7 +185,7 @@ Partial Public Class EditForm
     End Sub
 
     Private Sub CCW延長ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CCW延長ToolStripMenuItem.Click
-        Dim ORD As Integer
+        Dim Idx As Integer
         Dim ArcCode As String
         Dim Clearance As Double
         Dim R As Double
@@ -206,15 +206,15 @@ Partial Public Class EditForm
         If ChkZero(Ry) Then
             ArcCode = "1"
         End If
-        ORD = NcdIndex
-        If NcdIndex = PickPnt.Count Then ORD -= 1
-        If ORD < 1 Then Exit Sub
+        Idx = NcdIndex
+        If NcdIndex = PickPnt.Count Then Idx -= 1
+        If Idx < 1 Then Exit Sub
         Dim PntRad As Double
-        PntRad = GetExAng(ORD)
+        PntRad = GetExAng(Idx)
         PntRad = ToRadian(Val(NumInput("仰角確認", NumNC(ToDegree(PntRad)), 1)))
         Dim X As Double = SpinX(Rx, Ry, PntRad)
         Dim Y As Double = SpinY(Rx, Ry, PntRad)
-        SetPickPntAndPathCode(PickPnt(ORD).ShiftPnt(X, Y), ArcCode, ORD + 1, 0)
+        SetPickPntAndPathCode(PickPnt(Idx).ShiftPnt(X, Y), ArcCode, Idx + 1, 0)
     End Sub
 
     Private Sub CCW延長ToolStripMenuItem_MouseHover(sender As Object, e As EventArgs) Handles CCW延長ToolStripMenuItem.MouseHover
