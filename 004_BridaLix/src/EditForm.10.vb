@@ -109,8 +109,8 @@ Partial Public Class EditForm
         Dim PP As Point2D = PickPnt(ID).ShiftPnt(X, Y)
         ' PathCode holds tab-separated alternatives; PathCodeSelect picks one, and its first comma
         ' field is the move type.
-        Dim Dummy() As String = Split(PathCode(ID), vbTab)
-        Dim VecD As String = Split(Dummy(PathCodeSelect(ID)), ",")(0)
+        Dim Codes() As String = Split(PathCode(ID), vbTab)
+        Dim VecD As String = Split(Codes(PathCodeSelect(ID)), ",")(0)
         ' Only type 0 or 1 blocks offer merging; Yes moves the point itself instead of adding a
         ' "1,0" segment after it.
         If (Val(VecD) = 1 Or Val(VecD) = 0) AndAlso MsgBox("ベクトルを統合しますか？", MsgBoxStyle.YesNo, "確認") = MsgBoxResult.Yes Then
@@ -409,8 +409,8 @@ Partial Public Class EditForm
         ' Index 0 is rejected because each split reads the previous point.
         If ID = PickPnt.Count Or ID = 0 Then Exit Sub
         Dim Da() As String
-        Dim Dummy() As String = Split(PathCode(ID), vbTab)
-        Da = Split(Dummy(PathCodeSelect(ID)), ",")
+        Dim Codes() As String = Split(PathCode(ID), vbTab)
+        Da = Split(Codes(PathCodeSelect(ID)), ",")
         Dim Num As Integer = Val(NumInput("分割数をセット", 1, 1))
         ' One part or fewer leaves the block unchanged.
         If Num <= 1 Then Exit Sub
