@@ -481,12 +481,12 @@ Partial Public Class EditForm
                     ' V values.
                     SpX = PickPnt(ID - 1).ShiftPnt(Y, R)
                 End If
-                Dim Rad1 As Double = PickPnt(ID - 1).X - SpX.X '補正点(id-1)とスライダー中心点(Spx)距離 -＞基準AxisX座標
-                Dim Rad2 As Double = PickPnt(ID - 1).Y - SpX.Y '補正点(id-1)とスライダー中心点(Spx)距離 -＞基準AxisY座標
-                Dim Rad3 As Double = GetAng(Rad1, Rad2)
-                Dim Rad4 As Double = PickPnt(ID).X - SpX.X '補正点(id)とスライダー中心点(Spx)距離
-                Dim Rad5 As Double = PickPnt(ID).Y - SpX.Y '補正点(id)とスライダー中心点(Spx)距離
-                Dim Rad6 As Double = GetAng(Rad4, Rad5)
+                Dim DX1 As Double = PickPnt(ID - 1).X - SpX.X '補正点(id-1)とスライダー中心点(Spx)距離 -＞基準AxisX座標
+                Dim DY1 As Double = PickPnt(ID - 1).Y - SpX.Y '補正点(id-1)とスライダー中心点(Spx)距離 -＞基準AxisY座標
+                Dim Rad3 As Double = GetAng(DX1, DY1)
+                Dim DX2 As Double = PickPnt(ID).X - SpX.X '補正点(id)とスライダー中心点(Spx)距離
+                Dim DY2 As Double = PickPnt(ID).Y - SpX.Y '補正点(id)とスライダー中心点(Spx)距離
+                Dim Rad6 As Double = GetAng(DX2, DY2)
                 Dim Rad7 As Double = 0
 
                 PX = PickPnt(ID)
