@@ -34,20 +34,20 @@ Partial Public Class EditForm
         If ChkZero(CoordT) Then Exit Sub
         Dim rad As Double = Math.PI
         ' Below a clearance of twice the radius, rad is chosen so that R - cos(rad)*R equals the
-        ' clearance. For R=5 and T=4, rad = acos(0.2), which makes cos=4 and sin≈4.9. At 2R or
-        ' more the arc is a half turn: sin≈0 and cos=2R.
+        ' clearance. For R=5 and T=4, rad = acos(0.2), which makes jogY=4 and jogX≈4.9. At 2R or
+        ' more the arc is a half turn: jogX≈0 and jogY=2R.
         If CoordT < CoordR * 2 Then
             rad = Math.Acos((CoordR - CoordT) / CoordR)
         End If
-        Dim sin As Double = Math.Sin(rad) * CoordR
-        Dim cos As Double = CoordR - (Math.Cos(rad) * CoordR)
+        Dim jogX As Double = Math.Sin(rad) * CoordR
+        Dim jogY As Double = CoordR - (Math.Cos(rad) * CoordR)
         Dim arcTxt As String = "2,R" & CoordR & vbTab & "0"
         '右アプローチ
         Dim ang As Double = GetExAng(idx)
-        ' The offset is rotated by the exit angle. The right cycle uses -cos and the left uses
-        ' +cos, so the point lands on the opposite side of the path.
-        Dim x As Double = SpinX(sin, -cos, ang)
-        Dim y As Double = SpinY(sin, -cos, ang)
+        ' The offset is rotated by the exit angle. The right cycle uses -jogY and the left uses
+        ' +jogY, so the point lands on the opposite side of the path.
+        Dim x As Double = SpinX(jogX, -jogY, ang)
+        Dim y As Double = SpinY(jogX, -jogY, ang)
         tlist.Add(PickPnt(idx).ShiftPnt(x, y))
         ttincH.Add(tincH)
         ttincV.Add(tincV)
@@ -88,8 +88,8 @@ Partial Public Class EditForm
         Dim ang2_ As Double = GetInAng(idx)
         ' The sine part is negated and the offset is rotated by the entry angle, so this point
         ' sits before the re-entry rather than after the exit.
-        x2 = SpinX(-sin, -cos, ang2_)
-        y2 = SpinY(-sin, -cos, ang2_)
+        x2 = SpinX(-jogX, -jogY, ang2_)
+        y2 = SpinY(-jogX, -jogY, ang2_)
         tlist.Add(PickPnt(idx).ShiftPnt(x2, y2))
         ttincH.Add(tincH)
         ttincV.Add(tincV)
@@ -164,13 +164,13 @@ Partial Public Class EditForm
         If CoordW < CoordV * 2 Then
             rad = Math.Acos((CoordV - CoordW) / CoordV)
         End If
-        Dim sin As Double = Math.Sin(rad) * CoordV
-        Dim cos As Double = CoordV - (Math.Cos(rad) * CoordV)
+        Dim jogX As Double = Math.Sin(rad) * CoordV
+        Dim jogY As Double = CoordV - (Math.Cos(rad) * CoordV)
         Dim arcTxt As String = "3,R" & CoordV & vbTab & "0"
         '左アプローチ
         Dim ang As Double = GetExAng(idx)
-        Dim x As Double = SpinX(sin, cos, ang)
-        Dim y As Double = SpinY(sin, cos, ang)
+        Dim x As Double = SpinX(jogX, jogY, ang)
+        Dim y As Double = SpinY(jogX, jogY, ang)
         tlist.Add(PickPnt(idx).ShiftPnt(x, y))
         ttincH.Add(tincH)
         ttincV.Add(tincV)
@@ -205,8 +205,8 @@ Partial Public Class EditForm
         Dim x2 As Double
         Dim y2 As Double
         Dim ang2_ As Double = GetInAng(idx)
-        x2 = SpinX(-sin, cos, ang2_)
-        y2 = SpinY(-sin, cos, ang2_)
+        x2 = SpinX(-jogX, jogY, ang2_)
+        y2 = SpinY(-jogX, jogY, ang2_)
         tlist.Add(PickPnt(idx).ShiftPnt(x2, y2))
         ttincH.Add(tincH)
         ttincV.Add(tincV)
