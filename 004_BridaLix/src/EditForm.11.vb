@@ -5,7 +5,7 @@ Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 Partial Public Class EditForm
     Inherits Form
 
-    Private CoordU As Double
+    Private LastBrkR As Double
     Private CoordW As Double
     Private CoordX As Double
 
@@ -27,21 +27,21 @@ Partial Public Class EditForm
         Dim ttincV As New List(Of Boolean)
         Dim ExLinesL As New List(Of String)
         Dim Xac As New List(Of String)
-        CoordR = Val(NumInput("半径(右旋回)", NumNC(CoordR), 1.0R))
-        If ChkZero(CoordR) Then Exit Sub
-        If CoordT = 0 Then CoordT = 2.0R * CoordR '初回時は倍ピッチ
-        CoordT = Val(NumInput("クリアランス", NumNC(CoordT), 1.0R))
-        If ChkZero(CoordT) Then Exit Sub
+        LastRadR = Val(NumInput("半径(右旋回)", NumNC(LastRadR), 1.0R))
+        If ChkZero(LastRadR) Then Exit Sub
+        If LastClrR = 0 Then LastClrR = 2.0R * LastRadR '初回時は倍ピッチ
+        LastClrR = Val(NumInput("クリアランス", NumNC(LastClrR), 1.0R))
+        If ChkZero(LastClrR) Then Exit Sub
         Dim rad As Double = Math.PI
         ' Below a clearance of twice the radius, rad is chosen so that R - cos(rad)*R equals the
         ' clearance. For R=5 and T=4, rad = acos(0.2), which makes jogY=4 and jogX≈4.9. At 2R or
         ' more the arc is a half turn: jogX≈0 and jogY=2R.
-        If CoordT < CoordR * 2 Then
-            rad = Math.Acos((CoordR - CoordT) / CoordR)
+        If LastClrR < LastRadR * 2 Then
+            rad = Math.Acos((LastRadR - LastClrR) / LastRadR)
         End If
-        Dim jogX As Double = Math.Sin(rad) * CoordR
-        Dim jogY As Double = CoordR - (Math.Cos(rad) * CoordR)
-        Dim arcTxt As String = "2,R" & CoordR & vbTab & "0"
+        Dim jogX As Double = Math.Sin(rad) * LastRadR
+        Dim jogY As Double = LastRadR - (Math.Cos(rad) * LastRadR)
+        Dim arcTxt As String = "2,R" & LastRadR & vbTab & "0"
         '右アプローチ
         Dim ang As Double = GetExAng(idx)
         ' The offset is rotated by the exit angle. The right cycle uses -jogY and the left uses
@@ -60,17 +60,17 @@ Partial Public Class EditForm
         ' field. The insert menu reverses both steps.
         Xac.Add(x & IIf(tincH, "i", "a") & vbTab & y & IIf(tincV, "i", "a") & vbTab & Replace(arcTxt, vbTab, "\") & vbTab & "")
         If MsgBox("ブレークを設定しますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            If CoordU = 0 Then CoordU = CoordT * 2
+            If LastBrkR = 0 Then LastBrkR = LastClrR * 2
             ' Abs keeps the break distance non-negative. The direction comes only from ang3.
-            CoordU = Math.Abs(Val(NumInput("クリアランス" & vbCrLf & "　本線-ブレーク位置の間隔", CoordU, 1.0R)))
+            LastBrkR = Math.Abs(Val(NumInput("クリアランス" & vbCrLf & "　本線-ブレーク位置の間隔", LastBrkR, 1.0R)))
             Dim ang1 As Double = GetExAng(idx)
             Dim ang2 As Double = GetInAng(idx)
             ' The break direction is the average of the exit and entry angles, turned a quarter
-            ' turn to the right. When both angles are 0, ang3 = -PI/2 and the break lies CoordU
+            ' turn to the right. When both angles are 0, ang3 = -PI/2 and the break lies LastBrkR
             ' straight down.
             Dim ang3 As Double = ((ang1 + ang2) / 2.0R) - (Math.PI / 2.0R)
-            Dim x1 As Double = Math.Cos(ang3) * CoordU
-            Dim y1 As Double = Math.Sin(ang3) * CoordU
+            Dim x1 As Double = Math.Cos(ang3) * LastBrkR
+            Dim y1 As Double = Math.Sin(ang3) * LastBrkR
             PickPnt(idx).ShiftPnt(x1, y1)
             tlist.Add(PickPnt(idx).ShiftPnt(x1, y1))
             ttincH.Add(tincH)

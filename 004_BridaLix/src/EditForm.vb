@@ -7,8 +7,8 @@ Partial Public Class EditForm
     Dim BlockWidthLinear As Integer 'BoxWidthLarge,Large
     Public ToolTips As ToolTip
     Private TgrRefCancel As Boolean
-    Private CoordR As Double
-    Private CoordT As Double
+    Private LastRadR As Double
+    Private LastClrR As Double
 
     Public Sub ActHyouji()
 
