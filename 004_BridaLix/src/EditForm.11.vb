@@ -6,8 +6,8 @@ Partial Public Class EditForm
     Inherits Form
 
     Private LastBrkR As Double
-    Private CoordW As Double
-    Private CoordX As Double
+    Private LastClrL As Double
+    Private LastBrkL As Double
 
 #Region "オフセットON/OFFサイクル"
     Private Sub RightOg()
@@ -154,19 +154,19 @@ Partial Public Class EditForm
         Dim ttincV As New List(Of Boolean)
         Dim ExLinesL As New List(Of String)
         Dim Xac As New List(Of String)
-        CoordV = Val(NumInput("半径(左旋回)", NumNC(CoordV), 1.0R))
-        If ChkZero(CoordV) Then Exit Sub
-        If CoordW = 0 Then CoordW = 2.0R * CoordV '初回時は倍ピッチ
-        CoordW = Val(NumInput("クリアランス", NumNC(CoordW), 1.0R))
-        If ChkZero(CoordW) Then Exit Sub
+        LastRadL = Val(NumInput("半径(左旋回)", NumNC(LastRadL), 1.0R))
+        If ChkZero(LastRadL) Then Exit Sub
+        If LastClrL = 0 Then LastClrL = 2.0R * LastRadL '初回時は倍ピッチ
+        LastClrL = Val(NumInput("クリアランス", NumNC(LastClrL), 1.0R))
+        If ChkZero(LastClrL) Then Exit Sub
         Dim rad As Double = Math.PI
-        ' Same rule as the right cycle, using CoordV as the radius and CoordW as the clearance.
-        If CoordW < CoordV * 2 Then
-            rad = Math.Acos((CoordV - CoordW) / CoordV)
+        ' Same rule as the right cycle, using LastRadL as the radius and LastClrL as the clearance.
+        If LastClrL < LastRadL * 2 Then
+            rad = Math.Acos((LastRadL - LastClrL) / LastRadL)
         End If
-        Dim jogX As Double = Math.Sin(rad) * CoordV
-        Dim jogY As Double = CoordV - (Math.Cos(rad) * CoordV)
-        Dim arcTxt As String = "3,R" & CoordV & vbTab & "0"
+        Dim jogX As Double = Math.Sin(rad) * LastRadL
+        Dim jogY As Double = LastRadL - (Math.Cos(rad) * LastRadL)
+        Dim arcTxt As String = "3,R" & LastRadL & vbTab & "0"
         '左アプローチ
         Dim ang As Double = GetExAng(idx)
         Dim x As Double = SpinX(jogX, jogY, ang)
@@ -181,15 +181,15 @@ Partial Public Class EditForm
         Xac.Add(x & IIf(tincH, "i", "a") & vbTab & y & IIf(tincV, "i", "a") & vbTab &
                 Replace(arcTxt, vbTab, "\") & vbTab & "")
         If MsgBox("ブレークを設定しますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            If CoordX = 0 Then CoordX = CoordW * 2
-            CoordX = Math.Abs(Val(NumInput("クリアランス" & vbCrLf & "　本線-ブレーク位置の間隔", CoordX, 1.0R)))
+            If LastBrkL = 0 Then LastBrkL = LastClrL * 2
+            LastBrkL = Math.Abs(Val(NumInput("クリアランス" & vbCrLf & "　本線-ブレーク位置の間隔", LastBrkL, 1.0R)))
             Dim ang1 As Double = GetExAng(idx)
             Dim ang2 As Double = GetInAng(idx)
             ' A quarter turn to the left here, so the break lies on the opposite side from the
             ' right cycle.
             Dim ang3 As Double = ((ang1 + ang2) / 2.0R) + (Math.PI / 2.0R)
-            Dim x1 As Double = Math.Cos(ang3) * CoordX
-            Dim y1 As Double = Math.Sin(ang3) * CoordX
+            Dim x1 As Double = Math.Cos(ang3) * LastBrkL
+            Dim y1 As Double = Math.Sin(ang3) * LastBrkL
             PickPnt(idx).ShiftPnt(x1, y1)
             tlist.Add(PickPnt(idx).ShiftPnt(x1, y1))
             ttincH.Add(tincH)

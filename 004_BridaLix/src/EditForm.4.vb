@@ -4,7 +4,7 @@ Option Strict On
 Partial Public Class EditForm
     Inherits Form
 
-    Private CoordV As Double
+    Private LastRadL As Double
 
 #Region "輪郭オフセット処理"
 
