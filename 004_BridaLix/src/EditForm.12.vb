@@ -3,7 +3,7 @@ Imports System.ComponentModel
 Partial Public Class EditForm
     Inherits System.Windows.Forms.Form
 
-    Private CoordY As Double
+    Private LastFilletRad As Double
 
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
         Dim indexCrnt As Integer = NcdIndex
@@ -13,9 +13,9 @@ Partial Public Class EditForm
         Dim InAng As Double = GetInAng(indexCrnt)
         If HoboEq(ExAng, InAng) Then Exit Sub
 
-        Dim r As Double = Math.Abs(Val(NumInput("半径を入力してください", NumNC(CoordY), 1)))
+        Dim r As Double = Math.Abs(Val(NumInput("半径を入力してください", NumNC(LastFilletRad), 1)))
         If r = 0 Then Exit Sub
-        CoordY = r
+        LastFilletRad = r
 
         SetOld()
         Dim aPath As String = "3,R" 'ブロック線の単縁化
