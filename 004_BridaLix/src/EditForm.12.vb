@@ -97,7 +97,7 @@ Partial Public Class EditForm
     Private Sub 深さをセットToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 深さをセットToolStripMenuItem.Click
         If PickPnt Is Nothing OrElse PickPnt.Count = 0 Then Exit Sub
 
-        Dim Msg As String = "<KeyDepth>"
+        Dim KeyTag As String = "<KeyDepth>"
         Dim index As Integer = PntList.GetIndex
         Dim PreKeyDepth As String = ""
 
@@ -111,10 +111,10 @@ Partial Public Class EditForm
         Next
         If PreKeyDepth = "" Then PreKeyDepth = "0"
 
-        Dim KeyDepth As String = NumNC(Val(NumInput(Msg & "値をセットしてください", PreKeyDepth, 1)))
+        Dim KeyDepth As String = NumNC(Val(NumInput(KeyTag & "値をセットしてください", PreKeyDepth, 1)))
         If KeyDepth = PreKeyDepth And CDbl(KeyDepth) <> 0 Then Exit Sub
 
-        Dim NewKeyDepth As String = Msg & KeyDepth
+        Dim NewKeyDepth As String = KeyTag & KeyDepth
 
         SetOld()
 
