@@ -46,19 +46,19 @@ Partial Public Class EditForm
         ExtPathCode.Insert(indexCrnt + 1, "") 'RODコードを挿入
 
         '線の延長成分を設定
-        Dim CpnThd As String = PathCode(indexCrnt + 2)
-        Dim CpnThdAry() As String = Split(CpnThd, vbTab)
+        Dim NextCode As String = PathCode(indexCrnt + 2)
+        Dim NextCodes() As String = Split(NextCode, vbTab)
         Dim Selects As Integer = PathCodeSelect(indexCrnt + 2)
-        CpnThd = CpnThdAry(Selects)
-        Select Case CpnThd.Substring(0, 1)
+        NextCode = NextCodes(Selects)
+        Select Case NextCode.Substring(0, 1)
             Case "2", "3"
-                Dim p1() As String = Split(CpnThd, ",")
+                Dim p1() As String = Split(NextCode, ",")
                 If UBound(p1) = 2 AndAlso p1(1).Substring(0, 1) = "H" AndAlso p1(2).Substring(0, 1) = "V" Then  '開始座標・終点座標(X,Y)あり？
                     Dim aXY As Point2D = CircleEntN.Pos(0)
                     Dim StrH As String = "H" & aXY.X - ConP.X
                     Dim StrV As String = "V" & aXY.Y - ConP.Y
-                    CpnThdAry(Selects) = CpnThd.Substring(0, 1) & "," & StrH & "," & StrV
-                    PathCode(indexCrnt + 2) = Join(CpnThdAry, vbTab)
+                    NextCodes(Selects) = NextCode.Substring(0, 1) & "," & StrH & "," & StrV
+                    PathCode(indexCrnt + 2) = Join(NextCodes, vbTab)
                 End If
         End Select
         RefreshOutPut()
