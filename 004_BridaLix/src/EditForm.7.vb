@@ -143,11 +143,11 @@ Partial Public Class EditForm
         If PickPnt Is Nothing Then Exit Sub
         If PickPnt.Count < 2 Then Exit Sub
 
-        Dim WSt1 As String = GetCnf("StandardOffSet", "0")
-        Dim WSt2 As String = GetCnf("OffSetPitch", "")
+        Dim StandardStr As String = GetCnf("StandardOffSet", "0")
+        Dim OffSetPitch As String = GetCnf("OffSetPitch", "")
         ' Math.Abs followed by the negation at the call means a right offset is always passed as
         ' negative.
-        Dim OffSetVal As Single = Math.Abs(Val(NumInput("オフセット値", WSt1, WSt2)))
+        Dim OffSetVal As Single = Math.Abs(Val(NumInput("オフセット値", StandardStr, OffSetPitch)))
 
         PntList.ActOffset(-OffSetVal)
     End Sub
@@ -183,10 +183,10 @@ Partial Public Class EditForm
         If PickPnt.Count < 2 Then Exit Sub
 
 
-        Dim WSt1 As String = GetCnf("StandardOffSet", "0")
-        Dim WSt2 As String = GetCnf("OffSetPitch", "")
+        Dim StandardStr As String = GetCnf("StandardOffSet", "0")
+        Dim OffSetPitch As String = GetCnf("OffSetPitch", "")
         ' The typed sign is kept here, so a negative value is passed to ActOffset as negative.
-        Dim OffSetVal As Single = Val(NumInput("オフセット値", WSt1, WSt2))
+        Dim OffSetVal As Single = Val(NumInput("オフセット値", StandardStr, OffSetPitch))
 
         PntList.ActOffset(OffSetVal)
     End Sub
