@@ -11,8 +11,8 @@ Partial Public Class EditForm
         If PickPnt.Count = 0 Then Exit Sub
 
         Dim CW As Boolean = (UCase(GetCnf("TurningDirection", "CW")) = "CW")
-        Dim TurningDirection As String = "回転角度指定(反時計回り)"
-        If CW = True Then TurningDirection = "回転角度指定(時計回り)"
+        Dim AngPrompt As String = "回転角度指定(反時計回り)"
+        If CW = True Then AngPrompt = "回転角度指定(時計回り)"
 
         Dim H_Axis = Geom.KeyAbsArray()(0)
         Dim V_Axis = Geom.KeyAbsArray()(1)
@@ -39,7 +39,7 @@ Partial Public Class EditForm
         Dim CurrentAng As Double = 0.0
         Dim RotationVal As Double = 0.0
         Do
-            RotationVal = Val(NumInput("旋回角度を指定してください" & vbCrLf & TurningDirection & "角度=0 で終了", RotationVal, 1))
+            RotationVal = Val(NumInput("旋回角度を指定してください" & vbCrLf & AngPrompt & "角度=0 で終了", RotationVal, 1))
             If RotationVal = 0 Then Exit Do
             ' The angle accumulates, and clockwise input counts as negative. With CW and 90
             ' entered twice, the copies are at -90 and then -180.
