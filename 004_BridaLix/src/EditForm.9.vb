@@ -252,20 +252,20 @@ SKIP:
 
             '前回の終点は実行しない 次数を遡って探す
             If IsDanger And IsNotCross And IsEndOn = False Then '前回の点が内側ならば
-                ' MagicNumber is the index of the point before the last one in NewRoute, and it is
+                ' PrevIdx is the index of the point before the last one in NewRoute, and it is
                 ' negative when fewer than two points exist.
-                Dim MagicNumber As Integer = NewRoute.Count - 2
+                Dim PrevIdx As Integer = NewRoute.Count - 2
 
-                If MagicNumber >= 0 Then
+                If PrevIdx >= 0 Then
 
                     ' When the point before the last is already the retract of this start point,
                     ' removing twice at the same index drops the last two entries, so the route
                     ' does not enter and leave again at the same spot.
-                    If IsOnPoint(NewRoute(MagicNumber), StartPnt.ShiftPnt(Ret, 0)) Then
-                        NewRoute.RemoveAt(MagicNumber)
-                        NewRoute.RemoveAt(MagicNumber)
-                        NewRouteStr.RemoveAt(MagicNumber)
-                        NewRouteStr.RemoveAt(MagicNumber)
+                    If IsOnPoint(NewRoute(PrevIdx), StartPnt.ShiftPnt(Ret, 0)) Then
+                        NewRoute.RemoveAt(PrevIdx)
+                        NewRoute.RemoveAt(PrevIdx)
+                        NewRouteStr.RemoveAt(PrevIdx)
+                        NewRouteStr.RemoveAt(PrevIdx)
                         '削除モード
                         IsIn = False
                     Else
