@@ -425,13 +425,13 @@ Partial Public Class EditForm
     End Sub
 
     Private Sub 移動修正ToolStripMenuItem_MouseHover(sender As Object, e As EventArgs) Handles 移動修正ToolStripMenuItem.MouseHover
-        Dim Lirics As String = "この座標を修正する" & vbCrLf &
+        Dim TipText As String = "この座標を修正する" & vbCrLf &
             Geom.KeyAbsArray()(0) & "軸、" & Geom.KeyAbsArray()(1) & "軸の座標値を再定義"
 
         Dim ScrPos As Point = Me.PointToClient(Cursor.Position)
         ' The tip is drawn 50 px right of the cursor.
         ScrPos.X += 50
-        ToolTips.Show(Lirics, Me, ScrPos)
+        ToolTips.Show(TipText, Me, ScrPos)
     End Sub
 
     Private Sub 移動修正ToolStripMenuItem_MouseLeave(sender As Object, e As EventArgs) Handles 移動修正ToolStripMenuItem.MouseLeave
@@ -501,12 +501,12 @@ Partial Public Class EditForm
     End Sub
 
     Private Sub ベクトル助走ToolStripMenuItem1_MouseHover(sender As Object, e As EventArgs) Handles ベクトル助走ToolStripMenuItem1.MouseHover
-        Dim Lirics As String = "この座標の前(次のブロックの前)に直線助走を追加" & vbCrLf &
+        Dim TipText As String = "この座標の前(次のブロックの前)に直線助走を追加" & vbCrLf &
             "仰角の修正可能、助走長さ指定"
 
         Dim ScrPos As Point = Me.PointToClient(Cursor.Position)
         ScrPos.X += 50
-        ToolTips.Show(Lirics, Me, ScrPos)
+        ToolTips.Show(TipText, Me, ScrPos)
     End Sub
     Private Sub ベクトル助走ToolStripMenuItem1_MouseLeave(sender As Object, e As EventArgs) Handles ベクトル助走ToolStripMenuItem1.MouseLeave
         ToolTips.Hide(Me)
@@ -580,11 +580,11 @@ Partial Public Class EditForm
         End If
     End Sub
     Private Sub CW助走ToolStripMenuItem_MouseHover(sender As Object, e As EventArgs) Handles CW助走ToolStripMenuItem.MouseHover
-        Dim Lirics As String = "この座標に右旋回でのアプローチを追加" & vbCrLf &
+        Dim TipText As String = "この座標に右旋回でのアプローチを追加" & vbCrLf &
             "仰角の修正、助走長さクリアランス指定"
 
         Dim ScrPos As Point = Me.PointToClient(Cursor.Position)
         ScrPos.X += 50
-        ToolTips.Show(Lirics, Me, ScrPos)
+        ToolTips.Show(TipText, Me, ScrPos)
     End Sub
 End Class
