@@ -250,13 +250,13 @@ Partial Public Class EditForm
                 '直交軸補助座標(縦)
                 If PickPnt IsNot Nothing Then
                     If PickPnt.Count Then
-                        Dim NcdIndex As Integer = Common.NcdIndex
-                        If NcdIndex <= PickPnt.Count - 1 Then
-                            Dim thispt As Point2D = PickPnt(NcdIndex)
+                        Dim Idx As Integer = Common.NcdIndex
+                        If Idx <= PickPnt.Count - 1 Then
+                            Dim thispt As Point2D = PickPnt(Idx)
                             Dim prevpt As Point2D = GetOffSetXY()
                             ' Index 0 has no previous point, so the legs start from the offset
                             ' origin; any nonzero index counts as True.
-                            If NcdIndex Then prevpt = PickPnt(NcdIndex - 1)
+                            If Idx Then prevpt = PickPnt(Idx - 1)
                             If EqCheck(thispt.X - prevpt.X, 0) = False AndAlso EqCheck(thispt.Y - prevpt.Y, 0) = False Then
                                 SetPickPnt(New Point2D With {.X = prevpt.X, .Y = thispt.Y})
                             End If
@@ -268,11 +268,11 @@ Partial Public Class EditForm
                 '直交軸補助座標(横)
                 If PickPnt IsNot Nothing Then
                     If PickPnt.Count Then
-                        Dim NcdIndex As Integer = Common.NcdIndex
-                        If NcdIndex <= PickPnt.Count - 1 Then
-                            Dim thispt As Point2D = PickPnt(NcdIndex)
+                        Dim Idx As Integer = Common.NcdIndex
+                        If Idx <= PickPnt.Count - 1 Then
+                            Dim thispt As Point2D = PickPnt(Idx)
                             Dim prevpt As Point2D = GetOffSetXY()
-                            If NcdIndex Then prevpt = PickPnt(NcdIndex - 1)
+                            If Idx Then prevpt = PickPnt(Idx - 1)
                             If EqCheck(thispt.X - prevpt.X, 0) = False AndAlso EqCheck(thispt.Y - prevpt.Y, 0) = False Then
                                 SetPickPnt(New Point2D With {.X = thispt.X, .Y = prevpt.Y})
                             End If
