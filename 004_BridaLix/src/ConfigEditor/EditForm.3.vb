@@ -413,7 +413,6 @@ Partial Public Class EditForm
                 ' Inverse of the displayed value, entry / AxisRngArr + offset, as in B_Left.
                 PosX = PosX / Geom.AxisRngArr()(0) + GetOffSet()(0)
                 PosY = PosY / Geom.AxisRngArr()(1) + GetOffSet()(1)
-                Dim dummyPnt As Point2D = CreatePosXY(PosX, PosY)
                 SetOld()
                 Dim newPnt As Point2D = CreatePosXY(PosX, PosY)
                 PickPnt(ndx) = newPnt
