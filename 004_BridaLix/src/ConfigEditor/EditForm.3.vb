@@ -14,7 +14,6 @@ Partial Public Class EditForm
 
             If PickPnt.Count Then
 
-                Dim preFactor As Boolean = False
                 Dim VarEnt As List(Of EntDraw) = GetEntFromPickPnt()
 
                 Dim PosOnX As Double = Val(NumInput(Geom.KeyAbsArray()(0) & "軸しきい値を設定してください(ワーク境界面)", NcdPosX(GetMaxX(VarEnt)), 1))
@@ -34,7 +33,7 @@ Partial Public Class EditForm
 
                 If PreAddBolder = True Then
                     newPickPnt.Add(PickPnt(0))
-                    newPathCode.Add(IIf(preFactor, "1", "0"))
+                    newPathCode.Add("0")
                 End If
 
                 ' VarEnt(i - 1) is read as the move that ends at PickPnt(i), and PathCode(i) as
