@@ -51,7 +51,7 @@ Partial Public Class EditForm
                     If Math.Abs(ArcR - tmpX) < tmpHosei Then tmpY = 0
                     ' Kind "2" puts the centre on the negative side, to the right of the
                     ' start-to-end direction. Kind "3" puts it to the left.
-                    If CStr(MySplit(0)) = "2" Then tmpY = tmpY * -1
+                    If MySplit(0) = "2" Then tmpY = tmpY * -1
                     '仮座標の中心を計算
                     WkCenterPos = CreatePosXY(tmpX, tmpY)
                     ' Rotation about the origin must come before the shift to PntStart, or the
@@ -85,7 +85,7 @@ Partial Public Class EditForm
                     WkCenterPos.Tag = "中心"
                     WkEnt.EntType = "ARC"
                     ' Example: offsets h3,v4 give radius 5.
-                    WkEnt.Radius = CDbl(((RelX ^ 2) + (RelY ^ 2)) ^ 0.5)
+                    WkEnt.Radius = ((RelX ^ 2) + (RelY ^ 2)) ^ 0.5
                     WkEnt.Pos = New List(Of Point2D)
                     WkEnt.Pos.Add(WkCenterPos)
                     If MySplit(0) = "2" Then
@@ -295,11 +295,11 @@ Partial Public Class EditForm
             PosXY.Y = (ChkData(0) * PosXY.X) + ChkData(1)
         End If
         ChkLen = TgtArc.Pos(0).Distance(PosXY)
-        ErrChk = Math.Abs(ChkLen - CType(TgtArc.Radius, Double))
+        ErrChk = Math.Abs(ChkLen - TgtArc.Radius)
         ' The order of the tests matters. Too far from the centre comes first, then within
         ' tolerance of the radius (tangent), then passing through the centre. Only a distance
         ' clearly inside the radius reaches the two-point case.
-        If ErrRng < ErrChk AndAlso CType(TgtArc.Radius, Double) < ChkLen = True Then
+        If ErrRng < ErrChk AndAlso TgtArc.Radius < ChkLen = True Then
             '交わらない場合
             Return (New List(Of Point2D))
         ElseIf ErrChk <= ErrRng Then
@@ -341,7 +341,7 @@ Partial Public Class EditForm
                 WkCnt.Add(VarPos)
             Next
             Return WkCnt
-        ElseIf ChkLen < CType(TgtArc.Radius, Double) Then
+        ElseIf ChkLen < TgtArc.Radius Then
             ' Two crossings. The foot of the perpendicular is at distance ChkLen from the centre,
             ' and each crossing sits sqrt(R^2 - ChkLen^2) either side of it. Both are built with
             ' the foot on the +X axis, then rotated by the foot's angle and shifted to the centre.
