@@ -26,7 +26,6 @@ Partial Public Class EditForm
             VarSelect.Add(PathCodeSelect.Item(I))
         Next
         Dim pt() As String = Split(GetXac, vbCrLf)
-        Dim ActCnt As Integer = PickPnt.Count - 1
         Dim ItemList As New List(Of EntDraw)
         ' One entity per segment. Entity Act-1 runs from pt(Act-1) to pt(Act), so there are
         ' UBound(pt) entities.
