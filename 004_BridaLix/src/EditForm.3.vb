@@ -35,7 +35,6 @@ Partial Public Class EditForm
         ' One line per point: X and Y relative to GetOffSetXY, the codes, and the extra code,
         ' separated by tabs.
         Dim VarXac() As String = Split(GetXac(), vbCrLf)
-        Dim VarXacCnt As Integer = ModuleOutPut.PickPnt.Count - 1
         Dim VarOffSetLine As New List(Of EntDraw)
         ' Entry i joins text lines i and i+1, so the list holds one segment fewer than there are
         ' points.
@@ -335,7 +334,7 @@ Partial Public Class EditForm
         End If
         ' After the refresh, the caret goes back to the start of the point list before
         ' IndexChange.
-        ModuleOutPut.RefreshOutPut() : Dim VarLENL As Integer = Len(Common.PntList.RichTextBox1.Text)
+        ModuleOutPut.RefreshOutPut()
         Common.PntList.RichTextBox1.SelectionStart = 0 : Common.PntList.RichTextBox1.SelectionLength = 0
         Common.PntList.IndexChange()
     End Sub
