@@ -170,8 +170,7 @@ Partial Public Class FormPntList
                                         Dim tVar As Point = RichTextBox1.GetPositionFromCharIndex(i1)
                                         tVar = RichTextBox1.PointToScreen(tVar)
 
-                                        ' sX is the working-area height, not a width.
-                                        Dim sX As Integer = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
+                                        Dim ScrH As Integer = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
                                         Dim tX As Integer = Me.Left - MyConsole.Width
                                         Dim tY As Integer = tVar.Y
                                         ' If there is no room to the left, the console goes under
@@ -179,10 +178,10 @@ Partial Public Class FormPntList
                                         ' shortened to make room.
                                         If tX < 0 Then
                                             tX = Me.Left
-                                            tY = sX - fEdit.Height
-                                            Me.Height = sX - Me.Top - fEdit.Height
+                                            tY = ScrH - fEdit.Height
+                                            Me.Height = ScrH - Me.Top - fEdit.Height
                                         End If
-                                        If tY + fEdit.Height > sX Then tY = sX - fEdit.Height
+                                        If tY + fEdit.Height > ScrH Then tY = ScrH - fEdit.Height
                                         fEdit.Top = tY
                                         fEdit.Left = tX
                                         fEdit.Show(Me)
@@ -203,15 +202,15 @@ Partial Public Class FormPntList
                                     tVar = RichTextBox1.PointToScreen(tVar)
                                     fEdit.Top = tVar.Y
 
-                                    Dim sX As Integer = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
+                                    Dim ScrH As Integer = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
                                     Dim tX As Integer = Me.Left - MyConsole.Width
                                     Dim tY As Integer = tVar.Y
                                     If tX < 0 Then
                                         tX = Me.Left
-                                        tY = sX - fEdit.Height
-                                        Me.Height = sX - Me.Top - fEdit.Height
+                                        tY = ScrH - fEdit.Height
+                                        Me.Height = ScrH - Me.Top - fEdit.Height
                                     End If
-                                    If fEdit.Top + fEdit.Height > sX Then tY = sX - fEdit.Height
+                                    If fEdit.Top + fEdit.Height > ScrH Then tY = ScrH - fEdit.Height
                                     fEdit.Top = tY
                                     fEdit.Left = tX
 
