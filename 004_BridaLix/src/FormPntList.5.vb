@@ -44,18 +44,18 @@ Partial Public Class FormPntList
         If IsClosed Then
             ' The third argument is the segment's original start point. For the closing segment
             ' that is the second-to-last picked point.
-            Dim PntA As EntDraw = GetEntOffSet(EntSET(EntSET.Count - 1), VarOffset, PickPnt.Item(PickPnt.Count - 2))
-            Dim PntB As EntDraw = GetEntOffSet(EntSET(0), VarOffset, PickPnt.Item(0))
-            Dim CrossPnt As List(Of Point2D) = EntCrossByEnt(PntA, PntB, False)
+            Dim EntA As EntDraw = GetEntOffSet(EntSET(EntSET.Count - 1), VarOffset, PickPnt.Item(PickPnt.Count - 2))
+            Dim EntB As EntDraw = GetEntOffSet(EntSET(0), VarOffset, PickPnt.Item(0))
+            Dim CrossPnt As List(Of Point2D) = EntCrossByEnt(EntA, EntB, False)
             If CrossPnt.Count = 0 Then
                 ' With no crossing, the path starts at the first offset segment's own start. Code
                 ' 2 takes PosEnd instead, the same swap used at every vertex below.
                 If Get1stPathCode(XacStr(1)) <> 2 Then
                     ' Val stops at the first non-numeric character, so the "a" after X and Y is
                     ' dropped when these lines are read back in the update step.
-                    GeomSet.Add(CStr(PntB.PosStart.X) & "a" & vbTab & CStr(PntB.PosStart.Y) & "a" & vbTab & "0")
+                    GeomSet.Add(CStr(EntB.PosStart.X) & "a" & vbTab & CStr(EntB.PosStart.Y) & "a" & vbTab & "0")
                 Else '   End Pnt of GEOM
-                    GeomSet.Add(CStr(PntB.PosEnd.X) & "a" & vbTab & CStr(PntB.PosEnd.Y) & "a" & vbTab & "0")
+                    GeomSet.Add(CStr(EntB.PosEnd.X) & "a" & vbTab & CStr(EntB.PosEnd.Y) & "a" & vbTab & "0")
                 End If
             Else
                 ' The first point is always written with path code 0. Of several crossings, the
@@ -72,11 +72,11 @@ Partial Public Class FormPntList
                 GeomSet.Add(GetGeomXac(GetPnt.X, GetPnt.Y) & "0")
             End If
         Else
-            Dim PntB As EntDraw = GetEntOffSet(EntSET.Item(0), VarOffset, PickPnt.Item(0))
+            Dim EntB As EntDraw = GetEntOffSet(EntSET.Item(0), VarOffset, PickPnt.Item(0))
             If Get1stPathCode(XacStr(1)) <> 2 Then
-                GeomSet.Add(GetGeomXac(PntB.PosStart.X, PntB.PosStart.Y) & "0")
+                GeomSet.Add(GetGeomXac(EntB.PosStart.X, EntB.PosStart.Y) & "0")
             Else '   End Pnt of GEOM
-                GeomSet.Add(GetGeomXac(PntB.PosEnd.X, PntB.PosEnd.Y) & "0")
+                GeomSet.Add(GetGeomXac(EntB.PosEnd.X, EntB.PosEnd.Y) & "0")
             End If
         End If
 
@@ -88,12 +88,12 @@ Partial Public Class FormPntList
                 Dim MinusPnt As Point2D = GetXacXY(XacStr(LinCnt))
                 Dim ItemCode0 As String = Split(Split(XacStr(LinCnt), vbTab)(2), "/")(0)
                 Dim TxtCode() As String = Split(ItemCode0, ",")
-                Dim PntA As EntDraw = GetEntOffSet(EntSET(LinCnt - 1), VarOffset, GetXacXY(XacStr(LinCnt - 1)))
-                Dim PntB As EntDraw = GetEntOffSet(EntSET(LinCnt), VarOffset, GetXacXY(XacStr(LinCnt)))
+                Dim EntA As EntDraw = GetEntOffSet(EntSET(LinCnt - 1), VarOffset, GetXacXY(XacStr(LinCnt - 1)))
+                Dim EntB As EntDraw = GetEntOffSet(EntSET(LinCnt), VarOffset, GetXacXY(XacStr(LinCnt)))
                 ' NowPnt is the last point written, where the arc being coded begins. H and V are
                 ' measured from it.
                 Dim NowPnt As Point2D = GetXacXY(GeomSet(GeomSet.Count - 1))
-                Dim CrossPnt As List(Of Point2D) = EntCrossByEnt(PntA, PntB, False)
+                Dim CrossPnt As List(Of Point2D) = EntCrossByEnt(EntA, EntB, False)
                 If CrossPnt.Count > 0 Then
                     Dim GetPnt As Point2D = CrossPnt.Item(0)
                     ' A line-arc or arc-arc pair can cross twice, so the crossing nearest the
@@ -114,36 +114,36 @@ Partial Public Class FormPntList
                             GeomCode += ItemCode0
                         Case Else
                             If TxtCode(1).Substring(0, 1) = "R" Then
-                                GeomCode &= TxtCode(0) & ",R" & CStr(PntA.Radius)
+                                GeomCode &= TxtCode(0) & ",R" & CStr(EntA.Radius)
                             Else
-                                Dim AbsH As Double = PntA.Pos.Item(0).X - NowPnt.X
-                                Dim AbsV As Double = PntA.Pos.Item(0).Y - NowPnt.Y
+                                Dim AbsH As Double = EntA.Pos.Item(0).X - NowPnt.X
+                                Dim AbsV As Double = EntA.Pos.Item(0).Y - NowPnt.Y
                                 GeomCode &= TxtCode(0) & ",H" & CStr(AbsH) & ",V" & CStr(AbsV)
                             End If
                     End Select
                     GeomSet.Add(GeomCode)
                 Else
-                    ' No crossing means the offset pieces leave a gap. PntA is closed at its end
-                    ' point (its PosStart for code 2), then a corner arc runs to PntB's first
+                    ' No crossing means the offset pieces leave a gap. EntA is closed at its end
+                    ' point (its PosStart for code 2), then a corner arc runs to EntB's first
                     ' point.
-                    Dim GeomCode As String = GetGeomXac(PntA.PosEnd.X, PntA.PosEnd.Y)
-                    If TxtCode(0) = "2" Then GeomCode = GetGeomXac(PntA.PosStart.X, PntA.PosStart.Y)
+                    Dim GeomCode As String = GetGeomXac(EntA.PosEnd.X, EntA.PosEnd.Y)
+                    If TxtCode(0) = "2" Then GeomCode = GetGeomXac(EntA.PosStart.X, EntA.PosStart.Y)
                     Select Case TxtCode(0)
                         Case "0", "1"
                             GeomCode += ItemCode0
                         Case Else
                             If TxtCode(1).Substring(0, 1) = "R" Then
-                                GeomCode &= TxtCode(0) & ",R" & CStr(PntA.Radius)
+                                GeomCode &= TxtCode(0) & ",R" & CStr(EntA.Radius)
                             Else
-                                Dim AbsH As Double = PntA.Pos.Item(0).X - NowPnt.X
-                                Dim AbsV As Double = PntA.Pos.Item(0).Y - NowPnt.Y
+                                Dim AbsH As Double = EntA.Pos.Item(0).X - NowPnt.X
+                                Dim AbsV As Double = EntA.Pos.Item(0).Y - NowPnt.Y
                                 GeomCode &= TxtCode(0) & ",H" & CStr(AbsH) & ",V" & CStr(AbsV)
                             End If
                     End Select
 
                     GeomSet.Add(GeomCode)
-                    GeomCode = GetGeomXac(PntB.PosStart.X, PntB.PosStart.Y)
-                    If Get1stPathCode(XacStr(LinCnt + 1)) = 2 Then GeomCode = GetGeomXac(PntB.PosEnd.X, PntB.PosEnd.Y)
+                    GeomCode = GetGeomXac(EntB.PosStart.X, EntB.PosStart.Y)
+                    If Get1stPathCode(XacStr(LinCnt + 1)) = 2 Then GeomCode = GetGeomXac(EntB.PosEnd.X, EntB.PosEnd.Y)
                     Dim TmpTxt As String = Split(Split(XacStr(LinCnt + 1), vbTab)(2), "/")(0)
                     ' For example, VarOffset -1.5 gives "3,R1.5" and VarOffset 2 gives "2,R2".
                     GeomCode = GeomCode & IIf(VarOffset > 0, "2,R", "3,R") & CStr(Math.Abs(VarOffset))
@@ -159,9 +159,9 @@ Partial Public Class FormPntList
             ' On a closed path this crossing is the same one written at the head, so the last
             ' point repeats the first and carries the last segment's code.
             Dim NowPnt As Point2D = GetXacXY(GeomSet.Item(GeomSet.Count - 1))
-            Dim PntA As EntDraw = GetEntOffSet(EntSET(EndLine - 1), VarOffset, GetXacXY(XacStr(EndLine - 1)))
-            Dim PntB As EntDraw = GetEntOffSet(EntSET(0), VarOffset, GetXacXY(XacStr(0)))
-            Dim CrossPnt As List(Of Point2D) = EntCrossByEnt(PntA, PntB, False)
+            Dim EntA As EntDraw = GetEntOffSet(EntSET(EndLine - 1), VarOffset, GetXacXY(XacStr(EndLine - 1)))
+            Dim EntB As EntDraw = GetEntOffSet(EntSET(0), VarOffset, GetXacXY(XacStr(0)))
+            Dim CrossPnt As List(Of Point2D) = EntCrossByEnt(EntA, EntB, False)
             Dim MinusPnt As Point2D = GetXacXY(XacStr(0))
             If CrossPnt.Count > 0 Then
                 Dim GetPnt As Point2D = CrossPnt.Item(0)
@@ -179,11 +179,11 @@ Partial Public Class FormPntList
                 If TmpNum = 2 Or TmpNum = 3 Then
                     Dim TmpTxt As String = Split(Split(Split(XacStr(EndLine), vbTab)(2), "/")(0), ",")(1)
                     If TmpTxt.Substring(0, 1) = "R" Then
-                        GeomCode &= ",R" & CStr(PntA.Radius)
+                        GeomCode &= ",R" & CStr(EntA.Radius)
 
                     Else
-                        Dim AbsH As Double = PntA.Pos.Item(0).X - GetXacXY(GeomSet.Item(GeomSet.Count - 1)).X
-                        Dim AbsV As Double = PntA.Pos.Item(0).Y - GetXacXY(GeomSet.Item(GeomSet.Count - 1)).Y
+                        Dim AbsH As Double = EntA.Pos.Item(0).X - GetXacXY(GeomSet.Item(GeomSet.Count - 1)).X
+                        Dim AbsV As Double = EntA.Pos.Item(0).Y - GetXacXY(GeomSet.Item(GeomSet.Count - 1)).Y
                         GeomCode &= ",H" & CStr(AbsH) & ",V" & CStr(AbsV)
                     End If
                 End If
@@ -192,18 +192,18 @@ Partial Public Class FormPntList
             Else
                 ' With no crossing, the last segment is finished first, then a corner arc runs
                 ' back to GeomSet(0), so the path ends where it began.
-                Dim GeomCode As String = GetGeomXac(PntA.PosEnd.X, PntA.PosEnd.Y)
+                Dim GeomCode As String = GetGeomXac(EntA.PosEnd.X, EntA.PosEnd.Y)
                 Dim ItemCode() As String = Split(Split(Split(XacStr(EndLine), vbTab)(2), "/")(0), ",")
-                If ItemCode(0) = "2" Then GeomCode = GetGeomXac(PntA.PosStart.X, PntA.PosStart.Y)
+                If ItemCode(0) = "2" Then GeomCode = GetGeomXac(EntA.PosStart.X, EntA.PosStart.Y)
                 Select Case ItemCode(0)
                     Case "0", "1"
                         GeomCode &= ItemCode(0)
                     Case Else
                         If ItemCode(1).Substring(0, 1) = "R" Then
-                            GeomCode &= ItemCode(0) & ",R" & CStr(PntA.Radius)
+                            GeomCode &= ItemCode(0) & ",R" & CStr(EntA.Radius)
                         Else
-                            Dim AbsH As Double = PntA.Pos.Item(0).X - NowPnt.X
-                            Dim AbsV As Double = PntA.Pos.Item(0).Y - NowPnt.Y
+                            Dim AbsH As Double = EntA.Pos.Item(0).X - NowPnt.X
+                            Dim AbsV As Double = EntA.Pos.Item(0).Y - NowPnt.Y
                             GeomCode &= ItemCode(0) & ",H" & CStr(AbsH) & ",V" & CStr(AbsV)
                         End If
                 End Select
@@ -216,19 +216,19 @@ Partial Public Class FormPntList
         Else
             ' An open path ends at the end point of its last offset segment.
             Dim NowPnt As Point2D = GetXacXY(GeomSet.Item(GeomSet.Count - 1))
-            Dim PntA As EntDraw = GetEntOffSet(EntSET(EndLine - 1), VarOffset, GetXacXY(XacStr(EndLine - 1)))
-            Dim GeomCode As String = GetGeomXac(PntA.PosEnd.X, PntA.PosEnd.Y)
+            Dim EntA As EntDraw = GetEntOffSet(EntSET(EndLine - 1), VarOffset, GetXacXY(XacStr(EndLine - 1)))
+            Dim GeomCode As String = GetGeomXac(EntA.PosEnd.X, EntA.PosEnd.Y)
             Dim ItemCode() As String = Split(Split(Split(XacStr(EndLine), vbTab)(2), "/")(0), ",")
-            If ItemCode(0) = "2" Then GeomCode = GetGeomXac(PntA.PosStart.X, PntA.PosStart.Y)
+            If ItemCode(0) = "2" Then GeomCode = GetGeomXac(EntA.PosStart.X, EntA.PosStart.Y)
             Select Case ItemCode(0)
                 Case "0", "1"
                     GeomCode &= ItemCode(0)
                 Case Else
                     If ItemCode(1).Substring(0, 1) = "R" Then
-                        GeomCode &= ItemCode(0) & ",R" & CStr(PntA.Radius)
+                        GeomCode &= ItemCode(0) & ",R" & CStr(EntA.Radius)
                     Else
-                        Dim AbsH As Double = PntA.Pos.Item(0).X - NowPnt.X
-                        Dim AbsV As Double = PntA.Pos.Item(0).Y - NowPnt.Y
+                        Dim AbsH As Double = EntA.Pos.Item(0).X - NowPnt.X
+                        Dim AbsV As Double = EntA.Pos.Item(0).Y - NowPnt.Y
                         GeomCode &= ItemCode(0) & ",H" & CStr(AbsH) & ",V" & CStr(AbsV)
                     End If
             End Select
