@@ -297,13 +297,13 @@ Partial Public Class FormPntList
 
         ' Endpoints the two entities share are added unless an equal point is already listed. This
         ' includes parallel lines that meet end to end, which LineLineCross rejects.
-        Dim PntList As New List(Of Point2D)
-        If IsSamePoint(CrtEnt.PosStart, VarEnt.PosStart) Then PntList.Add(CrtEnt.PosStart.Clone)
-        If IsSamePoint(CrtEnt.PosStart, VarEnt.PosEnd) Then PntList.Add(CrtEnt.PosStart.Clone)
-        If IsSamePoint(CrtEnt.PosEnd, VarEnt.PosStart) Then PntList.Add(CrtEnt.PosEnd.Clone)
-        If IsSamePoint(CrtEnt.PosEnd, VarEnt.PosEnd) Then PntList.Add(CrtEnt.PosEnd.Clone)
+        Dim Pnts As New List(Of Point2D)
+        If IsSamePoint(CrtEnt.PosStart, VarEnt.PosStart) Then Pnts.Add(CrtEnt.PosStart.Clone)
+        If IsSamePoint(CrtEnt.PosStart, VarEnt.PosEnd) Then Pnts.Add(CrtEnt.PosStart.Clone)
+        If IsSamePoint(CrtEnt.PosEnd, VarEnt.PosStart) Then Pnts.Add(CrtEnt.PosEnd.Clone)
+        If IsSamePoint(CrtEnt.PosEnd, VarEnt.PosEnd) Then Pnts.Add(CrtEnt.PosEnd.Clone)
 
-        For Each TmpPnt As Point2D In PntList
+        For Each TmpPnt As Point2D In Pnts
             Dim AddFlg As Boolean = True
             For Each NewPnt As Point2D In OutList
                 If IsSamePoint(TmpPnt, NewPnt) Then AddFlg = False
