@@ -322,28 +322,28 @@ Partial Public Class FormPntList
         If HoboEq(Rad1 * 1000000, Rad2 * 1000000) Then Return New List(Of Point2D)
 
         Dim OutPnt As New Point2D
-        Dim BoolSet() As Double = {CrtLine.DeltaX, CrtLine.DeltaY, TgtLine.DeltaX, TgtLine.DeltaY}
-        ' Vertical lines have no finite slope, so these branches avoid slope form. BoolSet(0) or
-        ' (2) at zero means vertical; BoolSet(1) or (3) at zero means horizontal.
-        If ChkZero(BoolSet(0)) And ChkZero(BoolSet(3)) Then
+        Dim Deltas() As Double = {CrtLine.DeltaX, CrtLine.DeltaY, TgtLine.DeltaX, TgtLine.DeltaY}
+        ' Vertical lines have no finite slope, so these branches avoid slope form. Deltas(0) or
+        ' (2) at zero means vertical; Deltas(1) or (3) at zero means horizontal.
+        If ChkZero(Deltas(0)) And ChkZero(Deltas(3)) Then
             OutPnt.X = CrtLine.Pos.Item(0).X
             OutPnt.Y = TgtLine.Pos.Item(0).Y
-        ElseIf ChkZero(BoolSet(0)) And ChkZero(BoolSet(3)) = False Then
+        ElseIf ChkZero(Deltas(0)) And ChkZero(Deltas(3)) = False Then
             OutPnt.X = CrtLine.Pos.Item(0).X
             Dim ABDat As Double() = GetAB(TgtLine.PosStart, TgtLine.PosEnd)
             OutPnt.Y = ABDat(0) * OutPnt.X + ABDat(1)
-        ElseIf ChkZero(BoolSet(1)) And ChkZero(BoolSet(2)) Then
+        ElseIf ChkZero(Deltas(1)) And ChkZero(Deltas(2)) Then
             OutPnt.X = TgtLine.Pos.Item(0).X
             OutPnt.Y = CrtLine.Pos.Item(0).Y
-        ElseIf ChkZero(BoolSet(1)) And ChkZero(BoolSet(2)) = False Then
+        ElseIf ChkZero(Deltas(1)) And ChkZero(Deltas(2)) = False Then
             OutPnt.Y = CrtLine.Pos.Item(0).Y
             Dim ABDat As Double() = GetAB(TgtLine.PosStart, TgtLine.PosEnd)
             OutPnt.X = (OutPnt.Y - ABDat(1)) / ABDat(0)
-        ElseIf ChkZero(BoolSet(2)) Then
+        ElseIf ChkZero(Deltas(2)) Then
             OutPnt.X = TgtLine.Pos.Item(0).X
             Dim ABDat As Double() = GetAB(CrtLine.PosStart, CrtLine.PosEnd)
             OutPnt.Y = ABDat(0) * OutPnt.X + ABDat(1)
-        ElseIf ChkZero(BoolSet(3)) Then
+        ElseIf ChkZero(Deltas(3)) Then
             OutPnt.Y = TgtLine.Pos.Item(0).Y
             Dim ABDat As Double() = GetAB(CrtLine.PosStart, CrtLine.PosEnd)
             OutPnt.X = (OutPnt.Y - ABDat(1)) / ABDat(0)
