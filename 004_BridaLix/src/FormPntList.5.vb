@@ -410,8 +410,8 @@ Partial Public Class FormPntList
             CrossPnt.Layer = Join({VarLine.Layer, TgtArc.Layer}, vbTab)
             Return New List(Of Point2D) From {CrossPnt}
         ElseIf CPDist <= ErrRng Then
-            Dim ABIns As Double = (DeltaX ^ 2 + DeltaY ^ 2) ^ 0.5
-            Dim DDRate As Double = TgtArc.Radius / ABIns
+            Dim LineLen As Double = (DeltaX ^ 2 + DeltaY ^ 2) ^ 0.5
+            Dim DDRate As Double = TgtArc.Radius / LineLen
             Dim DstPnt As New List(Of Point2D)
             Dim ObjPnt As New Point2D
             ObjPnt.X = TgtArc.Pos.Item(0).X + DeltaX * DDRate
