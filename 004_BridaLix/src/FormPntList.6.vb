@@ -99,12 +99,12 @@ Partial Public Class FormPntList
                 Return Ret
             End If
         Else
-            ' Law of cosines at the source centre: Hypot is the distance along the centre line to
+            ' Law of cosines at the source centre: AlongLen is the distance along the centre line to
             ' the common chord and Ht2 is half that chord. Source (0,0) r5 and target (6,0) r5
-            ' give cos 0.6, Hypot 3, Ht2 4, so the candidates are (3,4) and (3,-4).
+            ' give cos 0.6, AlongLen 3, Ht2 4, so the candidates are (3,4) and (3,-4).
             Dim CosKakudo As Double = (Math.Pow(DistBetPnt, 2) + Math.Pow(RadSrc, 2) - Math.Pow(RadTgt, 2)) / (2 * DistBetPnt * RadSrc)
-            Dim Hypot As Double = RadSrc * CosKakudo
-            Dim Ht2 As Double = Math.Pow(Math.Pow(RadSrc, 2) - Math.Pow(Hypot, 2), 0.5)
+            Dim AlongLen As Double = RadSrc * CosKakudo
+            Dim Ht2 As Double = Math.Pow(Math.Pow(RadSrc, 2) - Math.Pow(AlongLen, 2), 0.5)
             Dim AngS As Double = GetAng(PosTgt.X - PosSrc.X, PosTgt.Y - PosSrc.Y)
 
             Dim Ary As New List(Of Point2D)
@@ -112,7 +112,7 @@ Partial Public Class FormPntList
             ' SpinXY by AngS and moved to the source centre. It is kept only if it lies on both
             ' entities.
             Dim PosIsc1 As New Point2D
-            PosIsc1.X = Hypot
+            PosIsc1.X = AlongLen
             PosIsc1.Y = Ht2
             PosIsc1 = SpinXY(PosIsc1, AngS)
             PosIsc1 = PosIsc1.ShiftPnt(PosSrc.X, PosSrc.Y)
@@ -121,7 +121,7 @@ Partial Public Class FormPntList
             Ary.Add(PosIsc1)
 
             Dim PosIsc2 As New Point2D
-            PosIsc2.X = Hypot
+            PosIsc2.X = AlongLen
             PosIsc2.Y = -Ht2
             PosIsc2 = SpinXY(PosIsc2, AngS)
             PosIsc2 = PosIsc2.ShiftPnt(PosSrc.X, PosSrc.Y)
