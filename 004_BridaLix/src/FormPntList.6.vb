@@ -309,15 +309,15 @@ Partial Public Class FormPntList
                     ' is (3,4) for code 3 and (3,-4) for code 2.
                     Dim Radius As Double = Val(Ary(1).Substring(1))
                     Dim AngDir As Double = AngMod(GetAng(PntEnd.X - PntStart.X, PntEnd.Y - PntStart.Y))
-                    Dim Ypos As Double = PntStart.Distance(PntEnd) * 0.5
-                    Dim Xpos As Double = Math.Pow(Math.Pow(Radius, 2) - Math.Pow(Ypos, 2), 0.5)
+                    Dim Xpos As Double = PntStart.Distance(PntEnd) * 0.5
+                    Dim Ypos As Double = Math.Pow(Math.Pow(Radius, 2) - Math.Pow(Xpos, 2), 0.5)
                     ' When the radius is within 1e-5 of the half chord, relative to the half
                     ' chord, the offset becomes 0. This also replaces the NaN that Math.Pow gives
                     ' when the radius is slightly short.
-                    Dim Te As Double = Ypos * 0.00001
-                    If Math.Abs(Radius - Ypos) < Te Then Xpos = 0
-                    If Ary(0) = "2" Then Xpos *= -1
-                    Dim CenterPos As Point2D = CreatePosXY(Ypos, Xpos)
+                    Dim Te As Double = Xpos * 0.00001
+                    If Math.Abs(Radius - Xpos) < Te Then Ypos = 0
+                    If Ary(0) = "2" Then Ypos *= -1
+                    Dim CenterPos As Point2D = CreatePosXY(Xpos, Ypos)
                     CenterPos = SpinXY(CenterPos, AngDir)
                     CenterPos = CenterPos.ShiftPnt(PntStart.X, PntStart.Y)
                     CenterPos.Tag = "中心"
