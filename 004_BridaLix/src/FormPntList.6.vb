@@ -146,8 +146,7 @@ Partial Public Class FormPntList
         Dim DiffY As Double = PosE.Y - PosS.Y
         Dim Slope As Double = DiffY / DiffX
         Dim IntP As Double = PosS.Y - Slope * PosS.X
-        Dim Ary() As Double = {Slope, IntP}
-        Return Ary
+        Return {Slope, IntP}
     End Function
     ''' <summary>
     ''' Types other than LINE, ARC and CIRCLE keep FlagIn True, so any point counts as on them.
