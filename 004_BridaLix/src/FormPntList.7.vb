@@ -32,13 +32,13 @@ Partial Public Class FormPntList
         _clearance = Val(NumInput("クリアランス", NumNC(_clearance), 1))
 
         If ChkZero(_clearance) Then Exit Sub
-        Dim theta_lens As Double = Math.PI
+        Dim theta As Double = Math.PI
         ' Half-angle of the junction arc. Up to a clearance of 2r, ry below equals the clearance;
         ' above that the arc stays a half circle. Example: r = 5, c = 5 gives acos(0) = π/2, so rx
         ' = 5 and ry = 5; c ≥ 10 gives rx ≈ 0 and ry = 10.
-        If _clearance < _radius * 2 Then theta_lens = Math.Acos((_radius - _clearance) / _radius)
-        Dim rx As Double = Math.Sin(theta_lens) * _radius
-        Dim ry As Double = _radius - Math.Cos(theta_lens) * _radius
+        If _clearance < _radius * 2 Then theta = Math.Acos((_radius - _clearance) / _radius)
+        Dim rx As Double = Math.Sin(theta) * _radius
+        Dim ry As Double = _radius - Math.Cos(theta) * _radius
         Dim str_ As String = "2,R" & _radius
         Dim ang_ As Double
         Dim AddPnt As Point2D
@@ -95,12 +95,12 @@ Partial Public Class FormPntList
         ' its own pair in _radius and _clearance.
         _lastRadius = prm_r
         _lastClearance = prmgap
-        Dim theta_lens As Double = Math.PI
+        Dim theta As Double = Math.PI
 
 
-        If prmgap < prm_r * 2 Then theta_lens = Math.Acos((prm_r - prmgap) / prm_r)
-        Dim rx As Double = Math.Sin(theta_lens) * prm_r
-        Dim ry As Double = prm_r - Math.Cos(theta_lens) * prm_r
+        If prmgap < prm_r * 2 Then theta = Math.Acos((prm_r - prmgap) / prm_r)
+        Dim rx As Double = Math.Sin(theta) * prm_r
+        Dim ry As Double = prm_r - Math.Cos(theta) * prm_r
         Dim str_ As String = "3,R" & prm_r
         Dim ang_ As Double
         Dim AddPnt As Point2D
