@@ -205,11 +205,11 @@ Partial Public Class FormPntList
             p.StartInfo.FileName = myPath '貼り付けたいアプリケーション
 
             Dim AxisRng() As Single = Geom.AxisRngArr
-            Dim tW As Double = Val(MyConsole.TextBox1.Text) / AxisRng(0)
-            Dim tH As Double = Val(MyConsole.TextBox2.Text) / AxisRng(1)
-            ' The arguments take the form "tW,tH/rangeX,rangeY/keys". With TextBox1 = 100 and
-            ' AxisRng(0) = 50, tW is 2.
-            Dim strArgv As String = tW & "," & tH & "/" & AxisRng(0) & "," & AxisRng(1) & "/" & Join(Geom.KeyAbsArray, ",")
+            Dim OrgX As Double = Val(MyConsole.TextBox1.Text) / AxisRng(0)
+            Dim OrgY As Double = Val(MyConsole.TextBox2.Text) / AxisRng(1)
+            ' The arguments take the form "OrgX,OrgY/rangeX,rangeY/keys". With TextBox1 = 100 and
+            ' AxisRng(0) = 50, OrgX is 2.
+            Dim strArgv As String = OrgX & "," & OrgY & "/" & AxisRng(0) & "," & AxisRng(1) & "/" & Join(Geom.KeyAbsArray, ",")
             p.StartInfo.Arguments = strArgv
 
 
