@@ -16,13 +16,13 @@ Partial Public Class FormPntList
 
         ' Works on a new list, so PickPnt keeps its order until the result replaces it below.
         Dim PckPnt As List(Of Point2D) = PickPnt.ToArray.ToList
-        Dim PckRikt As New List(Of Point2D)
-        PckRikt.Add(PckPnt(StrtPnt))
+        Dim Ordered As New List(Of Point2D)
+        Ordered.Add(PckPnt(StrtPnt))
         PckPnt.RemoveAt(StrtPnt)
 
         Dim DistMax As Double = 0
         For Each PntA As Point2D In PckPnt
-            Dim Dist As Double = PckRikt.Item(0).Distance(PntA)
+            Dim Dist As Double = Ordered.Item(0).Distance(PntA)
             If Dist > DistMax Then DistMax = Dist
         Next
         ' The tolerance scales with the spread of the points. For example, a farthest point 200
@@ -36,11 +36,11 @@ Partial Public Class FormPntList
             Dim NxtIndex As Integer = -1
             For ii As Integer = 0 To PckPnt.Count - 1
                 Dim SumDist As Double = 0
-                For Each PntB As Point2D In PckRikt
+                For Each PntB As Point2D In Ordered
                     SumDist += PckPnt(ii).Distance(PntB)
                 Next
-                If NxtIndex <> -1 AndAlso (Math.Abs(MaxDist - SumDist) / PckRikt.Count) <= ErrRng Then
-                    Dim PntLast As Point2D = PckRikt.Item(PckRikt.Count - 1)
+                If NxtIndex <> -1 AndAlso (Math.Abs(MaxDist - SumDist) / Ordered.Count) <= ErrRng Then
+                    Dim PntLast As Point2D = Ordered.Item(Ordered.Count - 1)
                     Dim DistLast As Double = PntLast.Distance(PckPnt(NxtIndex))
                     Dim DistNext As Double = PntLast.Distance(PckPnt(ii))
                     If DistNext > DistLast Then
@@ -52,11 +52,11 @@ Partial Public Class FormPntList
                     MaxDist = SumDist
                 End If
             Next
-            PckRikt.Add(PckPnt(NxtIndex))
+            Ordered.Add(PckPnt(NxtIndex))
             PckPnt.RemoveAt(NxtIndex)
         Loop
         ' The loop stops at one point, and that last point needs no search.
-        PckRikt.Add(PckPnt(0))
+        Ordered.Add(PckPnt(0))
 
         Dim IncH As New List(Of Boolean)
         Dim IncV As New List(Of Boolean)
@@ -65,14 +65,14 @@ Partial Public Class FormPntList
         Dim ExtPathCode As New List(Of String)
         ' The per-point code lists follow the old order, so every point gets defaults again: no
         ' increments, codes "0" and "1" with the first selected, and no extra code.
-        For Each pntA As Point2D In PckRikt
+        For Each pntA As Point2D In Ordered
             IncH.Add(False)
             IncV.Add(False)
             PathCode.Add("0" & vbTab & "1")
             PathCodeSelect.Add(0)
             ExtPathCode.Add("")
         Next
-        PickPnt = PckRikt
+        PickPnt = Ordered
         ModuleOutPut.IncH = IncH
         ModuleOutPut.IncV = IncV
         ModuleOutPut.PathCode = PathCode
