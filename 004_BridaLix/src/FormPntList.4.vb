@@ -27,9 +27,9 @@ Partial Public Class FormPntList
         Next
         ' The tolerance scales with the spread of the points. For example, a farthest point 200
         ' away from the start gives Common.ErrRng * 2.
-        Dim ErrRng As Double = Common.ErrRng * (DistMax / 100)
+        Dim LocalTol As Double = Common.ErrRng * (DistMax / 100)
         ' Greedy spread ordering: each step takes the remaining point whose summed distance to all
-        ' placed points is largest. Sums closer than ErrRng per placed point count as a tie, and
+        ' placed points is largest. Sums closer than LocalTol per placed point count as a tie, and
         ' the tie goes to the point farthest from the last placed one.
         Do While PckPnt.Count > 1
             Dim MaxDist As Double = 0
@@ -39,7 +39,7 @@ Partial Public Class FormPntList
                 For Each PntB As Point2D In Ordered
                     SumDist += PckPnt(ii).Distance(PntB)
                 Next
-                If NxtIndex <> -1 AndAlso (Math.Abs(MaxDist - SumDist) / Ordered.Count) <= ErrRng Then
+                If NxtIndex <> -1 AndAlso (Math.Abs(MaxDist - SumDist) / Ordered.Count) <= LocalTol Then
                     Dim PntLast As Point2D = Ordered.Item(Ordered.Count - 1)
                     Dim DistLast As Double = PntLast.Distance(PckPnt(NxtIndex))
                     Dim DistNext As Double = PntLast.Distance(PckPnt(ii))
