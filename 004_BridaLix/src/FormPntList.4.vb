@@ -58,26 +58,26 @@ Partial Public Class FormPntList
         ' The loop stops at one point, and that last point needs no search.
         Ordered.Add(PckPnt(0))
 
-        Dim IncH As New List(Of Boolean)
-        Dim IncV As New List(Of Boolean)
-        Dim PathCode As New List(Of String)
-        Dim PathCodeSelect As New List(Of Integer)
-        Dim ExtPathCode As New List(Of String)
+        Dim NewIncH As New List(Of Boolean)
+        Dim NewIncV As New List(Of Boolean)
+        Dim NewPathCode As New List(Of String)
+        Dim NewPathCodeSelect As New List(Of Integer)
+        Dim NewExtPathCode As New List(Of String)
         ' The per-point code lists follow the old order, so every point gets defaults again: no
         ' increments, codes "0" and "1" with the first selected, and no extra code.
         For Each pntA As Point2D In Ordered
-            IncH.Add(False)
-            IncV.Add(False)
-            PathCode.Add("0" & vbTab & "1")
-            PathCodeSelect.Add(0)
-            ExtPathCode.Add("")
+            NewIncH.Add(False)
+            NewIncV.Add(False)
+            NewPathCode.Add("0" & vbTab & "1")
+            NewPathCodeSelect.Add(0)
+            NewExtPathCode.Add("")
         Next
         PickPnt = Ordered
-        ModuleOutPut.IncH = IncH
-        ModuleOutPut.IncV = IncV
-        ModuleOutPut.PathCode = PathCode
-        ModuleOutPut.PathCodeSelect = PathCodeSelect
-        ModuleOutPut.ExtPathCode = ExtPathCode
+        ModuleOutPut.IncH = NewIncH
+        ModuleOutPut.IncV = NewIncV
+        ModuleOutPut.PathCode = NewPathCode
+        ModuleOutPut.PathCodeSelect = NewPathCodeSelect
+        ModuleOutPut.ExtPathCode = NewExtPathCode
         RefreshOutPut()
 
         PntList.IndexChange()
