@@ -414,7 +414,7 @@ Partial Public Class FormPntList
 
         Dim index As Integer = Geom.Crt
         Dim Ratio As Double = Geom.Dimension.Item(index).AxisH.Ratio
-        Dim startPosX As Double = CDbl(Val(MyConsole.TextBox1.Text)) / Ratio
+        Dim startPosX As Double = Val(MyConsole.TextBox1.Text) / Ratio
 
         ' Equal to Var * Ratio minus the text box value. With Ratio 2 and text 10, Var 20 gives
         ' (20 - 5) * 2 = 30, and PicPosX maps 30 back to 30 / 2 + 5 = 20.
@@ -424,7 +424,7 @@ Partial Public Class FormPntList
 
         Dim index As Integer = Geom.Crt
         Dim Ratio As Double = Geom.Dimension.Item(index).AxisV.Ratio
-        Dim startPosY As Double = CDbl(Val(MyConsole.TextBox2.Text)) / Ratio
+        Dim startPosY As Double = Val(MyConsole.TextBox2.Text) / Ratio
 
         Return ((Var) - startPosY) * Ratio
     End Function
@@ -433,7 +433,7 @@ Partial Public Class FormPntList
 
         Dim index As Integer = Geom.Crt
         Dim Ratio As Double = Geom.Dimension.Item(index).AxisH.Ratio
-        Dim startPosX As Double = CDbl(Val(MyConsole.TextBox1.Text)) / Ratio
+        Dim startPosX As Double = Val(MyConsole.TextBox1.Text) / Ratio
 
         Return (Var / Ratio) + startPosX
     End Function
@@ -441,7 +441,7 @@ Partial Public Class FormPntList
 
         Dim index As Integer = Geom.Crt
         Dim Ratio As Double = Geom.Dimension.Item(index).AxisV.Ratio
-        Dim startPosY As Double = CDbl(Val(MyConsole.TextBox2.Text)) / Ratio
+        Dim startPosY As Double = Val(MyConsole.TextBox2.Text) / Ratio
 
         Return (Var / Ratio) + startPosY
     End Function
