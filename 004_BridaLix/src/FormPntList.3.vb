@@ -224,28 +224,28 @@ Partial Public Class FormPntList
 
     '選択point順序逆転全体
     Public Sub OrderReverseAll()
-        Dim PickPnt As Point2D() = ModuleOutPut.PickPnt.ToArray
-        Array.Reverse(PickPnt)
-        Dim IncH As New List(Of Boolean)
+        Dim RevPickPnt As Point2D() = ModuleOutPut.PickPnt.ToArray
+        Array.Reverse(RevPickPnt)
+        Dim RevIncH As New List(Of Boolean)
         ' The new first point has no incoming step, so it gets code "0", select 0 and an empty ext
         ' code. It keeps the flags of the old first point, not of the point now in front.
-        IncH.Add(ModuleOutPut.IncH(0))
-        Dim IncV As New List(Of Boolean)
-        IncV.Add(ModuleOutPut.IncV(0))
+        RevIncH.Add(ModuleOutPut.IncH(0))
+        Dim RevIncV As New List(Of Boolean)
+        RevIncV.Add(ModuleOutPut.IncV(0))
 
-        Dim PathCode As New List(Of String)
-        PathCode.Add("0")
-        Dim PathCodeSelect As New List(Of Integer)
-        PathCodeSelect.Add(0)
-        Dim ExtPathCode As New List(Of String)
-        ExtPathCode.Add("")
+        Dim RevPathCode As New List(Of String)
+        RevPathCode.Add("0")
+        Dim RevPathCodeSelect As New List(Of Integer)
+        RevPathCodeSelect.Add(0)
+        Dim RevExtPathCode As New List(Of String)
+        RevExtPathCode.Add("")
 
-        For i As Integer = 1 To UBound(PickPnt)
+        For i As Integer = 1 To UBound(RevPickPnt)
             ' n2 = Count - i, so 4 points give n2 = 3, 2, 1 for i = 1, 2, 3.
-            Dim n2 As Integer = UBound(PickPnt) - i
+            Dim n2 As Integer = UBound(RevPickPnt) - i
             n2 += 1
-            IncH.Add(ModuleOutPut.IncH(n2))
-            IncV.Add(ModuleOutPut.IncV(n2))
+            RevIncH.Add(ModuleOutPut.IncH(n2))
+            RevIncV.Add(ModuleOutPut.IncV(n2))
             ' New point i is old point n2-1, and the step from new i-1 to new i is old step n2 run
             ' backwards, so old point n2's codes are carried here.
             Dim Pth As String() = Split(ModuleOutPut.PathCode(n2), vbTab)
@@ -280,18 +280,18 @@ Partial Public Class FormPntList
                 Next
                 Pth(j) = Join(Com, ",")
             Next
-            PathCode.Add(Join(Pth, vbTab))
-            PathCodeSelect.Add(ModuleOutPut.PathCodeSelect(n2))
-            ExtPathCode.Add(ModuleOutPut.ExtPathCode(n2))
+            RevPathCode.Add(Join(Pth, vbTab))
+            RevPathCodeSelect.Add(ModuleOutPut.PathCodeSelect(n2))
+            RevExtPathCode.Add(ModuleOutPut.ExtPathCode(n2))
         Next
         ' All six lists are replaced together and must stay the same length. IncH(0) needs at
         ' least one point; ActOrderReverse checks this before calling.
-        ModuleOutPut.PickPnt = PickPnt.ToList
-        ModuleOutPut.IncH = IncH
-        ModuleOutPut.IncV = IncV
-        ModuleOutPut.PathCode = PathCode
-        ModuleOutPut.PathCodeSelect = PathCodeSelect
-        ModuleOutPut.ExtPathCode = ExtPathCode
+        ModuleOutPut.PickPnt = RevPickPnt.ToList
+        ModuleOutPut.IncH = RevIncH
+        ModuleOutPut.IncV = RevIncV
+        ModuleOutPut.PathCode = RevPathCode
+        ModuleOutPut.PathCodeSelect = RevPathCodeSelect
+        ModuleOutPut.ExtPathCode = RevExtPathCode
     End Sub
 
     '選択point順序逆転選択前
