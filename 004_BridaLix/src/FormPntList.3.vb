@@ -298,33 +298,33 @@ Partial Public Class FormPntList
     Public Sub OrderReversePrv(ByVal Crt As Integer)
         ' Each list is swapped for a copy before the loop, so reads from ModuleOutPut see the old
         ' order while the arrays are overwritten.
-        Dim PickPnt As Point2D() = ModuleOutPut.PickPnt.ToArray
-        ModuleOutPut.PickPnt = PickPnt.ToList
-        Dim IncH As Boolean() = ModuleOutPut.IncH.ToArray
-        ModuleOutPut.IncH = IncH.ToList
-        Dim IncV As Boolean() = ModuleOutPut.IncV.ToArray
-        ModuleOutPut.IncV = IncV.ToList
-        Dim PathCode As String() = ModuleOutPut.PathCode.ToArray
-        ModuleOutPut.PathCode = PathCode.ToList
-        Dim PathCodeSelect As Integer() = ModuleOutPut.PathCodeSelect.ToArray
-        ModuleOutPut.PathCodeSelect = PathCodeSelect.ToList
-        Dim ExtPathCode As String() = ModuleOutPut.ExtPathCode.ToArray
-        ModuleOutPut.ExtPathCode = ExtPathCode.ToList
+        Dim RevPickPnt As Point2D() = ModuleOutPut.PickPnt.ToArray
+        ModuleOutPut.PickPnt = RevPickPnt.ToList
+        Dim RevIncH As Boolean() = ModuleOutPut.IncH.ToArray
+        ModuleOutPut.IncH = RevIncH.ToList
+        Dim RevIncV As Boolean() = ModuleOutPut.IncV.ToArray
+        ModuleOutPut.IncV = RevIncV.ToList
+        Dim RevPathCode As String() = ModuleOutPut.PathCode.ToArray
+        ModuleOutPut.PathCode = RevPathCode.ToList
+        Dim RevPathCodeSelect As Integer() = ModuleOutPut.PathCodeSelect.ToArray
+        ModuleOutPut.PathCodeSelect = RevPathCodeSelect.ToList
+        Dim RevExtPathCode As String() = ModuleOutPut.ExtPathCode.ToArray
+        ModuleOutPut.ExtPathCode = RevExtPathCode.ToList
         ' Points 0 to Crt-1 are reversed and Crt onward is kept. With Crt = 3 the order becomes
         ' old 2, 1, 0, 3, and so on.
         For i As Integer = 0 To Crt - 1
             Dim n As Integer = Crt - 1 - i
-            PickPnt(i) = ModuleOutPut.PickPnt(n)
+            RevPickPnt(i) = ModuleOutPut.PickPnt(n)
             If i = 0 Then
-                IncH(i) = ModuleOutPut.IncH(0)
-                IncV(i) = ModuleOutPut.IncV(0)
-                PathCode(i) = "0"
-                PathCodeSelect(i) = 0
-                ExtPathCode(i) = ""
+                RevIncH(i) = ModuleOutPut.IncH(0)
+                RevIncV(i) = ModuleOutPut.IncV(0)
+                RevPathCode(i) = "0"
+                RevPathCodeSelect(i) = 0
+                RevExtPathCode(i) = ""
 
             Else
-                IncH(i) = ModuleOutPut.IncH(n + 1)
-                IncV(i) = ModuleOutPut.IncV(n + 1)
+                RevIncH(i) = ModuleOutPut.IncH(n + 1)
+                RevIncV(i) = ModuleOutPut.IncV(n + 1)
                 ' New point i (old n) is reached from old n+1, so old n+1's step is reversed and
                 ' its H and V values are made relative to n+1. Unlike OrderReverseAll, entries
                 ' with other lead digits get H and V rewritten too.
@@ -350,17 +350,17 @@ Partial Public Class FormPntList
                     Next
                     Pth(j) = Join(Com, ",")
                 Next
-                PathCode(i) = Join(Pth, vbTab)
-                PathCodeSelect(i) = ModuleOutPut.PathCodeSelect(n + 1)
-                ExtPathCode(i) = ModuleOutPut.ExtPathCode(n + 1)
+                RevPathCode(i) = Join(Pth, vbTab)
+                RevPathCodeSelect(i) = ModuleOutPut.PathCodeSelect(n + 1)
+                RevExtPathCode(i) = ModuleOutPut.ExtPathCode(n + 1)
             End If
         Next
-        ModuleOutPut.PickPnt = PickPnt.ToList
-        ModuleOutPut.IncH = IncH.ToList
-        ModuleOutPut.IncV = IncV.ToList
-        ModuleOutPut.PathCode = PathCode.ToList
-        ModuleOutPut.PathCodeSelect = PathCodeSelect.ToList
-        ModuleOutPut.ExtPathCode = ExtPathCode.ToList
+        ModuleOutPut.PickPnt = RevPickPnt.ToList
+        ModuleOutPut.IncH = RevIncH.ToList
+        ModuleOutPut.IncV = RevIncV.ToList
+        ModuleOutPut.PathCode = RevPathCode.ToList
+        ModuleOutPut.PathCodeSelect = RevPathCodeSelect.ToList
+        ModuleOutPut.ExtPathCode = RevExtPathCode.ToList
     End Sub
 
     '選択point順序逆転選択後
