@@ -365,27 +365,27 @@ Partial Public Class FormPntList
 
     '選択point順序逆転選択後
     Public Sub OrderReverseAft(ByVal Crt As Integer)
-        Dim PickPnt As Point2D() = ModuleOutPut.PickPnt.ToArray
-        ModuleOutPut.PickPnt = PickPnt.ToList
-        Dim IncH As Boolean() = ModuleOutPut.IncH.ToArray
-        ModuleOutPut.IncH = IncH.ToList
-        Dim IncV As Boolean() = ModuleOutPut.IncV.ToArray
-        ModuleOutPut.IncV = IncV.ToList
-        Dim PathCode As String() = ModuleOutPut.PathCode.ToArray
-        ModuleOutPut.PathCode = PathCode.ToList
-        Dim PathCodeSelect As Integer() = ModuleOutPut.PathCodeSelect.ToArray
-        ModuleOutPut.PathCodeSelect = PathCodeSelect.ToList
-        Dim ExtPathCode As String() = ModuleOutPut.ExtPathCode.ToArray
-        ModuleOutPut.ExtPathCode = ExtPathCode.ToList
+        Dim RevPickPnt As Point2D() = ModuleOutPut.PickPnt.ToArray
+        ModuleOutPut.PickPnt = RevPickPnt.ToList
+        Dim RevIncH As Boolean() = ModuleOutPut.IncH.ToArray
+        ModuleOutPut.IncH = RevIncH.ToList
+        Dim RevIncV As Boolean() = ModuleOutPut.IncV.ToArray
+        ModuleOutPut.IncV = RevIncV.ToList
+        Dim RevPathCode As String() = ModuleOutPut.PathCode.ToArray
+        ModuleOutPut.PathCode = RevPathCode.ToList
+        Dim RevPathCodeSelect As Integer() = ModuleOutPut.PathCodeSelect.ToArray
+        ModuleOutPut.PathCodeSelect = RevPathCodeSelect.ToList
+        Dim RevExtPathCode As String() = ModuleOutPut.ExtPathCode.ToArray
+        ModuleOutPut.ExtPathCode = RevExtPathCode.ToList
 
         ' Reverses from Crt to the end, cursor included. With 6 points and Crt = 2, slots 2 to 5
         ' get old 5, 4, 3, 2.
-        For i As Integer = 0 To UBound(PickPnt) - Crt
+        For i As Integer = 0 To UBound(RevPickPnt) - Crt
             If i = 0 Then
                 Dim ii As Integer = ModuleOutPut.PickPnt.Count - 1
-                PickPnt(Crt) = ModuleOutPut.PickPnt(ii)
-                IncH(Crt) = ModuleOutPut.IncH(Crt)
-                IncV(Crt) = ModuleOutPut.IncV(Crt)
+                RevPickPnt(Crt) = ModuleOutPut.PickPnt(ii)
+                RevIncH(Crt) = ModuleOutPut.IncH(Crt)
+                RevIncV(Crt) = ModuleOutPut.IncV(Crt)
                 Dim Pth As String() = Split(ModuleOutPut.PathCode(Crt), vbTab)
                 For j As Integer = 0 To UBound(Pth)
                     Select Case Pth(j).Substring(0, 1)
@@ -408,18 +408,18 @@ Partial Public Class FormPntList
                     Next
                     Pth(j) = Join(Com, ",")
                 Next
-                PathCode(Crt) = Join(Pth, vbTab)
-                PathCodeSelect(Crt) = ModuleOutPut.PathCodeSelect(Crt)
-                ExtPathCode(Crt) = ModuleOutPut.ExtPathCode(Crt)
+                RevPathCode(Crt) = Join(Pth, vbTab)
+                RevPathCodeSelect(Crt) = ModuleOutPut.PathCodeSelect(Crt)
+                RevExtPathCode(Crt) = ModuleOutPut.ExtPathCode(Crt)
             Else
                 Dim n As Integer = ModuleOutPut.PickPnt.Count - 1 - i
-                If n >= UBound(PickPnt) Then n = Crt - 1
+                If n >= UBound(RevPickPnt) Then n = Crt - 1
                 Dim m As Integer = Crt + i
                 ' New slot m follows old point n+1, so its codes come from old n+1 and are made
                 ' relative to it, as in OrderReversePrv.
-                PickPnt(m) = ModuleOutPut.PickPnt(n)
-                IncH(m) = ModuleOutPut.IncH(n + 1)
-                IncV(m) = ModuleOutPut.IncV(n + 1)
+                RevPickPnt(m) = ModuleOutPut.PickPnt(n)
+                RevIncH(m) = ModuleOutPut.IncH(n + 1)
+                RevIncV(m) = ModuleOutPut.IncV(n + 1)
                 Dim Pth As String() = Split(ModuleOutPut.PathCode(n + 1), vbTab)
                 For j As Integer = 0 To UBound(Pth)
                     Select Case Pth(j).Substring(0, 1)
@@ -443,17 +443,17 @@ Partial Public Class FormPntList
                     Next
                     Pth(j) = Join(Com, ",")
                 Next
-                PathCode(m) = Join(Pth, vbTab)
-                PathCodeSelect(m) = ModuleOutPut.PathCodeSelect(n + 1)
-                ExtPathCode(m) = ModuleOutPut.ExtPathCode(n + 1)
+                RevPathCode(m) = Join(Pth, vbTab)
+                RevPathCodeSelect(m) = ModuleOutPut.PathCodeSelect(n + 1)
+                RevExtPathCode(m) = ModuleOutPut.ExtPathCode(n + 1)
             End If
         Next
-        ModuleOutPut.PickPnt = PickPnt.ToList
-        ModuleOutPut.IncH = IncH.ToList
-        ModuleOutPut.IncV = IncV.ToList
-        ModuleOutPut.PathCode = PathCode.ToList
-        ModuleOutPut.PathCodeSelect = PathCodeSelect.ToList
-        ModuleOutPut.ExtPathCode = ExtPathCode.ToList
+        ModuleOutPut.PickPnt = RevPickPnt.ToList
+        ModuleOutPut.IncH = RevIncH.ToList
+        ModuleOutPut.IncV = RevIncV.ToList
+        ModuleOutPut.PathCode = RevPathCode.ToList
+        ModuleOutPut.PathCodeSelect = RevPathCodeSelect.ToList
+        ModuleOutPut.ExtPathCode = RevExtPathCode.ToList
     End Sub
 
     '選択pointの逆順ActOrderReverse
