@@ -34,18 +34,18 @@ Partial Public Class FormPntList
         Dim ListExtPathCode As New List(Of String)
         Select Case TgrCode
             Case 0
-                Dim TgrOriginX = Val(NumInput("反転軸の" & Geom.KeyAbsArray(1) & "値をSetしてください", "0", 1))
+                Dim MirrorY = Val(NumInput("反転軸の" & Geom.KeyAbsArray(1) & "値をSetしてください", "0", 1))
                 ' The typed axis value goes through PicPosY first, so the mirror is taken on the
                 ' converted value rather than the raw input. Input that Val cannot read gives 0.
-                TgrOriginX = PicPosY(TgrOriginX)
+                MirrorY = PicPosY(MirrorY)
 
                 For i = 0 To UBound(ValPnt)
                     Dim tmp As Point2D = ValPnt(i).Clone
                     ' Reflects across the axis as y' = 2*axis - y. For example, axis 10 and y 4
                     ' give 4-10 = -6, then 6, then 16.
-                    tmp.Y -= TgrOriginX
+                    tmp.Y -= MirrorY
                     tmp.Y *= -1
-                    tmp.Y += TgrOriginX
+                    tmp.Y += MirrorY
                     ListPnt.Add(tmp)
                     ListIncH.Add(ValIncH(i))
                     ListIncV.Add(ValIncV(i))
@@ -82,14 +82,14 @@ Partial Public Class FormPntList
                 Next
 
             Case 1
-                Dim TgrOriginY = Val(NumInput("反転軸の" & Geom.KeyAbsArray(0) & "値をSetしてください", "0", 1))
-                TgrOriginY = PicPosX(TgrOriginY)
+                Dim MirrorX = Val(NumInput("反転軸の" & Geom.KeyAbsArray(0) & "値をSetしてください", "0", 1))
+                MirrorX = PicPosX(MirrorX)
 
                 For i = 0 To UBound(ValPnt)
                     Dim tmp As Point2D = ValPnt(i).Clone
-                    tmp.X -= TgrOriginY
+                    tmp.X -= MirrorX
                     tmp.X *= -1
-                    tmp.X += TgrOriginY
+                    tmp.X += MirrorX
                     ListPnt.Add(tmp)
                     ListIncH.Add(ValIncH(i))
                     ListIncV.Add(ValIncV(i))
@@ -169,14 +169,14 @@ Partial Public Class FormPntList
         Dim TgrOffset As Integer
         Select Case TgrCode
             Case 0
-                Dim TgrOriginX = Val(NumInput("反転軸の" & Geom.KeyAbsArray(1) & "値をSetしてください", "0", 1))
-                TgrOriginX = PicPosY(TgrOriginX)
+                Dim MirrorY = Val(NumInput("反転軸の" & Geom.KeyAbsArray(1) & "値をSetしてください", "0", 1))
+                MirrorY = PicPosY(MirrorY)
 
                 For i = 0 To UBound(ValPnt)
                     Dim tmp As Point2D = ValPnt(i).Clone
-                    tmp.Y -= TgrOriginX
+                    tmp.Y -= MirrorY
                     tmp.Y *= -1
-                    tmp.Y += TgrOriginX
+                    tmp.Y += MirrorY
                     ListPnt.Add(tmp)
                     ListIncH.Add(ValIncH(i))
                     ListIncV.Add(ValIncV(i))
@@ -204,14 +204,14 @@ Partial Public Class FormPntList
                 Next
 
             Case 1
-                Dim TgrOriginY = Val(NumInput("反転軸の" & Geom.KeyAbsArray(0) & "値をSetしてください", "0", 1))
-                TgrOriginY = PicPosX(TgrOriginY)
+                Dim MirrorX = Val(NumInput("反転軸の" & Geom.KeyAbsArray(0) & "値をSetしてください", "0", 1))
+                MirrorX = PicPosX(MirrorX)
 
                 For i = 0 To UBound(ValPnt)
                     Dim tmp As Point2D = ValPnt(i).Clone
-                    tmp.X -= TgrOriginY
+                    tmp.X -= MirrorX
                     tmp.X *= -1
-                    tmp.X += TgrOriginY
+                    tmp.X += MirrorX
                     ListPnt.Add(tmp)
                     ListIncH.Add(ValIncH(i))
                     ListIncV.Add(ValIncV(i))
