@@ -285,7 +285,6 @@ Partial Public Class FormPntList
             ' "<_" is collapsed to "<" before splitting on "_", so that underscore is not treated
             ' as a separator.
             Dim code = Split(Replace(SeparateClm(Var), "<_", "<"), "_")
-            Dim OldList = Split(SeparateClm(ExtPathCode(Index)), "_").ToList
             For Each element In code
                 ' An empty entry takes the first element as it is, without backslashes. Later
                 ' elements then go through the merge branch because the entry is no longer empty.
