@@ -40,7 +40,7 @@ Public Class BridaLixGeneratorTests
         End Sub
     End Class
 
-    ''' <summary>Opens the drawing once (a second SetFile is another helper's job) and picks the path anew.</summary>
+    ''' <summary>Opens the drawing once per run and picks the path anew.</summary>
     <SetUp>
     Public Sub PickPath()
         Dim f = BridaLixStart.MainForm()
