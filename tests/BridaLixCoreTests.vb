@@ -199,6 +199,19 @@ Public Class BridaLixCoreTests
         Assert.That(p(3), [Is].EqualTo("G90 G01 X0 Y0"))
         Assert.That(p(6), [Is].EqualTo("(03) G90 G03 X30.0 Y50.0 R20.0"))
         Assert.That(path, Does.EndWith("M30" & vbCrLf & "%" & vbCrLf))
+        ' A break template whose first key pulls the next line in.
+        Dim Contour As String = GetFullPath("Contour.dat", "\Files\Path\")
+        Dim Template As String = IO.File.ReadAllText(Contour)
+        IO.File.WriteAllText(Contour, Template.TrimEnd() & vbCrLf & "\\\\Section\\\\Delimiter" & vbCrLf & "<NextLine1> M01")
+        ExtPathCode(1) = "(----SectionBreak----)"
+        Try
+            Using New EditAnswers("=1", "1234")
+                path = MenuConsole.PathData
+            End Using
+        Finally
+            IO.File.WriteAllText(Contour, Template)
+        End Try
+        Assert.That(path, Does.Contain("(01) G90 G01 X50.0 Y0 (02) G90 G01 X50.0 Y30.0 M01" & vbCrLf & "(03)"))
         Dim pnt As String
         Using New EditAnswers("=1")
             pnt = MenuConsole.PointData

@@ -67,6 +67,8 @@ Public Class BridaLixEditTests
         Assert.That(Pts, [Is].EqualTo("0,0 80,0 80,40 0,40"))
         Run(e.移動量ToolStripMenuItem, "10", "#5")                 'keypad 6 = right
         Assert.That(Pts, [Is].EqualTo("10,0 90,0 90,40 10,40"))
+        Run(e.移動量ToolStripMenuItem, "2.5mm", "#5")              'the unit typed after the number is dropped
+        Assert.That(Pts, [Is].EqualTo("12.5,0 92.5,0 92.5,40 12.5,40"))
         Run(e.現在位置定義ToolStripMenuItem, "50", "10")           'block 1 lands on X50 Y10
         Assert.That(Pts, [Is].EqualTo("-30,10 50,10 50,50 -30,50"))
         e = PickU()
@@ -84,6 +86,9 @@ Public Class BridaLixEditTests
         e = PickU()
         Run(e.ToolStripMenuItem4, "100", "0", "50", "No")         'スライド複写 〇⇒: X100 in steps of 50
         Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 50,0 90,0 90,20 50,20 100,0 140,0 140,20 100,20"))
+        e = PickU()
+        Run(e.ToolStripMenuItem4, "30", "40", "25", "No")         'X30 Y40: the copy between lies on that line
+        Assert.That(Pts, [Is].EqualTo("0,0 40,0 40,20 0,20 15,20 55,20 55,40 15,40 30,40 70,40 70,60 30,60"))
         e = PickU()
         Run(e.ToolStripMenuItem5, "100", "0", "50", "No")         '⇒〇: the copies lead to the path
         Assert.That(Pts, [Is].EqualTo("-100,0 -60,0 -60,20 -100,20 -50,0 -10,0 -10,20 -50,20 0,0 40,0 40,20 0,20"))

@@ -49,7 +49,9 @@ Public Class BridaLixOutputTests
         Dim log As String = IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.log")
         IO.File.Delete(Nc) : IO.File.Delete(log)
         Dim dir As String = GetCnf("Directory", "")
+        Dim Code As String = GetCnf("SaveCode", "")
         Config.SetValue("Directory", "Files")
+        Config.SetValue("SaveCode", "UTF-8")
         Config.SetValue("EditerPath", IO.Path.Combine(BridaLixStart.FilesDir, "CadEditor", "CadEditor.exe"))
         Dim Clips As New List(Of String)
         Dim Saved As String = Nothing
@@ -86,18 +88,66 @@ Public Class BridaLixOutputTests
         Finally
             IO.File.WriteAllText(Contour, Template)
             Config.SetValue("Directory", dir)
+            Config.SetValue("SaveCode", Code)
         End Try
         If s.Failure IsNot Nothing Then Throw s.Failure
         Assert.That(Clips(0), [Is].EqualTo(Join({"%", "O0055", "G17 G90 G54", "G90 G01 X0 Y0", "(01) G90 G01 X50.0 Y0", "(02) G90 G01 X50.0 Y30.0",
             "(03) G90 G03 X30.0 Y50.0 R20.0", "(04) G90 G01 X0 Y50.0", "M30", "%", ""}, vbCrLf)))
         Assert.That(Clips(1), Does.Contain(vbCrLf & "G18 G90 G54" & vbCrLf).And.Contain("(03) G90 G03 X30.0 Z50.0 R20.0"))
         Assert.That(IO.File.ReadAllText(Nc), [Is].EqualTo(Clips(1)))
+        Assert.That(IO.File.ReadAllBytes(Nc).Take(3), [Is].EqualTo({&HEF, &HBB, &HBF}), "saved in UTF-8 as set")
         Assert.That(IO.File.ReadAllText(log), Does.Contain("Contour.nc"))
         Assert.That(Saved, Does.Contain(vbCrLf & "<パス始点> M30" & vbCrLf).And.Not.Contain(vbCr & vbCr))
         Assert.That(Clips(2), Does.Contain("G81 G99 Z-5.0 R2.0 F100" & vbCrLf & "X0 Y0" & vbCrLf & "X50.0 Y0" & vbCrLf))
         ' Closing restores the coordinate system and shows the drawing again.
         Assert.That(Geom.Crt, [Is].EqualTo(0))
         Assert.That(MyPict.Visible)
+    End Sub
+
+    <Test>
+    Public Sub SectionBreaksAndRepeatRenumbering()
+        Dim f = BridaLixStart.MainForm()
+        f.SetFile(IO.Path.GetFullPath(IO.Path.Combine(Data, "Plate.dxf")))
+        Press(Keys.L, 0, 0)
+        ExtPathCode(1) = "(----SectionBreak----)"
+        Dim RepDir As String = IO.Path.Combine(BridaLixStart.FilesDir, "Path", "Repeat")
+        IO.Directory.CreateDirectory(RepDir)
+        For Each n In {"01_Rep.dat", "02_Pass.dat"}
+            IO.File.WriteAllText(IO.Path.Combine(RepDir, n), Join({"%", "<Path>", "%", ""}, vbCrLf & "\" & vbCrLf))
+        Next
+        Dim Clips As New List(Of String)
+        Dim Listed As String = Nothing
+        Dim s As New OnDialog(Of FormRepEdit)(
+            Sub(r)
+                ' Path mode: the break box left empty gives the built-in break; then a break whose
+                ' first key pulls the next line in.
+                Click(r, "Button2")
+                r.ListBox1.SelectedIndex = 0
+                Dim a As New EditAnswers("55", "55")
+                r.RichTextBox3.Text = ""
+                Click(r, "Button5")
+                Clips.Add(Clipboard.GetText)
+                r.RichTextBox3.Text = "<NextLine1> M01"
+                Click(r, "Button5")
+                Clips.Add(Clipboard.GetText)
+                a.Stop()
+                ' Repeat mode: the first template renumbered 03 comes after the other.
+                Click(r, "Button1")
+                r.ListBox1.SelectedIndex = 0
+                a = New EditAnswers("3")
+                Call_(r, "TextBox2_MouseClick", r.TextBox2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                a.Stop()
+                Listed = String.Join(" ", r.ListBox1.Items.Cast(Of Object))
+            End Sub)
+        Try
+            Click(MenuConsole, "Button1")
+        Finally
+            IO.Directory.Delete(RepDir, True)
+        End Try
+        If s.Failure IsNot Nothing Then Throw s.Failure
+        Assert.That(Clips(0), Does.Contain("(01) G90 G01 X50.0 Y0" & vbCrLf & "G90 G00 Z#16" & vbCrLf & "(02)"))
+        Assert.That(Clips(1), Does.Contain("(01) G90 G01 X50.0 Y0(02) G90 G01 X50.0 Y30.0 M01" & vbCrLf & "(03)"))
+        Assert.That(Listed, [Is].EqualTo("Pass Rep"))
     End Sub
 
     <Test>

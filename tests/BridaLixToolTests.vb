@@ -60,6 +60,18 @@ Public Class BridaLixToolTests
     End Sub
 
     <Test>
+    Public Sub ListLeftWithoutAPickReturnsNoItem()
+        ' The list opens under the pointer, which then moves away with no click.
+        Cursor.Position = New Drawing.Point(700, 500)
+        Dim t As New Timer With {.Interval = 500}
+        AddHandler t.Tick, Sub() Cursor.Position = New Drawing.Point(5, 5)
+        t.Start()
+        Dim Picked As String = New FormSelect().ReturnSelect({"part", "Uzu"})
+        t.Stop()
+        Assert.That(Picked, [Is].EqualTo("Error"))
+    End Sub
+
+    <Test>
     Public Sub HeaderOnlyResultAddsNothing()
         Assert.That(PlaceModule("UZU 0～0"), [Is].EqualTo(""))
     End Sub

@@ -46,7 +46,7 @@ Public Class EditAnswers
             ElseIf TypeOf f Is BridaLix.FormSelect Then
                 Dim s = CType(f, BridaLix.FormSelect)
                 Asked.Add(String.Join("|", s.ListBox1.Items.Cast(Of Object)))
-                ' Closing the list under the pointer raises MouseLeave, which would pick the cancel entry.
+                ' Closing the list under the pointer raises MouseLeave, which would clear the selection.
                 s.TgrDontClose = True
                 s.ListBox1.SelectedIndex = If(a Is Nothing, 0, CInt(a.TrimStart("="c)))
                 s.Close()

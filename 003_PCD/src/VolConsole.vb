@@ -227,8 +227,8 @@ Public Class VolConsole
     Public Function Keisann(VarSiki As String) As String
 
         ' The expression is evaluated through the late-bound ScriptControl COM object with
-        ' VBScript syntax. If it throws, the fallback keeps digits only, so "12.5kg" yields 125
-        ' and empty text yields 0.
+        ' VBScript syntax. If it throws, the fallback keeps digits, signs and decimal points, so
+        ' "12.5kg" yields 12.5 and empty text yields 0.
         Dim oleobj = CreateObject("ScriptControl")
         oleobj.Language = "VBScript"
         Try
@@ -242,7 +242,7 @@ Public Class VolConsole
         GetNumeric = VarStr
         Dim rStr As String = String.Empty
         For Each c As Char In VarStr
-            If Char.IsDigit(c) Then
+            If Char.IsDigit(c) OrElse c = "-"c OrElse c = "."c Then
                 rStr += c
             End If
         Next

@@ -515,8 +515,8 @@ SKIP:
             If ((VarSx ^ 2 + VarSy ^ 2) ^ 0.5) + VarShift >= VarWid Then
                 VarSx = VarShiftX : VarSy = VarShiftY
             Else
-                VarSx += (VarShift * Math.Sign(VarShiftX))
-                VarSy += (VarShift * Math.Sign(VarShiftY))
+                VarSx += (VarShift * VarShiftX / VarWid)
+                VarSy += (VarShift * VarShiftY / VarWid)
             End If
             ' The break marker is appended to the last ExtPathCode entry of the copy just added,
             ' at most once. The final copy never gets one, because the loop exits before this

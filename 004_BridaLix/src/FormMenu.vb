@@ -532,7 +532,7 @@ Public Class FormMenu
                     ' This is the text after the last line break of the delimiter part. If the
                     ' pulled line already starts with it, the same text is cut from the end of the
                     ' delimiter so it is not written twice.
-                    Dim NextStrBase As String = TmpDlm.Substring(InStrRev(TmpDlm, vbCrLf) + 1)
+                    Dim NextStrBase As String = Split(TmpDlm, vbCrLf).Last
 
 
                     If NextOneStr.IndexOf(NextStrBase) = 0 Then

@@ -284,8 +284,9 @@ Public Class FormRepEdit
                 ListBox5.SelectedIndex = 0
             Case "UTF-8", "UTF", "UNICODE"
                 ListBox5.SelectedIndex = 1
+            Case Else
+                ListBox5.SelectedIndex = 0
         End Select
-        ListBox5.SelectedIndex = 0
 
         TT = New ToolTip()
         With TT
@@ -1393,7 +1394,7 @@ Public Class FormRepEdit
         Var = Replace(Var, " " & SectDlm, SectDlm)
         If Not Var.IndexOf(SectDlm) = -1 Then
             Dim BreakDat As String = Replace(Replace(RichTextBox3.Text, " _ ", vbTab), vbLf, vbCrLf)
-            If BreakDat = "" Then BreakDat = My.Resources.SectionBreak
+            If BreakDat = "" Then BreakDat = Replace(My.Resources.SectionBreak, "\n", vbCrLf)
             Dim SeqNo As Integer = 0
             Dim SeqStep As Integer = 0
             Dim SectID As Integer = 0
@@ -1427,7 +1428,7 @@ Public Class FormRepEdit
                             ' Indent is the text between the last line break and the key. A moved
                             ' line that starts with the same indent has it stripped, and each
                             ' further moved line is indented with it again.
-                            Dim Indent As String = NL(j - 1).Substring(InStrRev(NL(j - 1), vbCrLf) + 1)
+                            Dim Indent As String = Split(NL(j - 1), vbCrLf).Last
                             Dim IndLen As Integer = Len(Indent)
                             Dim SkipLen As Integer = 0
                             If Lines(i + 1).Substring(0, IndLen) = Indent Then
@@ -2184,11 +2185,11 @@ Public Class FormRepEdit
             Case 3
                 LoadPointDir()
         End Select
-        ' The setter ignores an unchanged value. For modes 2 and 3, passing through mode 1 forces
-        ' the list to be rebuilt.
+        ' The setter ignores an unchanged value, so passing through another mode (1, or 2 from
+        ' mode 1) forces the list to be rebuilt.
         Dim Index As Integer = TgrCustomEdit
-        TgrCustomEdit = 1
-        If Index <> 1 Then TgrCustomEdit = Index
+        TgrCustomEdit = If(Index = 1, 2, 1)
+        TgrCustomEdit = Index
         Dim TgtList As List(Of String) = RepList
         If TgrCustomEdit = 2 Then TgtList = PathList
         If TgrCustomEdit = 3 Then TgtList = PointList

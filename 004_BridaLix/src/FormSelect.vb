@@ -243,9 +243,8 @@ Partial Public Class FormSelect
         If TgrDontClose Then Exit Sub
         If Me.Bounds.Contains(Cursor.Position) Then Exit Sub
         If TgrMouseEnter = True Then
-            ' Outside moment mode, leaving selects the last item, which is the cancel entry in the
-            ' ReturnIndex functions.
-            If Not TgrMomentList Then ListBox1.SelectedIndex = ListBox1.Items.Count - 1
+            ' Outside moment mode, leaving clears the selection, which callers see as cancel.
+            If Not TgrMomentList Then ListBox1.SelectedIndex = -1
             Me.Close()
         End If
     End Sub
@@ -254,8 +253,8 @@ Partial Public Class FormSelect
     Dim CheckLeave As Boolean
     ''' <summary>
     ''' Polls every 300 ms. Once the cursor has been inside, the first tick outside closes the form
-    ''' with the last item selected. If the cursor never enters, the form closes on the eleventh
-    ''' tick outside, after about 3.3 s.
+    ''' with no item selected. If the cursor never enters, the form closes on the eleventh tick
+    ''' outside, after about 3.3 s.
     ''' </summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         If TgrDontClose Or TgrMomentList Then
@@ -269,7 +268,7 @@ Partial Public Class FormSelect
             CheckLeave = True
         Else
             If CheckLeave OrElse CountLeave >= 10 Then
-                ListBox1.SelectedIndex = ListBox1.Items.Count - 1
+                ListBox1.SelectedIndex = -1
                 Me.Close()
             Else
                 CountLeave += 1

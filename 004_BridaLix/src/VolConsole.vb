@@ -239,8 +239,8 @@ Public Class VolConsole
             Dim r As String() = Split(item, ",")
             VarSiki = Replace(VarSiki, r(0), r(1))
         Next
-        ' If evaluation fails, only the digits are kept, so signs and decimal points are lost:
-        ' "-3.5x" gives "35", and text without digits gives "0".
+        ' If evaluation fails, only the digits, signs and decimal points are kept: "-3.5x" gives
+        ' "-3.5", and text without digits gives "0".
         Try
             Dim Tdt As New DataTable()
             Dim EvalResult = Tdt.Compute(VarSiki, "")
@@ -257,12 +257,12 @@ Public Class VolConsole
         End Try
     End Function
     ''' <summary>
-    ''' Keeps only characters Char.IsDigit accepts; "-" and "." are dropped.
+    ''' Keeps only characters Char.IsDigit accepts, "-" and ".".
     ''' </summary>
     Private Function GetNumeric(ByVal VarStr As String) As String
         Dim Result As String = String.Empty
         For Each ch As Char In VarStr
-            If Char.IsDigit(ch) Then
+            If Char.IsDigit(ch) OrElse ch = "-"c OrElse ch = "."c Then
                 Result += ch
             End If
         Next
